@@ -1,0 +1,10 @@
+Namespace ActPlus
+Partial Public Class ActPlusClass
+
+#Region "Declarations"
+
+#End Region
+
+
+End Class
+End Namespace

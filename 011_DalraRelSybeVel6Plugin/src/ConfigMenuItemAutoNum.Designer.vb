@@ -1,0 +1,534 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class ConfigMenuItemAutoNum
+    Inherits System.Windows.Forms.Form
+
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
+
+    'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
+    'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
+    'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ConfigMenuItemAutoNum))
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
+        Me.cmdCancel = New System.Windows.Forms.Button()
+        Me.cmdOk = New System.Windows.Forms.Button()
+        Me.TabControl1 = New System.Windows.Forms.TabControl()
+        Me.tpAllgemein = New System.Windows.Forms.TabPage()
+        Me.cmdNext1 = New System.Windows.Forms.LinkLabel()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.txtName = New System.Windows.Forms.TextBox()
+        Me.GroupBox8 = New System.Windows.Forms.GroupBox()
+        Me.cmdClearShortcut = New System.Windows.Forms.Button()
+        Me.lblShortcutInfo = New System.Windows.Forms.Label()
+        Me.txtShortcut = New System.Windows.Forms.TextBox()
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox()
+        Me.txtTooltip = New System.Windows.Forms.TextBox()
+        Me.GroupBox3 = New System.Windows.Forms.GroupBox()
+        Me.txtDescription = New System.Windows.Forms.TextBox()
+        Me.GroupBox4 = New System.Windows.Forms.GroupBox()
+        Me.cbMenu = New System.Windows.Forms.ComboBox()
+        Me.cbCommandBar = New System.Windows.Forms.ComboBox()
+        Me.GroupBox6 = New System.Windows.Forms.GroupBox()
+        Me.chkSeparator = New System.Windows.Forms.CheckBox()
+        Me.GroupBox5 = New System.Windows.Forms.GroupBox()
+        Me.numIndex = New System.Windows.Forms.NumericUpDown()
+        Me.tpAutoNum = New System.Windows.Forms.TabPage()
+        Me.GroupBox14 = New System.Windows.Forms.GroupBox()
+        Me.txtNextNumber = New System.Windows.Forms.TextBox()
+        Me.cmdNextNumberReset = New System.Windows.Forms.Button()
+        Me.cmdNext2 = New System.Windows.Forms.LinkLabel()
+        Me.gbMessages = New System.Windows.Forms.GroupBox()
+        Me.chkShowLengthWarning = New System.Windows.Forms.CheckBox()
+        Me.GroupBox10 = New System.Windows.Forms.GroupBox()
+        Me.GroupBox11 = New System.Windows.Forms.GroupBox()
+        Me.txtPreview = New System.Windows.Forms.TextBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.nNumLength = New System.Windows.Forms.NumericUpDown()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.txtSuffix = New System.Windows.Forms.TextBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.txtPrefix = New System.Windows.Forms.TextBox()
+        Me.GroupBox9 = New System.Windows.Forms.GroupBox()
+        Me.cbNumField = New System.Windows.Forms.ComboBox()
+        Me.GroupBox7 = New System.Windows.Forms.GroupBox()
+        Me.cbRegion = New System.Windows.Forms.ComboBox()
+        Me.tpPrefManagement = New System.Windows.Forms.TabPage()
+        Me.GroupBox12 = New System.Windows.Forms.GroupBox()
+        Me.cbNeededRole = New System.Windows.Forms.ComboBox()
+        Me.GroupBox13 = New System.Windows.Forms.GroupBox()
+        Me.chkGlobalPref = New System.Windows.Forms.CheckBox()
+        Me.lblInfo = New System.Windows.Forms.Label()
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabControl1.SuspendLayout()
+        Me.tpAllgemein.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        Me.GroupBox8.SuspendLayout()
+        Me.GroupBox2.SuspendLayout()
+        Me.GroupBox3.SuspendLayout()
+        Me.GroupBox4.SuspendLayout()
+        Me.GroupBox6.SuspendLayout()
+        Me.GroupBox5.SuspendLayout()
+        CType(Me.numIndex, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.tpAutoNum.SuspendLayout()
+        Me.GroupBox14.SuspendLayout()
+        Me.gbMessages.SuspendLayout()
+        Me.GroupBox10.SuspendLayout()
+        Me.GroupBox11.SuspendLayout()
+        CType(Me.nNumLength, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.GroupBox9.SuspendLayout()
+        Me.GroupBox7.SuspendLayout()
+        Me.tpPrefManagement.SuspendLayout()
+        Me.GroupBox12.SuspendLayout()
+        Me.GroupBox13.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'PictureBox1
+        '
+        resources.ApplyResources(Me.PictureBox1, "PictureBox1")
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.TabStop = False
+        '
+        'cmdCancel
+        '
+        resources.ApplyResources(Me.cmdCancel, "cmdCancel")
+        Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.cmdCancel.Name = "cmdCancel"
+        Me.cmdCancel.UseVisualStyleBackColor = True
+        '
+        'cmdOk
+        '
+        resources.ApplyResources(Me.cmdOk, "cmdOk")
+        Me.cmdOk.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.cmdOk.Name = "cmdOk"
+        Me.cmdOk.UseVisualStyleBackColor = True
+        '
+        'TabControl1
+        '
+        resources.ApplyResources(Me.TabControl1, "TabControl1")
+        Me.TabControl1.Controls.Add(Me.tpAllgemein)
+        Me.TabControl1.Controls.Add(Me.tpAutoNum)
+        Me.TabControl1.Controls.Add(Me.tpPrefManagement)
+        Me.TabControl1.Name = "TabControl1"
+        Me.TabControl1.SelectedIndex = 0
+        '
+        'tpAllgemein
+        '
+        resources.ApplyResources(Me.tpAllgemein, "tpAllgemein")
+        Me.tpAllgemein.Controls.Add(Me.cmdNext1)
+        Me.tpAllgemein.Controls.Add(Me.GroupBox1)
+        Me.tpAllgemein.Controls.Add(Me.GroupBox8)
+        Me.tpAllgemein.Controls.Add(Me.GroupBox2)
+        Me.tpAllgemein.Controls.Add(Me.GroupBox3)
+        Me.tpAllgemein.Controls.Add(Me.GroupBox4)
+        Me.tpAllgemein.Controls.Add(Me.GroupBox6)
+        Me.tpAllgemein.Controls.Add(Me.GroupBox5)
+        Me.tpAllgemein.Name = "tpAllgemein"
+        Me.tpAllgemein.UseVisualStyleBackColor = True
+        '
+        'cmdNext1
+        '
+        resources.ApplyResources(Me.cmdNext1, "cmdNext1")
+        Me.cmdNext1.Name = "cmdNext1"
+        Me.cmdNext1.TabStop = True
+        '
+        'GroupBox1
+        '
+        resources.ApplyResources(Me.GroupBox1, "GroupBox1")
+        Me.GroupBox1.Controls.Add(Me.txtName)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.TabStop = False
+        '
+        'txtName
+        '
+        resources.ApplyResources(Me.txtName, "txtName")
+        Me.txtName.Name = "txtName"
+        '
+        'GroupBox8
+        '
+        resources.ApplyResources(Me.GroupBox8, "GroupBox8")
+        Me.GroupBox8.Controls.Add(Me.cmdClearShortcut)
+        Me.GroupBox8.Controls.Add(Me.lblShortcutInfo)
+        Me.GroupBox8.Controls.Add(Me.txtShortcut)
+        Me.GroupBox8.Name = "GroupBox8"
+        Me.GroupBox8.TabStop = False
+        '
+        'cmdClearShortcut
+        '
+        resources.ApplyResources(Me.cmdClearShortcut, "cmdClearShortcut")
+        Me.cmdClearShortcut.Name = "cmdClearShortcut"
+        Me.cmdClearShortcut.UseVisualStyleBackColor = True
+        '
+        'lblShortcutInfo
+        '
+        resources.ApplyResources(Me.lblShortcutInfo, "lblShortcutInfo")
+        Me.lblShortcutInfo.Name = "lblShortcutInfo"
+        '
+        'txtShortcut
+        '
+        resources.ApplyResources(Me.txtShortcut, "txtShortcut")
+        Me.txtShortcut.BackColor = System.Drawing.SystemColors.Window
+        Me.txtShortcut.Name = "txtShortcut"
+        Me.txtShortcut.ReadOnly = True
+        '
+        'GroupBox2
+        '
+        resources.ApplyResources(Me.GroupBox2, "GroupBox2")
+        Me.GroupBox2.Controls.Add(Me.txtTooltip)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.TabStop = False
+        '
+        'txtTooltip
+        '
+        resources.ApplyResources(Me.txtTooltip, "txtTooltip")
+        Me.txtTooltip.Name = "txtTooltip"
+        '
+        'GroupBox3
+        '
+        resources.ApplyResources(Me.GroupBox3, "GroupBox3")
+        Me.GroupBox3.Controls.Add(Me.txtDescription)
+        Me.GroupBox3.Name = "GroupBox3"
+        Me.GroupBox3.TabStop = False
+        '
+        'txtDescription
+        '
+        resources.ApplyResources(Me.txtDescription, "txtDescription")
+        Me.txtDescription.Name = "txtDescription"
+        '
+        'GroupBox4
+        '
+        resources.ApplyResources(Me.GroupBox4, "GroupBox4")
+        Me.GroupBox4.Controls.Add(Me.cbMenu)
+        Me.GroupBox4.Controls.Add(Me.cbCommandBar)
+        Me.GroupBox4.Name = "GroupBox4"
+        Me.GroupBox4.TabStop = False
+        '
+        'cbMenu
+        '
+        resources.ApplyResources(Me.cbMenu, "cbMenu")
+        Me.cbMenu.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cbMenu.FormattingEnabled = True
+        Me.cbMenu.Name = "cbMenu"
+        '
+        'cbCommandBar
+        '
+        resources.ApplyResources(Me.cbCommandBar, "cbCommandBar")
+        Me.cbCommandBar.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cbCommandBar.FormattingEnabled = True
+        Me.cbCommandBar.Name = "cbCommandBar"
+        '
+        'GroupBox6
+        '
+        resources.ApplyResources(Me.GroupBox6, "GroupBox6")
+        Me.GroupBox6.Controls.Add(Me.chkSeparator)
+        Me.GroupBox6.Name = "GroupBox6"
+        Me.GroupBox6.TabStop = False
+        '
+        'chkSeparator
+        '
+        resources.ApplyResources(Me.chkSeparator, "chkSeparator")
+        Me.chkSeparator.Name = "chkSeparator"
+        Me.chkSeparator.UseVisualStyleBackColor = True
+        '
+        'GroupBox5
+        '
+        resources.ApplyResources(Me.GroupBox5, "GroupBox5")
+        Me.GroupBox5.Controls.Add(Me.numIndex)
+        Me.GroupBox5.Name = "GroupBox5"
+        Me.GroupBox5.TabStop = False
+        '
+        'numIndex
+        '
+        resources.ApplyResources(Me.numIndex, "numIndex")
+        Me.numIndex.Minimum = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        Me.numIndex.Name = "numIndex"
+        Me.numIndex.Value = New Decimal(New Integer() {1, 0, 0, -2147483648})
+        '
+        'tpAutoNum
+        '
+        resources.ApplyResources(Me.tpAutoNum, "tpAutoNum")
+        Me.tpAutoNum.Controls.Add(Me.GroupBox14)
+        Me.tpAutoNum.Controls.Add(Me.cmdNext2)
+        Me.tpAutoNum.Controls.Add(Me.gbMessages)
+        Me.tpAutoNum.Controls.Add(Me.GroupBox10)
+        Me.tpAutoNum.Controls.Add(Me.GroupBox9)
+        Me.tpAutoNum.Controls.Add(Me.GroupBox7)
+        Me.tpAutoNum.Name = "tpAutoNum"
+        Me.tpAutoNum.UseVisualStyleBackColor = True
+        '
+        'GroupBox14
+        '
+        Me.GroupBox14.Controls.Add(Me.txtNextNumber)
+        Me.GroupBox14.Controls.Add(Me.cmdNextNumberReset)
+        resources.ApplyResources(Me.GroupBox14, "GroupBox14")
+        Me.GroupBox14.Name = "GroupBox14"
+        Me.GroupBox14.TabStop = False
+        '
+        'txtNextNumber
+        '
+        resources.ApplyResources(Me.txtNextNumber, "txtNextNumber")
+        Me.txtNextNumber.Name = "txtNextNumber"
+        Me.txtNextNumber.ReadOnly = True
+        '
+        'cmdNextNumberReset
+        '
+        resources.ApplyResources(Me.cmdNextNumberReset, "cmdNextNumberReset")
+        Me.cmdNextNumberReset.Name = "cmdNextNumberReset"
+        Me.cmdNextNumberReset.UseVisualStyleBackColor = True
+        '
+        'cmdNext2
+        '
+        resources.ApplyResources(Me.cmdNext2, "cmdNext2")
+        Me.cmdNext2.Name = "cmdNext2"
+        Me.cmdNext2.TabStop = True
+        '
+        'gbMessages
+        '
+        resources.ApplyResources(Me.gbMessages, "gbMessages")
+        Me.gbMessages.Controls.Add(Me.chkShowLengthWarning)
+        Me.gbMessages.Name = "gbMessages"
+        Me.gbMessages.TabStop = False
+        '
+        'chkShowLengthWarning
+        '
+        resources.ApplyResources(Me.chkShowLengthWarning, "chkShowLengthWarning")
+        Me.chkShowLengthWarning.Name = "chkShowLengthWarning"
+        '
+        'GroupBox10
+        '
+        resources.ApplyResources(Me.GroupBox10, "GroupBox10")
+        Me.GroupBox10.Controls.Add(Me.GroupBox11)
+        Me.GroupBox10.Controls.Add(Me.Label3)
+        Me.GroupBox10.Controls.Add(Me.nNumLength)
+        Me.GroupBox10.Controls.Add(Me.Label2)
+        Me.GroupBox10.Controls.Add(Me.txtSuffix)
+        Me.GroupBox10.Controls.Add(Me.Label1)
+        Me.GroupBox10.Controls.Add(Me.txtPrefix)
+        Me.GroupBox10.Name = "GroupBox10"
+        Me.GroupBox10.TabStop = False
+        '
+        'GroupBox11
+        '
+        resources.ApplyResources(Me.GroupBox11, "GroupBox11")
+        Me.GroupBox11.Controls.Add(Me.txtPreview)
+        Me.GroupBox11.Name = "GroupBox11"
+        Me.GroupBox11.TabStop = False
+        '
+        'txtPreview
+        '
+        resources.ApplyResources(Me.txtPreview, "txtPreview")
+        Me.txtPreview.Name = "txtPreview"
+        Me.txtPreview.ReadOnly = True
+        '
+        'Label3
+        '
+        resources.ApplyResources(Me.Label3, "Label3")
+        Me.Label3.Name = "Label3"
+        '
+        'nNumLength
+        '
+        resources.ApplyResources(Me.nNumLength, "nNumLength")
+        Me.nNumLength.Name = "nNumLength"
+        '
+        'Label2
+        '
+        resources.ApplyResources(Me.Label2, "Label2")
+        Me.Label2.Name = "Label2"
+        '
+        'txtSuffix
+        '
+        resources.ApplyResources(Me.txtSuffix, "txtSuffix")
+        Me.txtSuffix.Name = "txtSuffix"
+        '
+        'Label1
+        '
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.Name = "Label1"
+        '
+        'txtPrefix
+        '
+        resources.ApplyResources(Me.txtPrefix, "txtPrefix")
+        Me.txtPrefix.Name = "txtPrefix"
+        '
+        'GroupBox9
+        '
+        resources.ApplyResources(Me.GroupBox9, "GroupBox9")
+        Me.GroupBox9.Controls.Add(Me.cbNumField)
+        Me.GroupBox9.Name = "GroupBox9"
+        Me.GroupBox9.TabStop = False
+        '
+        'cbNumField
+        '
+        resources.ApplyResources(Me.cbNumField, "cbNumField")
+        Me.cbNumField.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cbNumField.FormattingEnabled = True
+        Me.cbNumField.Name = "cbNumField"
+        Me.cbNumField.Sorted = True
+        '
+        'GroupBox7
+        '
+        resources.ApplyResources(Me.GroupBox7, "GroupBox7")
+        Me.GroupBox7.Controls.Add(Me.cbRegion)
+        Me.GroupBox7.Name = "GroupBox7"
+        Me.GroupBox7.TabStop = False
+        '
+        'cbRegion
+        '
+        resources.ApplyResources(Me.cbRegion, "cbRegion")
+        Me.cbRegion.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cbRegion.FormattingEnabled = True
+        Me.cbRegion.Name = "cbRegion"
+        '
+        'tpPrefManagement
+        '
+        Me.tpPrefManagement.Controls.Add(Me.GroupBox12)
+        Me.tpPrefManagement.Controls.Add(Me.GroupBox13)
+        resources.ApplyResources(Me.tpPrefManagement, "tpPrefManagement")
+        Me.tpPrefManagement.Name = "tpPrefManagement"
+        Me.tpPrefManagement.UseVisualStyleBackColor = True
+        '
+        'GroupBox12
+        '
+        resources.ApplyResources(Me.GroupBox12, "GroupBox12")
+        Me.GroupBox12.Controls.Add(Me.cbNeededRole)
+        Me.GroupBox12.Name = "GroupBox12"
+        Me.GroupBox12.TabStop = False
+        '
+        'cbNeededRole
+        '
+        resources.ApplyResources(Me.cbNeededRole, "cbNeededRole")
+        Me.cbNeededRole.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cbNeededRole.FormattingEnabled = True
+        Me.cbNeededRole.Name = "cbNeededRole"
+        '
+        'GroupBox13
+        '
+        resources.ApplyResources(Me.GroupBox13, "GroupBox13")
+        Me.GroupBox13.Controls.Add(Me.chkGlobalPref)
+        Me.GroupBox13.Name = "GroupBox13"
+        Me.GroupBox13.TabStop = False
+        '
+        'chkGlobalPref
+        '
+        resources.ApplyResources(Me.chkGlobalPref, "chkGlobalPref")
+        Me.chkGlobalPref.Name = "chkGlobalPref"
+        Me.chkGlobalPref.UseVisualStyleBackColor = True
+        '
+        'lblInfo
+        '
+        resources.ApplyResources(Me.lblInfo, "lblInfo")
+        Me.lblInfo.Name = "lblInfo"
+        '
+        'ConfigMenuItemAutoNum
+        '
+        Me.AcceptButton = Me.cmdOk
+        resources.ApplyResources(Me, "$this")
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.cmdCancel
+        Me.Controls.Add(Me.lblInfo)
+        Me.Controls.Add(Me.TabControl1)
+        Me.Controls.Add(Me.cmdOk)
+        Me.Controls.Add(Me.cmdCancel)
+        Me.Controls.Add(Me.PictureBox1)
+        Me.MinimizeBox = False
+        Me.Name = "ConfigMenuItemAutoNum"
+        Me.ShowInTaskbar = False
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabControl1.ResumeLayout(False)
+        Me.tpAllgemein.ResumeLayout(False)
+        Me.tpAllgemein.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        Me.GroupBox8.ResumeLayout(False)
+        Me.GroupBox8.PerformLayout()
+        Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox2.PerformLayout()
+        Me.GroupBox3.ResumeLayout(False)
+        Me.GroupBox3.PerformLayout()
+        Me.GroupBox4.ResumeLayout(False)
+        Me.GroupBox6.ResumeLayout(False)
+        Me.GroupBox6.PerformLayout()
+        Me.GroupBox5.ResumeLayout(False)
+        CType(Me.numIndex, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tpAutoNum.ResumeLayout(False)
+        Me.tpAutoNum.PerformLayout()
+        Me.GroupBox14.ResumeLayout(False)
+        Me.GroupBox14.PerformLayout()
+        Me.gbMessages.ResumeLayout(False)
+        Me.GroupBox10.ResumeLayout(False)
+        Me.GroupBox10.PerformLayout()
+        Me.GroupBox11.ResumeLayout(False)
+        Me.GroupBox11.PerformLayout()
+        CType(Me.nNumLength, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.GroupBox9.ResumeLayout(False)
+        Me.GroupBox7.ResumeLayout(False)
+        Me.tpPrefManagement.ResumeLayout(False)
+        Me.GroupBox12.ResumeLayout(False)
+        Me.GroupBox13.ResumeLayout(False)
+        Me.GroupBox13.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents cmdCancel As System.Windows.Forms.Button
+    Friend WithEvents cmdOk As System.Windows.Forms.Button
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents tpAllgemein As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtName As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdClearShortcut As System.Windows.Forms.Button
+    Friend WithEvents lblShortcutInfo As System.Windows.Forms.Label
+    Friend WithEvents txtShortcut As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtTooltip As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtDescription As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents cbMenu As System.Windows.Forms.ComboBox
+    Friend WithEvents cbCommandBar As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkSeparator As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblInfo As System.Windows.Forms.Label
+    Friend WithEvents tpAutoNum As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents cbNumField As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents cbRegion As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtPrefix As System.Windows.Forms.TextBox
+    Friend WithEvents nNumLength As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtSuffix As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtPreview As System.Windows.Forms.TextBox
+    Friend WithEvents numIndex As System.Windows.Forms.NumericUpDown
+    Friend WithEvents tpPrefManagement As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkGlobalPref As System.Windows.Forms.CheckBox
+    Friend WithEvents gbMessages As System.Windows.Forms.GroupBox
+    Friend WithEvents chkShowLengthWarning As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+    Friend WithEvents cbNeededRole As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdNext1 As System.Windows.Forms.LinkLabel
+    Friend WithEvents cmdNext2 As System.Windows.Forms.LinkLabel
+    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdNextNumberReset As System.Windows.Forms.Button
+    Friend WithEvents txtNextNumber As System.Windows.Forms.TextBox
+End Class
