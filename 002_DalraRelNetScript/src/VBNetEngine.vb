@@ -549,6 +549,13 @@ Public Class VBNetEngine
        End Function
 
        ''' <summary>
+       ''' Looks the reference up without a reference folder.
+       ''' </summary>
+       Public Function FullReference(ByVal relativeReference As String) As String
+           Return FullReference(relativeReference, String.Empty)
+       End Function
+
+       ''' <summary>
        ''' Search order: an existing rooted path as given, then the reference folder, then this
        ''' assembly's folder, then loaded assemblies by simple name, then Assembly.Load. If all
        ''' fail, the bare file name is returned for the compiler to resolve.
