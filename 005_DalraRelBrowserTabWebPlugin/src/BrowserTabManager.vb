@@ -421,13 +421,13 @@ Public Class BrowserTabManager
 
         Select Case _aACTRegion
             Case ActGlobal.ActRegion.Contact
-                lPrefPath = ResBrowserTab.constPrevPathBrowserTabContact
+                lPrefPath = DalraRel.SybeVel6.Plugin.BrowserTab.ResBrowserTab.constPrevPathBrowserTabContact
             Case ActGlobal.ActRegion.Company
-                lPrefPath = ResBrowserTab.constPrevPathBrowserTabCompany
+                lPrefPath = DalraRel.SybeVel6.Plugin.BrowserTab.ResBrowserTab.constPrevPathBrowserTabCompany
             Case ActGlobal.ActRegion.Group
-                lPrefPath = ResBrowserTab.constPrevPathBrowserTabGroup
+                lPrefPath = DalraRel.SybeVel6.Plugin.BrowserTab.ResBrowserTab.constPrevPathBrowserTabGroup
             Case ActGlobal.ActRegion.Opportunity
-                lPrefPath = ResBrowserTab.constPrevPathBrowserTabOpportunity
+                lPrefPath = DalraRel.SybeVel6.Plugin.BrowserTab.ResBrowserTab.constPrevPathBrowserTabOpportunity
             Case Else
                 Return oBrowserTabItems
         End Select
@@ -470,7 +470,7 @@ Public Class BrowserTabManager
                     oFeldSettings = New BrowserTabItem(_oACTFramework)
                     oFeldSettings.ActRegion = _aACTRegion
                     oFeldSettings.ID = ID
-                    oFeldSettings.loadPref(PrefManagerDB.LoadMode.Dialog, PrefOptionAttribute.SyncType.All)
+                    oFeldSettings.loadPref(PrefManagerDB.LoadMode.LoadNormal, PrefOptionAttribute.SyncType.ALL_DATA)
                     ' Tabs the user's roles don't allow, and disabled tabs, are left out.
                     If oRoleManager.checkRole(oFeldSettings.NeededRole) = True And oFeldSettings.Enabled = True Then
                         oBrowserTabItems.Add(oFeldSettings)
@@ -550,7 +550,7 @@ Public Class BrowserTabManager
         End Try
 
         oRegistration.init(String.Empty)
-        If oRegistration.RegistrierungsModus = RegistrationMode.Testversion Then
+        If oRegistration.RegistrierungsModus = RegistrationMode.Demo Then
             If oRegistration.Testdauer > 0 Then
                 _bIsRegisteredOrTestversion = True
             Else

@@ -26,7 +26,7 @@ using Act.Framework.Teams;
 using Act.Framework.Users;
 using Act.Framework.MutableEntities;
 
-using DalraRel.SDK.ActMasterPage;
+using DalraRel.ACTRemote;
 using DalraRel.BrowserTab.Web.Plugin;
 
 namespace DalraRel.KundenInfo.Web.Pages
@@ -277,7 +277,7 @@ namespace DalraRel.KundenInfo.Web.Pages
 
             if (oContact == null)
             {
-              SetError(String.Format(resKundenInfo.txtSourceCommandNoCurrentContact, sCommand));
+              SetError(String.Format(resKundenInfo.txtSourceCommandNoCurrentContact, sCommand, "contact"));
               break;
             }
 
@@ -318,7 +318,7 @@ namespace DalraRel.KundenInfo.Web.Pages
 
             if (oCompany == null)
             {
-              SetError(String.Format(resKundenInfo.txtSourceCommandNoCurrentCompany, sCommand));
+              SetError(String.Format(resKundenInfo.txtSourceCommandNoCurrentCompany, sCommand, "company"));
               break;
             }
 
@@ -355,11 +355,11 @@ namespace DalraRel.KundenInfo.Web.Pages
           if (String.Compare(theField.Trim(), "GUID", true) == 0) theValue = oSession.Groups.CurrentGroupID;
           else
           {
-            Group oGroup = oActfwk.Groups.GetGroupsByID(null, new Guid[] { new Guid(oSession.Groups.CurrentGroupID) })[0];
+            Act.Framework.Groups.Group oGroup = oActfwk.Groups.GetGroupsByID(null, new Guid[] { new Guid(oSession.Groups.CurrentGroupID) })[0];
 
             if (oGroup == null)
             {
-              SetError(String.Format(resKundenInfo.txtSourceCommandNoCurrentGroup, sCommand));
+              SetError(String.Format(resKundenInfo.txtSourceCommandNoCurrentGroup, sCommand, "group"));
               break;
             }
 
@@ -394,7 +394,7 @@ namespace DalraRel.KundenInfo.Web.Pages
 
             if (oOpportunity == null)
             {
-              SetError(String.Format(resKundenInfo.txtSourceCommandNoCurrentOpportunity, sCommand));
+              SetError(String.Format(resKundenInfo.txtSourceCommandNoCurrentOpportunity, sCommand, "opportunity"));
               break;
             }
 
