@@ -16,19 +16,14 @@ namespace WebHost
     {
         public const string VirtualDir = "/APFW";
 
-        /// <summary>Usage: WebHost.exe [--port N] [--tab Region|Name|URL]... ; prints the base URL, serves until killed.</summary>
+        /// <summary>Usage: WebHost.exe [--port N] [--db file] [--user name] [--password pw] [--tab Region|Name|URL]...;
+        /// prints the base URL and serves until killed.</summary>
         public static int Main(string[] args)
         {
-            int port = 8089;
-            var tabs = new List<string>();
-            for (int i = 0; i + 1 < args.Length; i += 2)
-            {
-                if (args[i] == "--port") port = int.Parse(args[i + 1]);
-                else if (args[i] == "--tab") tabs.Add(args[i + 1]);
-            }
+            int port = int.Parse(Host.Setting(args, "--port", "8089"));
             string site = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "site");
             var host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), VirtualDir, site);
-            host.Start(port, tabs.ToArray());
+            host.Start(port, args);
             Console.WriteLine("http://127.0.0.1:{0}{1}/", port, VirtualDir);
             Thread.Sleep(Timeout.Infinite);
             return 0;
@@ -39,13 +34,26 @@ namespace WebHost
     public class Host : MarshalByRefObject
     {
         private HttpListener m_oListener;
-        internal static string[] Tabs = new string[0];
+        private static string[] s_aArgs = new string[0];
 
         public override object InitializeLifetimeService() { return null; }
 
-        public void Start(int port, string[] tabs)
+        public static string Setting(string[] args, string name, string def)
         {
-            Tabs = tabs;
+            int i = Array.LastIndexOf(args, name);
+            return i >= 0 && i + 1 < args.Length ? args[i + 1] : def;
+        }
+
+        internal static string Setting(string name, string def) { return Setting(s_aArgs, name, def); }
+
+        internal static string[] Tabs
+        {
+            get { var l = new List<string>(); for (int i = 0; i + 1 < s_aArgs.Length; i++) if (s_aArgs[i] == "--tab") l.Add(s_aArgs[i + 1]); return l.ToArray(); }
+        }
+
+        public void Start(int port, string[] args)
+        {
+            s_aArgs = args;
             m_oListener = new HttpListener();
             m_oListener.Prefixes.Add(string.Format("http://127.0.0.1:{0}/", port));
             m_oListener.Start();
