@@ -21,6 +21,16 @@ Public Class VBNetEditor
 
     Public Delegate Function StringFilterDelegate(ByVal Value As String) As String
 
+    ''' <summary>
+    ''' The three parts of the editor's code: the read-only prefix, the custom code and the
+    ''' read-only suffix.
+    ''' </summary>
+    Public Enum CodeArea
+        Prefix
+        Custom
+        Suffix
+    End Enum
+
 #Region "Member "
 
     Private m_sPrefixCode As String
@@ -901,6 +911,58 @@ Public Class VBNetEditor
     End Sub
 
     ''' <summary>
+    ''' Compiles prefix, filtered custom code and suffix with the default and in-code references
+    ''' and imports, and shows the compiler's messages in the error list. True when it compiled
+    ''' without messages.
+    ''' </summary>
+    Public Function DoCmdCompileScript() As Boolean
+
+        m_oVBNetCompiler.Compile(False, m_oAssemblyListDefault, String.Empty, False, m_oImportList, GetScriptCode(), _
+                                 m_sMainClassName, m_sMainMethodName, m_aParameterValue, True, True)
+
+        If m_oVBNetCompiler.CompilerResults Is Nothing Then
+            DoCmdPrintNewLine("{0}", m_oVBNetCompiler.ErrorMessage)
+            Return False
+        End If
+
+        UpdateErrorList()
+        Return m_oVBNetCompiler.CompilerResults.Errors.Count = 0
+
+    End Function
+
+    ''' <summary>
+    ''' Compiles and runs the main method with the parameter values, and prints its result, or
+    ''' the error, to the Output tab. Compiler messages go to the error list.
+    ''' </summary>
+    Public Sub DoCmdRunScript()
+
+        Dim sResult As String
+
+        If String.IsNullOrEmpty(m_sMainClassName) OrElse String.IsNullOrEmpty(m_sMainMethodName) Then
+            DoCmdPrintNewLine(VBNetEditorResource.txtInvokeMethodFromClass)
+            Exit Sub
+        End If
+
+        sResult = m_oVBNetCompiler.Run(False, m_oAssemblyListDefault, String.Empty, False, m_oImportList, GetScriptCode(), _
+                                       m_sMainClassName, m_sMainMethodName, m_aParameterValue, False)
+
+        If m_oVBNetCompiler.CompilerResults IsNot Nothing Then
+            UpdateErrorList()
+        End If
+
+        If m_oVBNetCompiler.HasAnError Then
+            DoCmdPrintNewLine("{0}", m_oVBNetCompiler.ErrorMessage)
+        ElseIf sResult <> String.Empty Then
+            DoCmdPrintNewLine("{0}", sResult)
+        ElseIf m_tReturnValue IsNot Nothing Then
+            DoCmdPrintNewLine(VBNetEditorResource.txtMethodReturnedValue)
+        Else
+            DoCmdPrintNewLine(VBNetEditorResource.txtMethodReturnedWithoutValue)
+        End If
+
+    End Sub
+
+    ''' <summary>
     ''' One tab is built per ColoredDictionary. Every tab whose Tag is a ColoredDictionary is
     ''' removed first, then new tabs are made from the current list. Changes to
     ''' ColoredDictionaries only show as tabs after this is called.
@@ -1587,6 +1649,15 @@ Public Class VBNetEditor
         Next lIndex
 
         Return False
+
+    End Function
+
+    ''' <summary>
+    ''' The whole script: prefix, filtered custom code and suffix, so its lines are the editor's.
+    ''' </summary>
+    Private Function GetScriptCode() As String
+
+        Return m_sPrefixCode & ControlChars.CrLf & GetFilteredCode(GetCustomCode()) & m_sSuffixCode
 
     End Function
 
