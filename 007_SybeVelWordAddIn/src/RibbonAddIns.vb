@@ -765,6 +765,26 @@ CleanUp:
         Exit Function
     End Function
 
+    'get the Act! document ID of the active document: the value of its Act! template document variable
+    Private Function TryGetDocID(ByVal oWordApp As Microsoft.Office.Interop.Word.Application, ByRef sDocID As String) As Boolean
+        Dim bResult As Boolean = False
+
+        If oWordApp Is Nothing Then GoTo CleanUp
+        If oWordApp.ActiveDocument Is Nothing Then GoTo CleanUp
+
+        sDocID = String.Empty
+        For Each oDocVar As Microsoft.Office.Interop.Word.Variable In oWordApp.ActiveDocument.Variables
+            If String.Compare(AddInRes.constDocVariableACTTemplate, oDocVar.Name, True) = 0 Then
+                sDocID = oDocVar.Value
+            End If
+        Next
+        bResult = True
+
+CleanUp:
+        TryGetDocID = bResult
+        Exit Function
+    End Function
+
     'get whether a specific Act! 'ACT!' document variable exist in the active document
     Private Function ActDocumentVariableExist(ByVal sActDocVarName As String) As Boolean
         Dim bResult As Boolean = False

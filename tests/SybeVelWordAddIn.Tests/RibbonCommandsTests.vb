@@ -1,0 +1,82 @@
+Imports Word = Microsoft.Office.Interop.Word
+
+''' <summary>The ribbon's commands, clicked in the stand-in Word as a user clicks them.</summary>
+Public Class RibbonCommandsTests
+
+    <Fact>
+    Public Sub Print_PrintsTheActiveDocument()
+        Using s As New WordSession()
+            s.App.PrinterFolder = s.Folder
+            s.App.Documents.Add().Content.Text = "Dear Sir"
+            s.Click(s.Ribbon.ButtonActPrint)
+            Assert.Equal("Dear Sir", IO.File.ReadAllText(IO.Path.Combine(s.Folder, "Document1.txt")))
+            Assert.Empty(s.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Save_WithoutTheHostsAddIn_SavesByWordsOwnSaveCommand()
+        Using s As New WordSession(hostAddIn:=False)
+            Dim sFile As String = IO.Path.Combine(s.Folder, "Letter.docx")
+            Dim oDoc As Word.Document = s.App.Documents.Add()
+            oDoc.SaveAs2(sFile)
+            oDoc.Content.Text = "changed"
+            s.Click(s.Ribbon.ButtonActSave)
+            Assert.True(oDoc.Saved)
+            Assert.Contains("changed", IO.File.ReadAllText(sFile))
+            Assert.Empty(s.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveAs_WithoutTheHostsAddIn_OpensWordsSaveAsDialog()
+        Using s As New WordSession(hostAddIn:=False)
+            Dim oDoc As Word.Document = s.App.Documents.Add()
+            Dim oDialog As Word.SaveAsDialog = Nothing
+            s.Click(s.Ribbon.ButtonActSaveAs,
+                    Function(f)
+                        oDialog = TryCast(f, Word.SaveAsDialog)
+                        f.Invoke(New MethodInvoker(Sub() CType(f, Word.SaveAsDialog).CurrentFolder = s.Folder))
+                        WordSession.PressAccept(f)
+                        Return True
+                    End Function)
+            Assert.Equal("Speichern unter", oDialog.Text)
+            Assert.True(IO.File.Exists(IO.Path.Combine(s.Folder, "Document1.docx")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Info_ShowsProductAddInsAndTheDocumentsVariables()
+        Using s As New WordSession()
+            s.App.Documents.Add().Variables.Add("ACTTemplate", "42")
+            s.Click(s.Ribbon.ButtonInfo)
+            Dim sInfo As String = s.Messages.Single()
+            Assert.Contains("SybeVel Word Add-In Version 1.0.0.0", sInfo)
+            Assert.Contains("Copyright © SybeVel 2026 by SybeVel", sInfo)
+            Assert.Contains("COM-AddIns: 1", sInfo)
+            Assert.Contains(WordSession.HostAddInProgId, sInfo)
+            Assert.Contains("ActiveDocument.FullName: Document1", sInfo)
+            Assert.Contains("ACTTemplate: 42", sInfo)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Commands_WithoutAnActiveDocument_ShowTheMistake()
+        Using s As New WordSession()
+            s.Click(s.Ribbon.ButtonActSave)
+            s.Click(s.Ribbon.ButtonShowFieldList)
+            s.Click(s.Ribbon.ButtonActCreateHistory)
+            Assert.Equal({"There is no active document.", "There is no active document.", "Error while getting the document ID."}, s.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CreateHistory_WithoutDocumentId_ShowsTheMistake()
+        Using s As New WordSession()
+            s.App.Documents.Add()
+            s.Click(s.Ribbon.ButtonActCreateHistory)
+            Assert.Equal({"The document has no Act! document ID."}, s.Messages)
+        End Using
+    End Sub
+
+End Class
