@@ -94,9 +94,15 @@ namespace WebHost
         public override string GetServerName() { return "127.0.0.1"; }
         public override string GetAppPath() { return HttpRuntime.AppDomainAppVirtualPath; }
         public override string GetAppPathTranslated() { return HttpRuntime.AppDomainAppPath; }
-        public override string GetFilePath() { return GetUriPath(); }
+        // "/APFW/Page.aspx/Method" (a page method call) is the file "/APFW/Page.aspx" with path info "/Method".
+        private int PathInfoStart()
+        {
+            var m = System.Text.RegularExpressions.Regex.Match(GetUriPath(), @"\.(aspx|asmx|ashx|axd)(?=/)", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+            return m.Success ? m.Index + m.Length : GetUriPath().Length;
+        }
+        public override string GetFilePath() { return GetUriPath().Substring(0, PathInfoStart()); }
         public override string GetFilePathTranslated() { return MapPath(GetFilePath()); }
-        public override string GetPathInfo() { return string.Empty; }
+        public override string GetPathInfo() { return GetUriPath().Substring(PathInfoStart()); }
 
         public override string MapPath(string virtualPath)
         {
