@@ -260,6 +260,8 @@ Imports Act.Framework.MutableEntities
                 End If
             End If
 
+            If m_bRefreshLoadedViews Then RefreshCurrentView()
+
             If bCopyToClipboard Then
                 Try
                     ' Clipboard.SetText throws for an empty string. That case ends up in this
@@ -684,7 +686,7 @@ Imports Act.Framework.MutableEntities
         End Try
     End Function
 #Region "Form Event-Handler"
-    Private Sub AutoData3_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub AutoData3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' The region and the application must be resolved before AutoDataScript is built,
             ' because both are passed to its constructor.

@@ -100,7 +100,7 @@ Public Class AutoData3Form
         Dim Item As Windows.Forms.ListViewItem
         Dim Answer As MsgBoxResult
         If Me.lvListe.SelectedItems.Count <> 0 Then
-            Answer = MsgBox(m_res.GetText(clRes.enmResText.EintragLoeschen, Me.lvListe.SelectedItems(0).Text), MsgBoxStyle.YesNo)
+            Answer = MsgBox(m_res.GetText(clRes.enmResText.EintragEntfernen, Me.lvListe.SelectedItems(0).Text), MsgBoxStyle.YesNo)
             If Answer = MsgBoxResult.Yes Then
                 Item = Me.lvListe.SelectedItems(0)
                 removeFromList(Item)
@@ -113,7 +113,7 @@ Public Class AutoData3Form
 
         For i = 0 To Me.lvListe.Items.Count - 1
             If Me.lvListe.Items(i).Text = sItem Then
-                MsgBox(m_res.GetText(clRes.enmResText.EintragExistiert, sItem) & vbNewLine & m_res.GetText(clRes.enmResText.VorgangAbgebrochen))
+                MsgBox(m_res.GetText(clRes.enmResText.EintragVorhanden, sItem) & vbNewLine & m_res.GetText(clRes.enmResText.VorgangAbgebrochen))
                 Return False
             End If
         Next
@@ -139,7 +139,7 @@ Public Class AutoData3Form
         sHead = sSuchWort & "=" & sItem
         plList = m_ACTApp.ActFramework.PickLists.GetPickList(Me.sPickList)
         If plList Is Nothing Then
-            MsgBox(m_res.GetText(clRes.enmResText.PickListNotExist, sPickList) & vbNewLine & m_res.GetText(clRes.enmResText.VorgangAbgebrochen))
+            MsgBox(m_res.GetText(clRes.enmResText.PicklistNichtGefunden, sPickList) & vbNewLine & m_res.GetText(clRes.enmResText.VorgangAbgebrochen))
             Exit Sub
         End If
 
@@ -161,7 +161,7 @@ Public Class AutoData3Form
         ' A missing pick list stops the removal before the view is touched.
         plList = m_ACTApp.ActFramework.PickLists.GetPickList(sPickList)
         If plList Is Nothing Then
-            MsgBox(m_res.GetText(clRes.enmResText.PickListNotExist, sPickList) & vbNewLine & m_res.GetText(clRes.enmResText.VorgangAbgebrochen))
+            MsgBox(m_res.GetText(clRes.enmResText.PicklistNichtGefunden, sPickList) & vbNewLine & m_res.GetText(clRes.enmResText.VorgangAbgebrochen))
             Exit Sub
         End If
 

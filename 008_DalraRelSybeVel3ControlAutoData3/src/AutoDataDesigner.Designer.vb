@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports System.Windows.Forms.Design
 Imports System.Reflection
-Imports DalraRel.SybeVel5.Plugin
+Imports DalraRel.SybeVel6.Plugin
 Imports System.ComponentModel
 Imports System.ComponentModel.Design
 

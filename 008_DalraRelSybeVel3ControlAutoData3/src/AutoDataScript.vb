@@ -43,6 +43,34 @@ Public Class AutoDataScript
     End Sub
 
 
+    ''' <summary>
+    ''' The control (v6) hands over its host region; the texts come from locStrings.
+    ''' </summary>
+    Public Sub New(ByVal oACTApp As Act.UI.ActApplication, ByVal oAutoDataControl As AutoData3, ByVal oActRegion As SybeVel6.Plugin.ActGlobal.ActRegion, ByVal testMode As Boolean)
+        Me.New(oACTApp, oAutoDataControl, New clRes("locStrings"), CType(oActRegion, AutoData3.enmRegion), testMode)
+    End Sub
+
+    ''' <summary>
+    ''' Replaces each {!DisplayName} with the current record's value before the script is compiled.
+    ''' Quotes in the value are doubled so it cannot end a string literal early. An unknown field
+    ''' leaves the error set and returns Nothing.
+    ''' </summary>
+    Public Function FillACTFieldPlaceHolders(ByVal sCode As String) As String
+        clearError()
+        If sCode Is Nothing Then Return sCode
+        Dim sBuffer As String = sCode
+        Dim iPos1 As Integer = sBuffer.IndexOf("{!")
+        Do While iPos1 >= 0
+            Dim iPos2 As Integer = sBuffer.IndexOf("}", iPos1)
+            Dim sValue As String = getFieldValue(sBuffer.Substring(iPos1 + 2, iPos2 - iPos1 - 2))
+            If hasAnError Then Return Nothing
+            sValue = sValue.Replace("""", """""").Replace(ChrW(&H201C).ToString, ChrW(&H201C) & ChrW(&H201C)).Replace(ChrW(&H201D).ToString, ChrW(&H201D) & ChrW(&H201D))
+            sBuffer = sBuffer.Substring(0, iPos1) & sValue & sBuffer.Substring(iPos2 + 1)
+            iPos1 = sBuffer.IndexOf("{!")
+        Loop
+        Return sBuffer
+    End Function
+
 #Region "Error/Cancel"
 
     Private m_bShowErrorMessage As Boolean
@@ -459,7 +487,7 @@ Public Class AutoDataScript
     ''' In test mode nothing is read or written, and a message with the value and field name shows
     ''' instead.
     ''' </summary>
-    Private Sub setFieldValue(ByVal sField As String, ByVal sValue As String, ByVal bOverwriteAlways As Boolean, ByVal lFormularMode As AutoData3.enmRegion)
+    Friend Sub setFieldValue(ByVal sField As String, ByVal sValue As String, ByVal bOverwriteAlways As Boolean, ByVal lFormularMode As AutoData3.enmRegion)
 
         '------ Current Entity
         Dim oEntity As Act.Framework.MutableEntities.MutableEntity

@@ -26,7 +26,7 @@ Public Class FormVBNetEditor
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         m_oAutoDataControl = New AutoData3
-        m_oAutoDataControl.PositionMode = AutoData3.enumPositionMode.Dialog
+        m_oAutoDataControl.PositionMode = AutoData3.enmPositionMode.CenterParent
         ' When the plug-in is not found, m_oACTApp stays Nothing and no script object is created.
         getACTApp()
         If Not m_oACTApp Is Nothing Then

@@ -85,7 +85,7 @@ Public Class PickListSelectionForm
                 While enumPlugins.MoveNext
                     ' The first plugin with this exact type name is used, and any later ones are
                     ' ignored.
-                    If TypeOf (enumPlugins.Current) Is Act.UI.IPlugin AndAlso enumPlugins.Current.GetType.FullName.ToString = "DalraRel.SybeVel3.Plugin.clSybeVel" Then
+                    If TypeOf (enumPlugins.Current) Is Act.UI.IPlugin AndAlso enumPlugins.Current.GetType.FullName.ToString = "DalraRel.SybeVel6.Plugin.SybeVelManager" Then
                         getACTOpt(enumPlugins.Current)
                         Exit While
                     End If
@@ -107,7 +107,7 @@ Public Class PickListSelectionForm
     Private Sub getACTOpt(ByVal obj As Object)
         m_ACTOpt = New WrapperACTOpt
         m_ACTOpt.ACTOpt = obj
-        m_ACTApp = m_ACTOpt.ACTOpt.m_ACTApp
+        m_ACTApp = m_ACTOpt.ACTOpt.ACTApp
     End Sub
 
     Private Sub ListNotSelected_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListNotSelected.SelectedIndexChanged

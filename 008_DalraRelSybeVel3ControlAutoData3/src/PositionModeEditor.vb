@@ -31,31 +31,31 @@ Friend Class PositionModeEditor
         ' Each mode must map to the same button here as in the read-back below. A value that
         ' matches no case leaves every button unchecked.
         Select Case value
-            Case enmPositionMode.CenterParent
+            Case AutoData3.enmPositionMode.CenterParent
                 ctrl.optCenterParent.Checked = True
 
-            Case enmPositionMode.UntenNachRechts
+            Case AutoData3.enmPositionMode.UntenNachRechts
                 ctrl.opt1.Checked = True
 
-            Case enmPositionMode.UntenNachLinks
+            Case AutoData3.enmPositionMode.UntenNachLinks
                 ctrl.opt2.Checked = True
 
-            Case enmPositionMode.LinksNachUnten
+            Case AutoData3.enmPositionMode.LinksNachUnten
                 ctrl.opt3.Checked = True
 
-            Case enmPositionMode.LinksNachOben
+            Case AutoData3.enmPositionMode.LinksNachOben
                 ctrl.opt4.Checked = True
 
-            Case enmPositionMode.ObenNachLinks
+            Case AutoData3.enmPositionMode.ObenNachLinks
                 ctrl.opt5.Checked = True
 
-            Case enmPositionMode.ObenNachRechts
+            Case AutoData3.enmPositionMode.ObenNachRechts
                 ctrl.opt6.Checked = True
 
-            Case enmPositionMode.RechtssNachOben
+            Case AutoData3.enmPositionMode.RechtssNachOben
                 ctrl.opt7.Checked = True
 
-            Case enmPositionMode.RechtsNachUnten
+            Case AutoData3.enmPositionMode.RechtsNachUnten
                 ctrl.opt8.Checked = True
 
         End Select
@@ -70,40 +70,40 @@ Friend Class PositionModeEditor
 
             ' The buttons are tested in this order, so the first checked one decides the result.
             If ctrl.optCenterParent.Checked Then
-                Return enmPositionMode.CenterParent
+                Return AutoData3.enmPositionMode.CenterParent
             End If
 
             If ctrl.opt1.Checked Then
-                Return enmPositionMode.UntenNachRechts
+                Return AutoData3.enmPositionMode.UntenNachRechts
             End If
 
             If ctrl.opt2.Checked Then
-                Return enmPositionMode.UntenNachLinks
+                Return AutoData3.enmPositionMode.UntenNachLinks
             End If
 
 
             If ctrl.opt3.Checked Then
-                Return enmPositionMode.LinksNachUnten
+                Return AutoData3.enmPositionMode.LinksNachUnten
             End If
 
             If ctrl.opt4.Checked Then
-                Return enmPositionMode.LinksNachOben
+                Return AutoData3.enmPositionMode.LinksNachOben
             End If
 
             If ctrl.opt5.Checked Then
-                Return enmPositionMode.ObenNachLinks
+                Return AutoData3.enmPositionMode.ObenNachLinks
             End If
 
             If ctrl.opt6.Checked Then
-                Return enmPositionMode.ObenNachRechts
+                Return AutoData3.enmPositionMode.ObenNachRechts
             End If
 
             If ctrl.opt7.Checked Then
-                Return enmPositionMode.RechtssNachOben
+                Return AutoData3.enmPositionMode.RechtssNachOben
             End If
 
             If ctrl.opt8.Checked Then
-                Return enmPositionMode.RechtsNachUnten
+                Return AutoData3.enmPositionMode.RechtsNachUnten
             End If
 
         Else

@@ -1,5 +1,10 @@
 Public Class RegionSelectionForm
 
+  ''' <summary>
+  ''' The form offers no opportunity choice; AutoDataDesigner asks for it, and it stays unchecked.
+  ''' </summary>
+  Friend optOpportunity As New System.Windows.Forms.RadioButton
+
   Private Sub RegionSelectionForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
     ' Blocks only an OK close with no option checked; Cancel still closes.
     If optContact.Checked = False And optGroup.Checked = False And optCompany.Checked = False And Me.DialogResult = DialogResult.OK Then

@@ -72,7 +72,7 @@ Partial Public Class SourceSelectionForm
             If Not IsNothing(oEnum) Then
                 While oEnum.MoveNext
                     If TypeOf oEnum.Current Is IPlugin Then
-                        If oEnum.Current.GetType.FullName.ToString = "DalraRel.SybeVel3.Plugin.clSybeVel" Then
+                        If oEnum.Current.GetType.FullName.ToString = "DalraRel.SybeVel6.Plugin.SybeVelManager" Then
                             getACTOpt(oEnum.Current)
                             Exit While
                         End If
@@ -93,7 +93,7 @@ Partial Public Class SourceSelectionForm
     Private Sub getACTOpt(ByVal obj As Object)
         m_ACTOpt = New WrapperACTOpt
         m_ACTOpt.ACTOpt = obj
-        m_ACTApp = m_ACTOpt.ACTOpt.m_ACTApp
+        m_ACTApp = m_ACTOpt.ACTOpt.ACTApp
         m_ACTFramework = m_ACTApp.ActFramework
     End Sub
 
@@ -101,16 +101,16 @@ Partial Public Class SourceSelectionForm
     ''' Only field types that convertFieldValue can turn into text are offered. The first entry is
     ''' preselected.
     ''' </summary>
-    Public Sub fillComboBoxFields(ByVal ComboBox As ComboBox, ByVal View As enmRegion)
+    Public Sub fillComboBoxFields(ByVal ComboBox As ComboBox, ByVal View As AutoData3.enmRegion)
         Dim Field As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
         Dim Fields() As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
 
         Select Case View
-            Case enmRegion.Contact
+            Case AutoData3.enmRegion.Contact
                 Fields = m_ACTApp.ActFramework.Contacts.GetMutableEntityFieldDescriptors
-            Case enmRegion.Group
+            Case AutoData3.enmRegion.Group
                 Fields = m_ACTApp.ActFramework.Groups.GetMutableEntityFieldDescriptors
-            Case enmRegion.Company
+            Case AutoData3.enmRegion.Company
                 Fields = m_ACTApp.ActFramework.Companies.GetMutableEntityFieldDescriptors
         End Select
 
@@ -318,7 +318,7 @@ Partial Public Class SourceSelectionForm
     ''' source or when the engine reports an error; in the error case the message has already been
     ''' shown.
     ''' </summary>
-    Public Function calcSource(ByVal sSource As String, ByVal lFormularMode As enmRegion) As String
+    Public Function calcSource(ByVal sSource As String, ByVal lFormularMode As AutoData3.enmRegion) As String
         If sSource = "" Then Exit Function
 
         Dim sReturn As String = ""
@@ -326,16 +326,17 @@ Partial Public Class SourceSelectionForm
         Dim sCode As String = Me.finishCode(sSource, lFormularMode)
 
         Dim AutoData As New AutoData3
-        ' Current position mode makes the script work on the record that is currently open rather
-        ' than on another one.
-        AutoData.PositionMode = enmPositionMode.Current
+        ' Dialogs of the test run are centred on the host window.
+        AutoData.PositionMode = AutoData3.enmPositionMode.CenterParent
 
         Dim oResManager As New clRes("locStrings")
 
         Dim oAutoDataScript As New AutoDataScript(m_ACTApp, AutoData, oResManager, lFormularMode, True)
 
-        Dim oEngine As New VBEngine
-        Dim result As String = oEngine.Run(sCode, m_ACTApp, oAutoDataScript)
+        Dim oEngine As New NetScript.VBNetEngine
+        Dim result As String = oEngine.Run(True, SybeVel6.Plugin.ActGlobal.GetListOfRefAssemblies(ResAutoData.ListOfRefAssemblies), SybeVel6.Plugin.ActGlobal.getRefAssemblyFolder(), True, ResAutoData.ListOfImports, _
+                                           String.Format(ResAutoData.vbPrefixCode, ResAutoData.vbMainClassName, ResAutoData.vbMainMethodName, ResAutoData.vbMainMethodParameters, ResAutoData.vbMainMethodReturnType, ResAutoData.vbCommentPleaseEnterCodeHere) & vbCrLf & sCode & vbCrLf & ResAutoData.vbSuffixCode, _
+                                           ResAutoData.vbMainClassName, ResAutoData.vbMainMethodName, New Object() {m_ACTApp, oAutoDataScript}, False)
 
         If oEngine.HasAnError() Then
             MsgBox(oEngine.ErrorMessage)
@@ -355,7 +356,7 @@ Partial Public Class SourceSelectionForm
     ''' runs. Each pass searches again from index 0, so a substituted value that itself contains
     ''' "{!" is expanded on the next pass.
     ''' </summary>
-    Private Function finishCode(ByVal sCode As String, ByVal lFormularMode As enmRegion) As String
+    Private Function finishCode(ByVal sCode As String, ByVal lFormularMode As AutoData3.enmRegion) As String
         'Hier ersetzen wir die Platzhalter durch Text
         If sCode Is Nothing Then Exit Function
 
@@ -387,16 +388,16 @@ Partial Public Class SourceSelectionForm
         Return sNewCode
     End Function
 
-    Private Function getFieldValue(ByVal sField As String, ByVal lFormularMode As enmRegion, ByVal bCultureEnUS As Boolean) As String
+    Private Function getFieldValue(ByVal sField As String, ByVal lFormularMode As AutoData3.enmRegion, ByVal bCultureEnUS As Boolean) As String
         'Hier ersetzen wir die Platzhalter durch Text
         Dim Field As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
         Dim Fields() As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
         Select Case lFormularMode
-            Case enmRegion.Contact
+            Case AutoData3.enmRegion.Contact
                 Fields = m_ACTFramework.Contacts.GetContactFieldDescriptors
-            Case enmRegion.Group
+            Case AutoData3.enmRegion.Group
                 Fields = m_ACTFramework.Groups.GetGroupFieldDescriptors
-            Case enmRegion.Company
+            Case AutoData3.enmRegion.Company
                 Fields = m_ACTFramework.Companies.GetCompanyFieldDescriptors
         End Select
 
@@ -413,11 +414,11 @@ Partial Public Class SourceSelectionForm
 
         Dim oEntity As Act.Framework.MutableEntities.MutableEntity
         Select Case lFormularMode
-            Case enmRegion.Contact
+            Case AutoData3.enmRegion.Contact
                 oEntity = m_ACTApp.ApplicationState.CurrentContact
-            Case enmRegion.Group
+            Case AutoData3.enmRegion.Group
                 oEntity = m_ACTApp.ApplicationState.CurrentGroup
-            Case enmRegion.Company
+            Case AutoData3.enmRegion.Company
                 oEntity = m_ACTApp.ApplicationState.CurrentCompany
         End Select
 
@@ -493,18 +494,18 @@ Partial Public Class SourceSelectionForm
         Return sRet
     End Function
 
-    Public Function getField(ByRef m_ACTApp As Act.UI.ActApplication, ByVal lRegion As enmRegion, ByVal sField As String) As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    Public Function getField(ByRef m_ACTApp As Act.UI.ActApplication, ByVal lRegion As AutoData3.enmRegion, ByVal sField As String) As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
 
         If Not m_ACTApp Is Nothing AndAlso sField <> "" Then
 
             Select Case lRegion
-                Case enmRegion.Contact
+                Case AutoData3.enmRegion.Contact
                     ' The shadowing ByRef parameter is used rather than the form's own field.
                     ' Nothing is returned when no application is given or the name is empty.
                     Return m_ACTApp.ActFramework.Contacts.GetContactFieldDescriptor(sField, True)
-                Case enmRegion.Group
+                Case AutoData3.enmRegion.Group
                     Return m_ACTApp.ActFramework.Groups.GetGroupFieldDescriptor(sField, True)
-                Case enmRegion.Company
+                Case AutoData3.enmRegion.Company
                     Return m_ACTApp.ActFramework.Companies.GetCompanyFieldDescriptor(sField, True)
             End Select
 
@@ -684,7 +685,7 @@ Partial Public Class SourceSelectionForm
     Private Sub SourceSelectionForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' The user is asked only when there is something to undo and the dialog is not being
         ' confirmed with OK. Answering No keeps the form open.
-        If Me.txtCode.CanUndo = True AndAlso Me.DialogResult <> Windows.Forms.DialogResult.OK Then
+        If Me.txtCode.CanUndo = True AndAlso Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
             Select Case MsgBox("Wollen Sie ihre Änderungen wirklich verwerfen?", MsgBoxStyle.YesNo)
                 Case MsgBoxResult.Yes
                     e.Cancel = False

@@ -129,6 +129,14 @@ Partial Public Class SourceSelectionForm
 	''' mode.
 	''' </summary>
 	Friend lFormularMode As AutoData3.enmRegion
+	''' <summary>
+	''' The host region that AutoDataDesigner hands over, kept as lFormularMode.
+	''' </summary>
+	Friend WriteOnly Property oActRegion() As SybeVel6.Plugin.ActGlobal.ActRegion
+		Set(ByVal value As SybeVel6.Plugin.ActGlobal.ActRegion)
+			lFormularMode = CType(value, AutoData3.enmRegion)
+		End Set
+	End Property
 
 #End Region
 

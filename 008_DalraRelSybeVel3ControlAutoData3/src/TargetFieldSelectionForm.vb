@@ -9,7 +9,7 @@ Public Class TargetFieldSelectionForm
     Friend m_ACTApp As Act.UI.ActApplication
     Friend Value As String
     Friend sFieldListArray As String()
-    Friend lFormularMode As enmRegion
+    Friend lFormularMode As AutoData3.enmRegion
 
     Public Sub New()
         MyBase.New()
@@ -60,9 +60,9 @@ Public Class TargetFieldSelectionForm
         ' lFormularMode must be Contact, Group or Company. Otherwise the descriptor array stays
         ' Nothing for the loop below.
         Select Case lFormularMode
-            Case enmRegion.Contact : oEntityFieldDescriptors = m_ACTApp.ActFramework.Contacts.GetMutableEntityFieldDescriptors()
-            Case enmRegion.Group : oEntityFieldDescriptors = m_ACTApp.ActFramework.Groups.GetMutableEntityFieldDescriptors()
-            Case enmRegion.Company : oEntityFieldDescriptors = m_ACTApp.ActFramework.Companies.GetMutableEntityFieldDescriptors()
+            Case AutoData3.enmRegion.Contact : oEntityFieldDescriptors = m_ACTApp.ActFramework.Contacts.GetMutableEntityFieldDescriptors()
+            Case AutoData3.enmRegion.Group : oEntityFieldDescriptors = m_ACTApp.ActFramework.Groups.GetMutableEntityFieldDescriptors()
+            Case AutoData3.enmRegion.Company : oEntityFieldDescriptors = m_ACTApp.ActFramework.Companies.GetMutableEntityFieldDescriptors()
         End Select
 
         For Each desc As Act.Framework.MutableEntities.MutableEntityFieldDescriptor In oEntityFieldDescriptors
@@ -105,7 +105,7 @@ Public Class TargetFieldSelectionForm
             If Not objEnum Is Nothing Then
                 Do While objEnum.MoveNext()
                     If TypeOf objEnum.Current Is Act.UI.IPlugin Then
-                        If objEnum.Current.GetType().FullName.ToString() = "DalraRel.SybeVel3.Plugin.clSybeVel" Then
+                        If objEnum.Current.GetType().FullName.ToString() = "DalraRel.SybeVel6.Plugin.SybeVelManager" Then
                             getACTOpt(objEnum.Current)
                             Exit Do
                         End If
@@ -127,7 +127,7 @@ Public Class TargetFieldSelectionForm
         m_ACTOpt = New WrapperACTOpt
         'fill wrapper
         m_ACTOpt.ACTOpt = (obj)
-        m_ACTApp = m_ACTOpt.ACTOpt.m_ACTApp
+        m_ACTApp = m_ACTOpt.ACTOpt.ACTApp
     End Sub
 
     ''' <summary>
