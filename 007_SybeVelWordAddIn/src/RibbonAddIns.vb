@@ -45,6 +45,7 @@ Public Class RibbonAddIns
         ' the handlers rely on Load having run.
         m_oError = New ErrorManager
         m_oError.LogMessage("Load")
+        AddHandler Globals.AOWAddIn.Application.DocumentBeforeSave, AddressOf OnBeforeDocumentSave
     End Sub
 
 #End Region

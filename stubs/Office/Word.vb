@@ -19,6 +19,15 @@ Namespace Microsoft.Office.Interop.Word
             CommandBars.Add(New Core.CommandBarButton(CommandSaveAs, "Save As", Sub() OnWindow(Sub() If ActiveDocument IsNot Nothing Then ShowSaveAsDialog(ActiveDocument))))
         End Sub
 
+        ''' <summary>Raised before a document is saved; an add-in may cancel the save.</summary>
+        Public Event DocumentBeforeSave(ByVal Doc As Document, ByRef SaveAsUI As Boolean, ByRef Cancel As Boolean)
+
+        Friend Function BeforeSave(ByVal doc As Document, ByVal saveAsUI As Boolean) As Boolean
+            Dim bCancel As Boolean = False
+            RaiseEvent DocumentBeforeSave(doc, saveAsUI, bCancel)
+            Return Not bCancel
+        End Function
+
         Public ReadOnly Property Documents As Documents
         Public ReadOnly Property COMAddIns As New Core.COMAddIns
         Public ReadOnly Property CommandBars As New Core.CommandBars
@@ -55,6 +64,7 @@ Namespace Microsoft.Office.Interop.Word
 
         ''' <summary>Word's Save-As dialog for the document; saves it where the user says.</summary>
         Public Function ShowSaveAsDialog(ByVal doc As Document) As Boolean
+            If Not BeforeSave(doc, True) Then Return False
             Using oDialog As New SaveAsDialog(Me, doc)
                 If oDialog.ShowDialog(Window) <> DialogResult.OK Then Return False
                 doc.SaveAs2(oDialog.FileName)
@@ -154,7 +164,7 @@ Namespace Microsoft.Office.Interop.Word
         Public Sub Save()
             If Path = String.Empty Then
                 m_oApp.ShowSaveAsDialog(Me)
-            Else
+            ElseIf m_oApp.BeforeSave(Me, False) Then
                 SaveAs2(FullName)
             End If
         End Sub
