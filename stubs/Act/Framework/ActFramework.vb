@@ -5,7 +5,7 @@ Imports Act.Framework.MutableEntities
 
 Namespace Act.Framework
 
-    Public Class ActFramework
+    Partial Public Class ActFramework
         Private ReadOnly _contacts As New Contacts.ContactManager
         Private ReadOnly _groups As New Groups.GroupManager
         Private ReadOnly _companies As New Companies.CompanyManager
@@ -20,6 +20,13 @@ Namespace Act.Framework
         Private _user As Users.User
         Friend ReadOnly Store As SampleStore
         Friend ReadOnly Users As New List(Of Users.User)
+
+        ' The sample database shipped beside Act.dll (copy it before writing to it).
+        Public Shared ReadOnly Property SampleDatabasePath As String
+            Get
+                Return IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ActFramework).Assembly.Location), "SampleDatabase.xml")
+            End Get
+        End Property
 
         Public Event AfterLogon As EventHandler
         Public Event AfterLogoff As EventHandler
@@ -173,6 +180,11 @@ Namespace Act.Framework.Users
         Public ReadOnly Property Name As String
             Get
                 Return _name
+            End Get
+        End Property
+        Public ReadOnly Property RoleID As Integer
+            Get
+                Return Level
             End Get
         End Property
         Public Overrides Function ToString() As String

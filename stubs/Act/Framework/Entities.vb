@@ -3,27 +3,50 @@
 
 Namespace Act.Framework.Database
     Public Enum FieldDataType
-        [String] = 0
-        Memo = 1
-        Picklist = 2
-        PickListMultiple = 3
-        Url = 4
-        Formatted = 5
-        [Date] = 6
-        DateTime = 7
-        Time = 8
-        Integer8 = 9
-        [Long] = 10
-        Float = 11
-        Currency = 12
-        [Boolean] = 13
+        [Boolean] = 0
+        UnicodeString = 1
+        [String] = 2
+        EmailAddress = 3
+        HyperLink = 4
+        FaxNumber = 5
+        MultiLineString = 6
+        Integer8 = 7
+        Currency = 8
+        Number64 = 9
+        [Date] = 10
+        Time = 11
+        DateTime = 12
+        TimeStamp = 13
         Image = 14
         Blob = 15
-        Number64 = 16
-        DateTime4 = 17
-        TimeStamp = 18
-        UnicodeString = 19
-        RowId = 20
+        Picklist = 16
+        PhoneNumber = 17
+        [Integer] = 18
+        Number = 19
+        CurrencyFormatted = 20
+        CurrencyRaw = 21
+        DateDM = 22
+        DateFormatted = 23
+        DateYear = 24
+        DateYMD = 25
+        Text = 26
+        FormattedText = 27
+        TextField = 28
+        Memo = 29
+        LongText = 30
+        String50 = 31
+        Type = 32
+        AppointmentState = 33
+        CharString = 34
+        WideText = 35
+        WideString = 36
+        Formatted = 37
+        [Long] = 38
+        Float = 39
+        Url = 40
+        RowId = 41
+        PickListMultiple = 42
+        DateTime4 = 43
     End Enum
 End Namespace
 
@@ -68,7 +91,12 @@ Namespace Act.Framework.MutableEntities
 
         ''' <summary>Stores the record (new ones join their region) and writes the database file.</summary>
         Public Overridable Sub Update()
-            If Not Manager.Records.Contains(Me) Then Manager.Records.Add(Me)
+            Dim table = "TBL_" & Manager.RegionName.ToUpperInvariant() & "."
+            If Not Manager.Records.Contains(Me) Then
+                Values(table & "CREATEDATE") = DateTime.Now
+                Manager.Records.Add(Me)
+            End If
+            Values(table & "EDITDATE") = DateTime.Now
             Manager.Framework.Store.Save()
         End Sub
 
@@ -89,9 +117,24 @@ Namespace Act.Framework.MutableEntities
         End Function
     End Class
 
+    ''' <summary>The size of a text field.</summary>
+    <AttributeUsage(AttributeTargets.All)>
+    Public Class StringSizeAttribute
+        Inherits Attribute
+        Private ReadOnly _size As Integer
+        Public Sub New(size As Integer)
+            _size = size
+        End Sub
+        Public ReadOnly Property Size As Integer
+            Get
+                Return _size
+            End Get
+        End Property
+    End Class
+
     ''' <summary>Describes one field of a region: names, type, length, read-only, phone.</summary>
     Public Class MutableEntityFieldDescriptor
-        Private ReadOnly _name As String
+        Inherits System.ComponentModel.PropertyDescriptor
         Private ReadOnly _displayName As String
         Private ReadOnly _type As Act.Framework.Database.FieldDataType
         Private ReadOnly _length As Integer
@@ -100,15 +143,11 @@ Namespace Act.Framework.MutableEntities
         Friend Manager As MutableEntityManager
 
         Public Sub New(name As String, displayName As String, type As Act.Framework.Database.FieldDataType, length As Integer, isReadOnly As Boolean, isPhone As Boolean)
-            _name = name : _displayName = displayName : _type = type : _length = length : _readOnly = isReadOnly : _isPhone = isPhone
+            MyBase.New(name, If(length > 0, New Attribute() {New StringSizeAttribute(length)}, New Attribute() {}))
+            _displayName = displayName : _type = type : _length = length : _readOnly = isReadOnly : _isPhone = isPhone
         End Sub
 
-        Public ReadOnly Property Name As String
-            Get
-                Return _name
-            End Get
-        End Property
-        Public ReadOnly Property DisplayName As String
+        Public Overrides ReadOnly Property DisplayName As String
             Get
                 Return _displayName
             End Get
@@ -123,7 +162,7 @@ Namespace Act.Framework.MutableEntities
                 Return _length
             End Get
         End Property
-        Public ReadOnly Property IsReadOnly As Boolean
+        Public Overrides ReadOnly Property IsReadOnly As Boolean
             Get
                 Return _readOnly
             End Get
@@ -136,41 +175,59 @@ Namespace Act.Framework.MutableEntities
         ''' <summary>Table and column of the host's SQL schema (TBL_CONTACT etc.).</summary>
         Public ReadOnly Property TableName As String
             Get
-                Return "TBL_" & Manager.RegionName.ToUpperInvariant()
+                Return If(Name.Contains("."), Name.Substring(0, Name.IndexOf("."c)), "TBL_" & Manager.RegionName.ToUpperInvariant())
             End Get
         End Property
         Public ReadOnly Property ColumnName As String
             Get
-                Return _name.Replace(" ", "").ToUpperInvariant()
+                Return If(Name.Contains("."), Name.Substring(Name.IndexOf("."c) + 1), Name)
+            End Get
+        End Property
+        Public Overrides ReadOnly Property ComponentType As Type
+            Get
+                Return GetType(MutableEntity)
             End Get
         End Property
 
-        Public ReadOnly Property PropertyType As Type
+        Public Overrides ReadOnly Property PropertyType As Type
             Get
                 Select Case _type
                     Case Database.FieldDataType.Boolean : Return GetType(Boolean)
-                    Case Database.FieldDataType.Date, Database.FieldDataType.DateTime, Database.FieldDataType.DateTime4, Database.FieldDataType.Time, Database.FieldDataType.TimeStamp
+                    Case Database.FieldDataType.Date, Database.FieldDataType.DateTime, Database.FieldDataType.DateTime4, Database.FieldDataType.Time, Database.FieldDataType.TimeStamp,
+                         Database.FieldDataType.DateDM, Database.FieldDataType.DateFormatted, Database.FieldDataType.DateYear, Database.FieldDataType.DateYMD
                         Return GetType(Nullable(Of DateTime))
-                    Case Database.FieldDataType.Integer8, Database.FieldDataType.Long, Database.FieldDataType.Number64 : Return GetType(Integer)
-                    Case Database.FieldDataType.Float, Database.FieldDataType.Currency : Return GetType(Decimal)
+                    Case Database.FieldDataType.Integer8, Database.FieldDataType.Long, Database.FieldDataType.Number64, Database.FieldDataType.Integer, Database.FieldDataType.Number
+                        Return GetType(Integer)
+                    Case Database.FieldDataType.Float, Database.FieldDataType.Currency, Database.FieldDataType.CurrencyFormatted, Database.FieldDataType.CurrencyRaw
+                        Return GetType(Decimal)
                     Case Database.FieldDataType.Image, Database.FieldDataType.Blob : Return GetType(Byte())
                     Case Else : Return GetType(String)
                 End Select
             End Get
         End Property
 
-        Public Function GetValue(entity As MutableEntity) As Object
+        Public Overrides Function GetValue(component As Object) As Object
+            Dim entity = TryCast(component, MutableEntity)
             Dim v As Object = Nothing
-            If entity IsNot Nothing Then entity.Values.TryGetValue(_name, v)
+            If entity IsNot Nothing Then entity.Values.TryGetValue(Name, v)
             If v Is Nothing AndAlso PropertyType Is GetType(String) Then Return String.Empty
             Return v
         End Function
 
         ''' <summary>Sets the value, converted to the field's type; strings are cut to the field length.</summary>
-        Public Sub SetValue(entity As MutableEntity, value As Object)
+        Public Overrides Sub SetValue(component As Object, value As Object)
             If _readOnly Then Throw New InvalidOperationException("Field '" & _displayName & "' is read-only.")
-            entity.Values(_name) = Convert(value)
+            DirectCast(component, MutableEntity).Values(Name) = Convert(value)
         End Sub
+
+        Public Overrides Function CanResetValue(component As Object) As Boolean
+            Return False
+        End Function
+        Public Overrides Sub ResetValue(component As Object)
+        End Sub
+        Public Overrides Function ShouldSerializeValue(component As Object) As Boolean
+            Return False
+        End Function
 
         Friend Function Convert(value As Object) As Object
             If value Is Nothing OrElse IsDBNull(value) Then Return Nothing

@@ -5,7 +5,7 @@ Imports Act.Framework.MutableEntities
 
 Namespace Act.Framework
     ''' <summary>Common part of history, note and activity: text fields and the records they belong to.</summary>
-    Public MustInherit Class AttachedItem
+    Partial Public MustInherit Class AttachedItem
         Friend Fw As ActFramework
         Public Property ID As Guid = Guid.NewGuid()
         Public Property Regarding As String = String.Empty
@@ -83,9 +83,26 @@ Namespace Act.Framework
 End Namespace
 
 Namespace Act.Framework.History
+    ''' <summary>A kind of history record (Call Completed, Meeting Held, ...), with its activity type and regarding texts.</summary>
+    Public Class HistoryType
+        Public Property ID As Integer
+        Public Property Name As String
+        Public Property ActivityTypeID As Integer
+        Public Property ActivityTypeName As String = String.Empty
+        Public Property IsUserRecordable As Boolean
+        Public Property Regardings As String() = New String() {}
+    End Class
+
     Public Class History
         Inherits AttachedItem
-        Public Property HistoryTypeName As String = "Call Completed"
+        Public Property HistoryTypeID As Integer = 1
+        Public Property EndTime As DateTime = DateTime.Now
+        Public ReadOnly Property HistoryTypeName As String
+            Get
+                Dim t = HistoryManager.Types.FirstOrDefault(Function(x) x.ID = HistoryTypeID)
+                Return If(t Is Nothing, HistoryTypeID.ToString(), t.Name)
+            End Get
+        End Property
 
         Friend Overrides ReadOnly Property Items As IList
             Get
@@ -94,13 +111,14 @@ Namespace Act.Framework.History
         End Property
         Friend Function ToXml() As XElement
             Dim x = BaseXml("History")
-            x.Add(New XAttribute("type", HistoryTypeName))
+            x.Add(New XAttribute("type", HistoryTypeID), New XAttribute("end", EndTime.ToString("s")))
             Return x
         End Function
         Friend Shared Function FromXml(fw As ActFramework, x As XElement) As History
             Dim h As New History
             h.ReadXml(fw, x)
-            If x.Attribute("type") IsNot Nothing Then h.HistoryTypeName = x.Attribute("type").Value
+            If x.Attribute("type") IsNot Nothing Then h.HistoryTypeID = CInt(x.Attribute("type").Value)
+            If x.Attribute("end") IsNot Nothing Then h.EndTime = CDate(x.Attribute("end").Value)
             Return h
         End Function
     End Class
@@ -111,14 +129,35 @@ Namespace Act.Framework.History
         Friend Sub New(fw As ActFramework)
             _fw = fw
         End Sub
-        ''' <summary>A new, not yet stored history for the given records.</summary>
-        Public Function CreateHistory(typeName As String, regarding As String, details As String, ParamArray owners As MutableEntity()) As History
-            Dim h As New History With {.Fw = _fw, .HistoryTypeName = typeName, .Regarding = regarding, .Details = details}
-            h.Owners.AddRange(owners.Where(Function(o) o IsNot Nothing).Select(Function(o) o.ID))
+
+        Friend Shared ReadOnly Types As HistoryType() = {
+            New HistoryType With {.ID = 0, .Name = "Call Attempted", .ActivityTypeID = 1, .ActivityTypeName = "Call", .IsUserRecordable = True, .Regardings = {"Call", "Follow-up"}},
+            New HistoryType With {.ID = 1, .Name = "Call Completed", .ActivityTypeID = 1, .ActivityTypeName = "Call", .IsUserRecordable = True, .Regardings = {"Call", "Follow-up"}},
+            New HistoryType With {.ID = 2, .Name = "Call Received", .ActivityTypeID = 1, .ActivityTypeName = "Call", .IsUserRecordable = True, .Regardings = {"Call", "Follow-up"}},
+            New HistoryType With {.ID = 3, .Name = "Field Changed", .IsUserRecordable = False},
+            New HistoryType With {.ID = 6, .Name = "Meeting Held", .ActivityTypeID = 2, .ActivityTypeName = "Meeting", .IsUserRecordable = True, .Regardings = {"Meeting"}},
+            New HistoryType With {.ID = 17, .Name = "Call Left Message", .ActivityTypeID = 1, .ActivityTypeName = "Call", .IsUserRecordable = True, .Regardings = {"Call", "Follow-up"}},
+            New HistoryType With {.ID = 20, .Name = "Letter Sent", .IsUserRecordable = True, .Regardings = {"Letter"}}}
+
+        Public Function GetHistoryTypes() As HistoryType()
+            Return Types.ToArray()
+        End Function
+
+        ''' <summary>Stores a history on the contact and writes the database.</summary>
+        Public Function CreateHistory(contactID As Guid, historyTypeID As Integer, startTime As DateTime, endTime As DateTime, regarding As String, details As String) As History
+            If _fw.Contacts.ById(contactID) Is Nothing Then Throw New ArgumentException("Unknown contact: " & contactID.ToString())
+            If Not Types.Any(Function(t) t.ID = historyTypeID) Then Throw New ArgumentException("Unknown history type: " & historyTypeID)
+            Dim h As New History With {.Fw = _fw, .HistoryTypeID = historyTypeID, .StartTime = startTime, .EndTime = endTime, .Regarding = If(regarding, ""), .Details = If(details, "")}
+            h.Owners.Add(contactID)
+            h.Update()
             Return h
         End Function
+
         Public Function GetHistories(owner As MutableEntity) As History()
             Return Items.Where(Function(h) h.IsOf(owner)).ToArray()
+        End Function
+        Public Function GetHistories(ownerID As Guid) As History()
+            Return Items.Where(Function(h) h.Owners.Contains(ownerID)).ToArray()
         End Function
     End Class
 End Namespace

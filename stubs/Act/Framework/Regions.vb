@@ -1,7 +1,7 @@
 ' Stand-in for the CRM host's API: the contact, group, company and opportunity regions (records, fields, lists, managers).
 
 Namespace Act.Framework.Contacts
-    Public Class Contact
+    Partial Public Class Contact
         Inherits Act.Framework.MutableEntities.MutableEntity
     End Class
 
@@ -38,7 +38,7 @@ Namespace Act.Framework.Contacts
         End Property
         Friend Overrides ReadOnly Property NameField As String
             Get
-                Return "Contact"
+                Return "TBL_CONTACT.FULLNAME"
             End Get
         End Property
         Friend Overrides Function NewEntity() As Act.Framework.MutableEntities.MutableEntity
@@ -73,7 +73,7 @@ Namespace Act.Framework.Contacts
     End Class
 End Namespace
 Namespace Act.Framework.Groups
-    Public Class Group
+    Partial Public Class Group
         Inherits Act.Framework.MutableEntities.MutableEntity
     End Class
 
@@ -110,7 +110,7 @@ Namespace Act.Framework.Groups
         End Property
         Friend Overrides ReadOnly Property NameField As String
             Get
-                Return "Group Name"
+                Return "TBL_GROUP.NAME"
             End Get
         End Property
         Friend Overrides Function NewEntity() As Act.Framework.MutableEntities.MutableEntity
@@ -145,7 +145,7 @@ Namespace Act.Framework.Groups
     End Class
 End Namespace
 Namespace Act.Framework.Companies
-    Public Class Company
+    Partial Public Class Company
         Inherits Act.Framework.MutableEntities.MutableEntity
     End Class
 
@@ -182,7 +182,7 @@ Namespace Act.Framework.Companies
         End Property
         Friend Overrides ReadOnly Property NameField As String
             Get
-                Return "Company Name"
+                Return "TBL_COMPANY.NAME"
             End Get
         End Property
         Friend Overrides Function NewEntity() As Act.Framework.MutableEntities.MutableEntity
@@ -217,7 +217,7 @@ Namespace Act.Framework.Companies
     End Class
 End Namespace
 Namespace Act.Framework.Opportunities
-    Public Class Opportunity
+    Partial Public Class Opportunity
         Inherits Act.Framework.MutableEntities.MutableEntity
     End Class
 
@@ -254,7 +254,7 @@ Namespace Act.Framework.Opportunities
         End Property
         Friend Overrides ReadOnly Property NameField As String
             Get
-                Return "Opportunity Name"
+                Return "TBL_OPPORTUNITY.NAME"
             End Get
         End Property
         Friend Overrides Function NewEntity() As Act.Framework.MutableEntities.MutableEntity

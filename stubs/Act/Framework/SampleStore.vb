@@ -12,6 +12,7 @@ Namespace Act.Framework
         Friend DatabaseName As String = String.Empty
         Friend Server As String = String.Empty
         Friend ReadOnly Links As New List(Of Tuple(Of Guid, Guid))
+        Friend ReadOnly Teams As New List(Of Teams.Team)
         Friend ReadOnly PrefValues As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase) ' key: user id or "*" + "|" + path
         Friend Loading As Boolean
 
@@ -23,7 +24,7 @@ Namespace Act.Framework
             For Each m In _fw.Managers()
                 m.Records.Clear() : m.Fields.Clear()
             Next
-            Links.Clear() : PrefValues.Clear() : _fw.Users.Clear()
+            Links.Clear() : PrefValues.Clear() : Teams.Clear() : _fw.Users.Clear()
             _fw.Histories.Items.Clear() : _fw.Notes.Items.Clear() : _fw.PickLists.Items.Clear() : _fw.Activities.Items.Clear()
         End Sub
 
@@ -58,10 +59,15 @@ Namespace Act.Framework
                     e.SetID(New Guid(Att(rec, "id")))
                     For Each v In rec.Elements("V")
                         Dim d = m.GetMutableEntityFieldDescriptor(Att(v, "f"), False)
-                        If d IsNot Nothing Then e.Values(d.Name) = d.Convert(v.Value)
+                        If d IsNot Nothing Then e.Values(d.Name) = d.Convert(v.Value) Else e.Values(Att(v, "f")) = v.Value
                     Next
                     m.Records.Add(e)
                 Next
+            Next
+            For Each t In root.Elements("Team")
+                Dim team As New Teams.Team With {.Name = Att(t, "name")}
+                team.Members.AddRange(Att(t, "members").Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) New Guid(x)))
+                Teams.Add(team)
             Next
             For Each l In root.Elements("Link")
                 Links.Add(Tuple.Create(New Guid(Att(l, "a")), New Guid(Att(l, "b"))))
@@ -127,6 +133,9 @@ Namespace Act.Framework
                     r.Add(rec)
                 Next
                 root.Add(r)
+            Next
+            For Each t In Teams
+                root.Add(New XElement("Team", New XAttribute("name", t.Name), New XAttribute("members", String.Join(";", t.Members))))
             Next
             For Each l In Links
                 root.Add(New XElement("Link", New XAttribute("a", l.Item1), New XAttribute("b", l.Item2)))

@@ -177,7 +177,7 @@ Namespace Act.Framework.Lookups
         End Function
     End Class
 
-    Public Class ContactLookup
+    Partial Public Class ContactLookup
         Inherits Lookup
         Friend Sub New(m As MutableEntityManager, keys As IEnumerable(Of Guid))
             MyBase.New(m, keys)
@@ -186,7 +186,7 @@ Namespace Act.Framework.Lookups
             Return DirectCast(Records(sort), Act.Framework.Contacts.ContactList)
         End Function
     End Class
-    Public Class GroupLookup
+    Partial Public Class GroupLookup
         Inherits Lookup
         Friend Sub New(m As MutableEntityManager, keys As IEnumerable(Of Guid))
             MyBase.New(m, keys)
@@ -195,7 +195,7 @@ Namespace Act.Framework.Lookups
             Return DirectCast(Records(sort), Act.Framework.Groups.GroupList)
         End Function
     End Class
-    Public Class CompanyLookup
+    Partial Public Class CompanyLookup
         Inherits Lookup
         Friend Sub New(m As MutableEntityManager, keys As IEnumerable(Of Guid))
             MyBase.New(m, keys)
@@ -204,7 +204,7 @@ Namespace Act.Framework.Lookups
             Return DirectCast(Records(sort), Act.Framework.Companies.CompanyList)
         End Function
     End Class
-    Public Class OpportunityLookup
+    Partial Public Class OpportunityLookup
         Inherits Lookup
         Friend Sub New(m As MutableEntityManager, keys As IEnumerable(Of Guid))
             MyBase.New(m, keys)
@@ -215,7 +215,7 @@ Namespace Act.Framework.Lookups
     End Class
 
     ''' <summary>Lookups by criteria: replace the current lookup, add to it, or narrow it.</summary>
-    Public Class FrameworkLookupManager
+    Partial Public Class FrameworkLookupManager
         Private ReadOnly _fw As ActFramework
         Friend Sub New(fw As ActFramework)
             _fw = fw

@@ -15,6 +15,10 @@ Namespace Act.UI
     Public Class PluginManager
         Implements IEnumerable
         Friend ReadOnly Items As New List(Of IPlugin)
+        ' Registers a plug-in object (the host start does it for each loaded plug-in).
+        Public Sub Add(plugin As IPlugin)
+            Items.Add(plugin)
+        End Sub
         Public ReadOnly Property Count As Integer
             Get
                 Return Items.Count
@@ -57,6 +61,7 @@ Namespace Act.UI
 
         Public Event CurrentViewChanged As EventHandler
         Public Event ViewLoaded(ByVal sender As Object, ByVal e As ViewEventArgs)
+        Public Event BeforeLogon As EventHandler
         Public Event AfterLogon As EventHandler
         Public Event BeforeLogoff As EventHandler
         Public Event AfterLogoff As EventHandler
@@ -169,6 +174,7 @@ Namespace Act.UI
 #Region "Logon, plug-ins"
         ''' <summary>Opens the database and logs the user on; shows the contact detail view.</summary>
         Public Sub LogOn(databaseFile As String, userName As String, password As String)
+            RaiseEvent BeforeLogon(Me, EventArgs.Empty)
             _fw.LogOn(databaseFile, userName, password)
         End Sub
 
@@ -188,9 +194,21 @@ Namespace Act.UI
             RaiseEvent AfterLogoff(Me, EventArgs.Empty)
         End Sub
 
-        ''' <summary>Creates the plug-in, registers it and calls OnLoad.</summary>
+        ' Loads a plug-in assembly: each public class implementing IPlugin is created, registered and loaded.
+        Public Function LoadPluginAssembly(path As String) As Integer
+            Dim asm = Reflection.Assembly.LoadFrom(IO.Path.GetFullPath(path))
+            Dim n = 0
+            For Each t In asm.GetExportedTypes()
+                If GetType(IPlugin).IsAssignableFrom(t) AndAlso t.IsClass AndAlso Not t.IsAbstract AndAlso t.GetConstructor(Type.EmptyTypes) IsNot Nothing Then
+                    LoadPlugin(DirectCast(Activator.CreateInstance(t), IPlugin))
+                    n += 1
+                End If
+            Next
+            Return n
+        End Function
+
         Public Sub LoadPlugin(plugin As IPlugin)
-            _plugins.Items.Add(plugin)
+            _plugins.Add(plugin)
             plugin.OnLoad(Me)
         End Sub
 

@@ -120,8 +120,11 @@ Namespace Act.UI
                 SetList("Contact", value, Nothing)
             End Set
         End Property
-        Public Sub SetCurrentContactList(list As Act.Framework.Contacts.ContactList)
-            SetList("Contact", list, Nothing)
+        Public Sub SetCurrentContactList(list As Act.Framework.Contacts.ContactList, Optional lookup As Act.Framework.Contacts.IContactSource = Nothing)
+            SetList("Contact", list, TryCast(lookup, Act.Framework.Lookups.Lookup))
+        End Sub
+        Public Sub SetCurrentOpportunityList(list As Act.Framework.Opportunities.OpportunityList, Optional lookup As Act.Framework.Opportunities.IOpportunitySource = Nothing)
+            SetList("Opportunity", list, TryCast(lookup, Act.Framework.Lookups.Lookup))
         End Sub
         Public Property CurrentGroupList As Act.Framework.Groups.GroupList
             Get

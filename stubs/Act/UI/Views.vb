@@ -109,49 +109,43 @@ Namespace Act.UI
         End Function
     End Class
 
-    ''' <summary>A detail view: the current record's fields above, the tabs (history, notes, ...) below.</summary>
+    ''' <summary>A detail view: the current record's fields above (PanelDetail), a splitter, the tabs below
+    ''' (history, notes, activities, opportunities and the linked records).</summary>
     Public MustInherit Class EntityDetailViewBase
         Inherits EntityViewBase
-        Protected ReadOnly fieldPanel As New System.Windows.Forms.TableLayoutPanel
+        Protected ReadOnly PanelDetail As New System.Windows.Forms.TableLayoutPanel
         Protected ReadOnly tabPanel As New System.Windows.Forms.Panel
         Protected ReadOnly tabs As New Act.UI.TabPage.ActTabControl
+        Friend ReadOnly DetailSplitter As New Act.UI.Widgets.ThemedSplitter
         Private ReadOnly _editors As New Dictionary(Of String, System.Windows.Forms.TextBox)
         Private _shown As MutableEntity
-        Friend ReadOnly HistoryGrid As New Act.Shared.Windows.Forms.ActFlexGrid
-        Friend ReadOnly NotesGrid As New Act.Shared.Windows.Forms.ActFlexGrid
-        Friend ReadOnly LinkedGrids As New Dictionary(Of String, Act.Shared.Windows.Forms.ActFlexGrid)
+        Friend ReadOnly Tabs2 As New Dictionary(Of String, Act.UI.GridTabPage)
 
         Protected Sub New(app As ActApplication, region As String, linkedRegions As String())
             MyBase.New(app, region)
-            fieldPanel.Dock = System.Windows.Forms.DockStyle.Fill
-            fieldPanel.AutoScroll = True
-            fieldPanel.ColumnCount = 4
+            PanelDetail.Dock = System.Windows.Forms.DockStyle.Fill
+            PanelDetail.AutoScroll = True
+            PanelDetail.ColumnCount = 4
+            PanelDetail.ContextMenu = New System.Windows.Forms.ContextMenu
             tabPanel.Dock = System.Windows.Forms.DockStyle.Bottom
-            tabPanel.Height = 200
+            tabPanel.Height = 220
+            DetailSplitter.Dock = System.Windows.Forms.DockStyle.Bottom
             tabs.Dock = System.Windows.Forms.DockStyle.Fill
             tabPanel.Controls.Add(tabs)
-            AddTab("History", HistoryGrid, "Date", "Type", "Regarding")
-            AddTab("Notes", NotesGrid, "Date", "Note")
+            AddTab("historyTab", "History", New Act.UI.History.HistoryTabStriker, "Date", "Type", "Regarding")
+            AddTab("notesTab", "Notes", New Act.UI.Notes.NotesTabStriker, "Date", "Note")
+            AddTab("activitiesTab", "Activities", Nothing, "Date", "Type", "Regarding")
             For Each r In linkedRegions
-                Dim g As New Act.Shared.Windows.Forms.ActFlexGrid
-                LinkedGrids(r) = g
-                AddTab(App.PluralOf(r), g, "Name")
-                AddHandler g.DoubleClick, Sub(s, e)
-                                              Dim gg = DirectCast(s, System.Windows.Forms.ListView)
-                                              If gg.SelectedItems.Count > 0 Then App.ShowRecord(App.RegionOf(DirectCast(gg.SelectedItems(0).Tag, MutableEntity)), DirectCast(gg.SelectedItems(0).Tag, MutableEntity))
-                                          End Sub
+                AddTab(If(r = "Opportunity", "opportunityTab", r.ToLower() & "Tab"), App.PluralOf(r), If(r = "Opportunity", New Act.UI.Opportunities.OpportunityTabStriker, Nothing), "Name")
             Next
-            Controls.Add(fieldPanel)
+            Controls.Add(PanelDetail)
+            Controls.Add(DetailSplitter)
             Controls.Add(tabPanel)
         End Sub
 
-        Private Sub AddTab(title As String, grid As Act.Shared.Windows.Forms.ActFlexGrid, ParamArray columns As String())
-            Dim page As New System.Windows.Forms.TabPage(title) With {.Name = "tab" & title.Replace(" ", "")}
-            grid.ContextMenu = New System.Windows.Forms.ContextMenu
-            For Each c In columns
-                grid.Columns.Add(c, 160)
-            Next
-            page.Controls.Add(grid)
+        Private Sub AddTab(name As String, title As String, striker As Object, ParamArray columns As String())
+            Dim page As New Act.UI.GridTabPage(App, name, title, striker, columns)
+            Tabs2(name) = page
             tabs.TabPages.Add(page)
         End Sub
 
@@ -166,36 +160,31 @@ Namespace Act.UI
             SaveEdits()
             Dim e = Record
             _shown = e
-            fieldPanel.SuspendLayout()
-            fieldPanel.Controls.Clear() : _editors.Clear()
+            PanelDetail.SuspendLayout()
+            PanelDetail.Controls.Clear() : _editors.Clear()
             Dim fields = Manager().GetMutableEntityFieldDescriptors()
-            fieldPanel.RowCount = CInt(Math.Ceiling(fields.Length / 2))
+            PanelDetail.RowCount = CInt(Math.Ceiling(fields.Length / 2))
             For Each f In fields
-                fieldPanel.Controls.Add(New System.Windows.Forms.Label With {.Text = f.DisplayName, .AutoSize = True, .Anchor = System.Windows.Forms.AnchorStyles.Left})
+                PanelDetail.Controls.Add(New System.Windows.Forms.Label With {.Text = f.DisplayName, .AutoSize = True, .Anchor = System.Windows.Forms.AnchorStyles.Left})
                 Dim tb As New System.Windows.Forms.TextBox With {.Name = f.Name, .Width = 220, .ReadOnly = f.IsReadOnly OrElse e Is Nothing}
                 If e IsNot Nothing Then tb.Text = CStr(If(f.GetValue(e), ""))
                 _editors(f.Name) = tb
-                fieldPanel.Controls.Add(tb)
+                PanelDetail.Controls.Add(tb)
             Next
-            fieldPanel.ResumeLayout()
-            Fill(HistoryGrid, If(e Is Nothing, {}, App.ActFramework.Histories.GetHistories(e)).Select(Function(h) New Object() {h, h.StartTime.ToString("g"), h.HistoryTypeName, h.Regarding}))
-            Fill(NotesGrid, If(e Is Nothing, {}, App.ActFramework.Notes.GetNotes(e)).Select(Function(n) New Object() {n, n.StartTime.ToString("g"), n.Details}))
-            For Each kv In LinkedGrids
-                Fill(kv.Value, App.ManagerOf(kv.Key).Linked(e).Select(Function(x) New Object() {x, x.ToString()}))
-            Next
-        End Sub
-
-        Private Shared Sub Fill(grid As System.Windows.Forms.ListView, rows As IEnumerable(Of Object()))
-            grid.Items.Clear()
-            For Each r In rows
-                Dim it As New System.Windows.Forms.ListViewItem(r.Skip(1).Select(Function(o) CStr(o)).ToArray()) With {.Tag = r(0)}
-                grid.Items.Add(it)
+            PanelDetail.ResumeLayout()
+            Dim fw = App.ActFramework
+            Tabs2("historyTab").Fill(If(e Is Nothing, {}, fw.Histories.GetHistories(e)).Select(Function(h) New Object() {h, h.StartTime.ToString("g"), h.HistoryTypeName, h.Regarding}))
+            Tabs2("notesTab").Fill(If(e Is Nothing, {}, fw.Notes.GetNotes(e)).Select(Function(n) New Object() {n, n.StartTime.ToString("g"), n.Details}))
+            Tabs2("activitiesTab").Fill(fw.Activities.Items.Where(Function(a) a.IsOf(e)).Select(Function(a) New Object() {a, a.StartTime.ToString("g"), a.ActivityTypeName, a.Regarding}))
+            For Each r In {"Contact", "Group", "Company", "Opportunity"}
+                Dim t As Act.UI.GridTabPage = Nothing
+                If Tabs2.TryGetValue(If(r = "Opportunity", "opportunityTab", r.ToLower() & "Tab"), t) Then t.Fill(App.ManagerOf(r).Linked(e).Select(Function(x) New Object() {x, x.ToString()}))
             Next
         End Sub
 
         ''' <summary>Writes the edited field values of the shown record back (as the host does when the record is left).</summary>
         Friend Sub SaveEdits()
-            If _shown Is Nothing Then Return
+            If _shown Is Nothing OrElse _shown.Manager Is Nothing OrElse Not _shown.Manager.Records.Contains(_shown) Then Return
             Dim changed = False
             For Each kv In _editors
                 Dim f = Manager().GetMutableEntityFieldDescriptor(kv.Key, False)
@@ -213,6 +202,114 @@ Namespace Act.UI
             Return tb
         End Function
     End Class
+
+    ''' <summary>A tab of a detail view: a TabPage holding its grid page (GridTabPage field).</summary>
+    Public Class GridTabPage
+        Inherits System.Windows.Forms.TabPage
+        Private ReadOnly GridTabPage As GridTabPageControl
+        Friend Sub New(app As ActApplication, name As String, title As String, striker As Object, columns As String())
+            MyBase.New(title)
+            Me.Name = name
+            GridTabPage = New GridTabPageControl(app, striker, columns)
+            Controls.Add(GridTabPage)
+        End Sub
+        Friend Sub Fill(rows As IEnumerable(Of Object()))
+            GridTabPage.Fill(rows)
+        End Sub
+        Friend ReadOnly Property Grid As Act.Shared.Windows.Forms.ActFlexGrid
+            Get
+                Return GridTabPage.theGrid
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The grid of a tab with its selection (striker) and context menu; a double click opens a linked record.</summary>
+    Public Class GridTabPageControl
+        Inherits System.Windows.Forms.UserControl
+        Friend ReadOnly theGrid As New Act.Shared.Windows.Forms.ActFlexGrid
+        Private ReadOnly striker As Object
+        Private ReadOnly _app As ActApplication
+        Friend Sub New(app As ActApplication, striker As Object, columns As String())
+            _app = app
+            Me.striker = striker
+            Dock = System.Windows.Forms.DockStyle.Fill
+            theGrid.ContextMenu = New System.Windows.Forms.ContextMenu
+            For Each c In columns
+                theGrid.Columns.Add(c, 160)
+            Next
+            Controls.Add(theGrid)
+            AddHandler theGrid.SelectedIndexChanged, Sub() UpdateStriker()
+            AddHandler theGrid.DoubleClick, Sub()
+                                                Dim e = TryCast(Selected().FirstOrDefault(), MutableEntity)
+                                                If e IsNot Nothing Then _app.ShowRecord(_app.RegionOf(e), e)
+                                            End Sub
+        End Sub
+        Friend Sub Fill(rows As IEnumerable(Of Object()))
+            theGrid.Items.Clear()
+            For Each r In rows
+                theGrid.Items.Add(New System.Windows.Forms.ListViewItem(r.Skip(1).Select(Function(o) CStr(o)).ToArray()) With {.Tag = r(0)})
+            Next
+            UpdateStriker()
+        End Sub
+        Private Function Selected() As List(Of Object)
+            Return theGrid.SelectedItems.Cast(Of System.Windows.Forms.ListViewItem)().Select(Function(i) i.Tag).ToList()
+        End Function
+        Private Sub UpdateStriker()
+            Dim sel = Selected()
+            If TypeOf striker Is Act.UI.History.HistoryTabStriker Then DirectCast(striker, Act.UI.History.HistoryTabStriker).SelectedHistories = sel.Cast(Of Act.Framework.History.History)().ToList()
+            If TypeOf striker Is Act.UI.Notes.NotesTabStriker Then DirectCast(striker, Act.UI.Notes.NotesTabStriker).SelectedNotes = sel.Cast(Of Act.Framework.Notes.Note)().ToList()
+            If TypeOf striker Is Act.UI.Opportunities.OpportunityTabStriker Then DirectCast(striker, Act.UI.Opportunities.OpportunityTabStriker).SelectedOpportunities = sel.Cast(Of Act.Framework.Opportunities.Opportunity)().ToArray()
+        End Sub
+        ''' <summary>The selected activities of the activities tab.</summary>
+        Public Function GetSelectedActivities() As Act.Framework.Activities.Activity()
+            Return Selected().OfType(Of Act.Framework.Activities.Activity)().ToArray()
+        End Function
+        Public ReadOnly Property SelectedOpportunities As Act.Framework.Opportunities.Opportunity()
+            Get
+                Return Selected().OfType(Of Act.Framework.Opportunities.Opportunity)().ToArray()
+            End Get
+        End Property
+    End Class
+End Namespace
+
+Namespace Act.UI.History
+    ''' <summary>The selection of a history tab.</summary>
+    Public Class HistoryTabStriker
+        Public Property SelectedHistories As New List(Of Act.Framework.History.History)
+    End Class
+End Namespace
+
+Namespace Act.UI.Notes
+    Public Class NotesTabStriker
+        Public Property SelectedNotes As New List(Of Act.Framework.Notes.Note)
+    End Class
+End Namespace
+
+Namespace Act.UI.Opportunities
+    Public Class OpportunityTabStriker
+        Public Property SelectedOpportunities As Act.Framework.Opportunities.Opportunity() = New Act.Framework.Opportunities.Opportunity() {}
+    End Class
+End Namespace
+
+Namespace Act.UI.Widgets
+    ''' <summary>The splitter between a detail view's fields and its tabs; toggles the tabs to full height and back.</summary>
+    Public Class ThemedSplitter
+        Inherits System.Windows.Forms.Splitter
+        Private _oldHeight As Integer
+        Public ReadOnly Property AtTop As Boolean
+            Get
+                Return Parent IsNot Nothing AndAlso SplitPosition >= Parent.ClientSize.Height - Height - 1
+            End Get
+        End Property
+        Public Sub ToggleMinMaxPosition()
+            If AtTop Then
+                SplitPosition = If(_oldHeight > 0, _oldHeight, 220)
+            Else
+                _oldHeight = SplitPosition
+                SplitPosition = Parent.ClientSize.Height - Height
+            End If
+        End Sub
+    End Class
 End Namespace
 
 Namespace Act.UI.TabPage
@@ -228,7 +325,9 @@ Namespace Act.UI.ContactViews
         Implements Act.UI.IContactDetailView
         Public Sub New(app As Act.UI.ActApplication)
             MyBase.New(app, "Contact", New String() {"Group", "Company", "Opportunity"})
+            split = DetailSplitter
         End Sub
+        Private ReadOnly split As Act.UI.Widgets.ThemedSplitter
     End Class
     Public Class ContactListView
         Inherits Act.UI.EntityListViewBase
@@ -244,7 +343,9 @@ Namespace Act.UI.Groups.Views
         Implements Act.UI.IGroupDetailView
         Public Sub New(app As Act.UI.ActApplication)
             MyBase.New(app, "Group", New String() {"Contact", "Company", "Opportunity"})
+            splitter1 = DetailSplitter
         End Sub
+        Private ReadOnly splitter1 As Act.UI.Widgets.ThemedSplitter
     End Class
     Public Class GroupListView
         Inherits Act.UI.EntityListViewBase
@@ -264,7 +365,9 @@ Namespace Act.UI.Companies.Views
         Implements Act.UI.ICompanyDetailView
         Public Sub New(app As Act.UI.ActApplication)
             MyBase.New(app, "Company", New String() {"Contact", "Group", "Opportunity"})
+            splitter1 = DetailSplitter
         End Sub
+        Private ReadOnly splitter1 As Act.UI.Widgets.ThemedSplitter
     End Class
     Public Class CompanyListView
         Inherits Act.UI.EntityListViewBase
@@ -291,5 +394,13 @@ Namespace Act.UI.OpportunityView
         Public Sub New(app As Act.UI.ActApplication)
             MyBase.New(app, "Opportunity")
         End Sub
+    End Class
+End Namespace
+
+Namespace Act.UI.CalendarViews
+    ''' <summary>The calendar's drawing element with its context menu.</summary>
+    Public Class CalendarViewUIElement
+        Inherits System.Windows.Forms.Control
+        Private ReadOnly CalContextMenu As New System.Windows.Forms.ContextMenu
     End Class
 End Namespace
