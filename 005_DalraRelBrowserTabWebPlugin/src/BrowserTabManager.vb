@@ -533,8 +533,8 @@ Public Class BrowserTabManager
 
     ''' <summary>
     ''' The default names are set first so the error page still has a title when Registration can't
-    ''' be created. Only a failed constructor, or a test version with Testdauer of 0 or less, counts
-    ''' as unregistered; every other mode counts as registered.
+    ''' be created. A failed constructor, a blocked registration, or a test version with Testdauer of
+    ''' 0 or less counts as unregistered; every other mode counts as registered.
     ''' </summary>
     Private Sub InitSybeVel()
         Dim oRegistration As Registration
@@ -556,6 +556,8 @@ Public Class BrowserTabManager
             Else
                 _bIsRegisteredOrTestversion = False
             End If
+        ElseIf oRegistration.RegistrierungsModus = RegistrationMode.Blocked Then
+            _bIsRegisteredOrTestversion = False
         Else
             _bIsRegisteredOrTestversion = True
         End If
