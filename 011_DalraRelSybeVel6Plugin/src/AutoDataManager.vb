@@ -168,7 +168,7 @@ Public Class AutoDataManager
 
             ' Controls from any other region are ignored without an error.
             Select Case oAutoData.ActRegion
-                Case Global.Act.UI.Core.ActGlobal.ActRegion.Contact
+                Case ActGlobal.ActRegion.Contact
                     ' Dictionary.Add throws on a duplicate key, so the old entry is removed
                     ' first. A re-registered control then replaces the previous one instead of
                     ' failing.
@@ -176,17 +176,17 @@ Public Class AutoDataManager
                         AutoDataContact.Remove(oAutoData.AutoDataName)
                     End If
                     AutoDataContact.Add(oAutoData.AutoDataName, oAutoData)
-                Case Global.Act.UI.Core.ActGlobal.ActRegion.Group
+                Case ActGlobal.ActRegion.Group
                     If AutoDataGroup.ContainsKey(oAutoData.AutoDataName) Then
                         AutoDataGroup.Remove(oAutoData.AutoDataName)
                     End If
                     AutoDataGroup.Add(oAutoData.AutoDataName, oAutoData)
-                Case Global.Act.UI.Core.ActGlobal.ActRegion.Company
+                Case ActGlobal.ActRegion.Company
                     If AutoDataCompany.ContainsKey(oAutoData.AutoDataName) Then
                         AutoDataCompany.Remove(oAutoData.AutoDataName)
                     End If
                     AutoDataCompany.Add(oAutoData.AutoDataName, oAutoData)
-                Case Global.Act.UI.Core.ActGlobal.ActRegion.Opportunity
+                Case ActGlobal.ActRegion.Opportunity
                     If AutoDataOpportunity.ContainsKey(oAutoData.AutoDataName) Then
                         AutoDataOpportunity.Remove(oAutoData.AutoDataName)
                     End If
@@ -208,19 +208,19 @@ Public Class AutoDataManager
             Dim AutoDatas As Dictionary(Of String, IAutoData)
             ' The registry is chosen by the view shown now, not by the region a control was
             ' registered for. The same name can exist in several regions.
-            Select Case Global.Act.UI.Core.ActGlobal.getCurrentActView(Me.oActApp)
-                Case Global.Act.UI.Core.ActGlobal.ActView.ContactDetailView
+            Select Case ActGlobal.getCurrentActView(Me.oActApp)
+                Case ActGlobal.ActView.ContactDetailView
                     AutoDatas = AutoDataContact
-                Case Global.Act.UI.Core.ActGlobal.ActView.GroupDetailView
+                Case ActGlobal.ActView.GroupDetailView
                     AutoDatas = AutoDataGroup
-                Case Global.Act.UI.Core.ActGlobal.ActView.CompanyDetailView
+                Case ActGlobal.ActView.CompanyDetailView
                     AutoDatas = AutoDataCompany
-                Case Global.Act.UI.Core.ActGlobal.ActView.OpportunityDetailView
+                Case ActGlobal.ActView.OpportunityDetailView
                     AutoDatas = AutoDataOpportunity
                 Case Else
                     ' Any view other than the four detail views stops here, with the view name
                     ' in the message.
-                    Me.ErrorManager.SetError("Fehler in AutoDataManager.InvokeAutoData() - Kann nicht in der """ & Global.Act.UI.Core.ActGlobal.getCurrentActView(Me.oActApp).ToString() & """ ausgeführt werden.")
+                    Me.ErrorManager.SetError("Fehler in AutoDataManager.InvokeAutoData() - Kann nicht in der """ & ActGlobal.getCurrentActView(Me.oActApp).ToString() & """ ausgeführt werden.")
                     Exit Sub
             End Select
 

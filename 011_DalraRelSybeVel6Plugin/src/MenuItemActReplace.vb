@@ -273,7 +273,7 @@ Public Class MenuItemActReplace
 
 #End Region
 
-    Public ReadOnly Property ErrorManager() As Act.UI.Core.IErrorManager Implements Act.UI.Core.IHasErrorManager.ErrorManager
+    Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
         Get
             Return oErrorManager
         End Get

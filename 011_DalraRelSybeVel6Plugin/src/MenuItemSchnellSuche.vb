@@ -233,7 +233,7 @@ Public Class MenuItemSchnellSuche : Implements IMenuItemPlugin
 
 #Region "Methods - IHasErrorManager"
 
-    Public ReadOnly Property ErrorManager() As Plugin.IErrorManager Implements Plugin.IHasErrorManager.ErrorManager
+    Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
         Get
             Return oErrorManager
         End Get

@@ -4,10 +4,10 @@ Imports Act.Framework
 
 Imports System.ComponentModel
 
-Imports DalraRel.SybeVel5.Plugin.MenuItems
-Imports DalraRel.SybeVel5.Plugin.BrowserTab
-Imports DalraRel.SybeVel5.Plugin.Status
-Imports DalraRel.SybeVel5.Plugin.Patch
+Imports DalraRel.SybeVel6.Plugin.MenuItems
+Imports DalraRel.SybeVel6.Plugin.BrowserTab
+Imports DalraRel.SybeVel6.Plugin.Status
+Imports DalraRel.SybeVel6.Plugin.Patch
 
 ''' <summary>
 ''' DalraRel : SybeVel v5
@@ -35,7 +35,7 @@ Imports DalraRel.SybeVel5.Plugin.Patch
 '''     oPrefManager.PrefSetString("DalraRel/Test", "Tag1", "Wert1", PrefOptionAttribute.PrefType.StandardPref)
 ''' </example>
 ''' </remarks>
-Public Class SybeVel5Manager
+Public Class SybeVelManager
     Implements Act.UI.IPlugin
 
     Implements ISybeVel5Manager
@@ -65,9 +65,36 @@ Public Class SybeVel5Manager
     ''' <summary>
     ''' Zeigt die Registrierung.
     ''' </summary>
-    Public ReadOnly Property oRegistration() As Registration
+    Public ReadOnly Property oRegistration() As Registration Implements ISybeVel5Manager.oRegistration
         Get
             Return _Registration
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Die Registrierung (read by the AutoData control, 008).
+    ''' </summary>
+    Public ReadOnly Property Registration() As Global.DalraRel.SybeVel6.Plugin.Registration
+        Get
+            Return _Registration
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Der AutoData Manager.
+    ''' </summary>
+    Public ReadOnly Property AutoData() As AutoDataManager
+        Get
+            Return _AutoDataManager
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Das Produkt-Icon.
+    ''' </summary>
+    Public ReadOnly Property ProductIcon() As Icon
+        Get
+            Return ResSybeVel.IconSybeVel
         End Get
     End Property
 
@@ -124,7 +151,7 @@ Public Class SybeVel5Manager
                 MsgBox("Es konnte nicht die DalraRel Registrierung initalisiert werden." & vbNewLine & vbNewLine & ex.Message)
             End Try
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.New()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.New()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -144,7 +171,7 @@ Public Class SybeVel5Manager
     ''' </summary>
     ''' <param name="oApp">Hauptapplikation.</param>
     ''' <remarks>Initialisierung der Attribute. Erstelle Menüeinträge.</remarks>
-    Public Overloads Sub OnLoad(ByVal oApp As Act.UI.ActApplication) Implements IPlugin.OnLoad
+    Public Overloads Sub OnLoad(ByVal oApp As Act.UI.ActApplication) Implements Act.UI.IPlugin.OnLoad
         Try
             Me.oActApp = oApp
 
@@ -152,13 +179,13 @@ Public Class SybeVel5Manager
                 ' A failure here is only recorded in oErrorManager and no message is shown. Later
                 ' uses of oPrefManager in checkRegMode fall into that method's own migration
                 ' catch.
-                oPrefManager = New PrefManagerDB(oActApp)
+                oPrefManager = New PrefManagerDB(oActApp.ActFramework)
             Catch ex As Exception
                 oErrorManager.SetError("PrefManagerDB konnte nicht initialisiert werden.")
             End Try
 
             Try
-                _ACTPatcher = New PatchManager(oApp)
+                _ACTPatcher = New PatchManager(oApp, Me)
                 _ACTPatcher.DoPatches(enmACTEvent.OnLoad)
             Catch ex As Exception
                 MsgBox("Fehler beim Initialisieren vom ACTPatcher." & vbNewLine & ex.Message)
@@ -191,13 +218,13 @@ Public Class SybeVel5Manager
                 MsgBox("Fehler beim Initialisieren der MenuEinträge Konfiguration und Info.")
             End Try
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.OnLoad()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.OnLoad()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
 #Region "ACT Events"
 
-    Private Sub oActApp_BeforeLogon(ByVal sender As Object, ByVal e As System.EventArgs) Handles oActApp.BeforeLogon
+    Private Sub oActApp_BeforeLogon(ByVal sender As Object, ByVal e As System.EventArgs) Handles oActApp.AfterLogon
         ' DoPatches runs before and outside each handler's own Try, so the patches for an event
         ' always run before the add-in's own reaction to it.
         _ACTPatcher.DoPatches(enmACTEvent.OnBeforeLogOn)
@@ -211,7 +238,7 @@ Public Class SybeVel5Manager
             activate()
             _UserIsLogOn = True
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.oActApp_AfterLogon()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.oActApp_AfterLogon()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -221,7 +248,7 @@ Public Class SybeVel5Manager
             deactivate()
             _UserIsLogOn = False
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.oActApp_BeforeLogoff()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.oActApp_BeforeLogoff()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -245,7 +272,7 @@ Public Class SybeVel5Manager
     ''' Wird nach dem Verknüpfen mit der Hauptapp aufgerufen.
     ''' </summary>
     ''' <remarks>Erstellt alle benötigten Objekte und die Menüstruktur.</remarks>
-    Public Sub activate()
+    Public Sub activate() Implements ISybeVel5Manager.activate
         Try
             ' Clears any menu entries still carrying the add-in's URN prefix, so logging on again
             ' does not duplicate them.
@@ -269,7 +296,7 @@ Public Class SybeVel5Manager
                 _ACTPatcher.SetACTPlus(_ActPlus)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.activate()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.activate()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -277,7 +304,7 @@ Public Class SybeVel5Manager
     ''' Alle Ressourcen freigeben.
     ''' </summary>
     ''' <remarks>Listener deregistrieren, Echtzeit Objekte freigeben, auch MenuitesmManager</remarks>
-    Public Sub deactivate()
+    Public Sub deactivate() Implements ISybeVel5Manager.deactivate
         ' One Try covers every step. An exception from one deactivate call skips the remaining
         ' calls, the Nothing assignments and the menu cleanup.
         Try
@@ -302,7 +329,7 @@ Public Class SybeVel5Manager
             removeMenuItems(ResSybeVel.URN_SybeVel)
 
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.deactivate()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.deactivate()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -435,7 +462,7 @@ Public Class SybeVel5Manager
             oListView.Select()
 
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.fillConfigListView()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.fillConfigListView()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
         ' The cursor is reset outside the Try, so it also goes back to the default after an
         ' exception.
@@ -493,7 +520,7 @@ Public Class SybeVel5Manager
 
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.fillListViewWithActPlus()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.fillListViewWithActPlus()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -517,7 +544,7 @@ Public Class SybeVel5Manager
 
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.fillListViewWithActRemote()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.fillListViewWithActRemote()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -549,7 +576,7 @@ Public Class SybeVel5Manager
             End If
             Return oListViewItem
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.createListViewItemActPlus()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.createListViewItemActPlus()" & vbNewLine & vbNewLine & ex.ToString)
             Return Nothing
         End Try
     End Function
@@ -587,7 +614,7 @@ Public Class SybeVel5Manager
             End If
             Return oListViewItem
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.createListViewItemActRemote()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.createListViewItemActRemote()" & vbNewLine & vbNewLine & ex.ToString)
             Return Nothing
         End Try
     End Function
@@ -598,7 +625,7 @@ Public Class SybeVel5Manager
     ''' <summary>
     ''' Die licenz überprüfen.
     ''' </summary>
-    Private Sub oActApp_Open(ByVal sender As Object, ByVal e As System.EventArgs) Handles oActApp.Open
+    Private Sub oActApp_Open(ByVal sender As Object, ByVal e As System.EventArgs) Handles oActApp.AfterLogon
         Try
             _Registration.checkRegistrierung()
             ' Before logon the managers are Nothing and checkRegMode would fail on them, so only
@@ -607,7 +634,7 @@ Public Class SybeVel5Manager
                 checkRegMode()
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.oActApp_Open()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.oActApp_Open()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -711,7 +738,7 @@ Public Class SybeVel5Manager
                 _AutoDataManager.deactivate()
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.checkRegMode()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.checkRegMode()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -743,7 +770,7 @@ Public Class SybeVel5Manager
             oActApp.AddOwnedForm(frmStatus)
             frmStatus.ShowDialog(oActApp)
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.LoadOldConfig()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.LoadOldConfig()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1079,7 +1106,7 @@ Public Class SybeVel5Manager
                 End Try
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.LoadOldConfig_Load()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.LoadOldConfig_Load()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1102,7 +1129,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveSchnellSucheArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.addSchnellSuche()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.addSchnellSuche()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Function
 
@@ -1113,7 +1140,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveActReplaceArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.addActReplace()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.addActReplace()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Function
 
@@ -1124,7 +1151,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveAutoNumArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.addAutoNum()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.addAutoNum()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Function
 
@@ -1135,7 +1162,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveAutoDataArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.addAutoData()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.addAutoData()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Function
 
@@ -1146,7 +1173,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveUmkreisSucheArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.addUmkreisSuche()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.addUmkreisSuche()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Function
 
@@ -1171,7 +1198,7 @@ Public Class SybeVel5Manager
                 End Select
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.addBrowserTab()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.addBrowserTab()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Function
 
@@ -1208,7 +1235,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveSchnellSucheArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.removeSchnellSuche()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.removeSchnellSuche()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1219,7 +1246,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveActReplaceArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.removeActReplace()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.removeActReplace()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1230,7 +1257,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveAutoNumArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.removeAutoNum()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.removeAutoNum()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1241,7 +1268,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveAutoDataArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.removeAutoData()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.removeAutoData()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1252,7 +1279,7 @@ Public Class SybeVel5Manager
                 _MenuItemManager.saveUmkreisSucheArray(PrefOptionAttribute.PrefType.GlobalPref)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.removeUmkreisSuche()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.removeUmkreisSuche()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1274,7 +1301,7 @@ Public Class SybeVel5Manager
                 End Select
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.removeBrowserTab()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.removeBrowserTab()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1301,7 +1328,7 @@ Public Class SybeVel5Manager
             End If
 
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.resetActRemote()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.resetActRemote()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1316,7 +1343,7 @@ Public Class SybeVel5Manager
             _ActPlus.deactivate()
 
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.resetActPlus()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.resetActPlus()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1363,7 +1390,7 @@ Public Class SybeVel5Manager
 
 
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.removeMenuItems()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.removeMenuItems()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1390,7 +1417,7 @@ Public Class SybeVel5Manager
                 End While
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.removeSubMenuItems()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.removeSubMenuItems()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1514,7 +1541,7 @@ Public Class SybeVel5Manager
         Try
             _AutoDataManager.addAutoDataControl(oAutoData)
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.addAutoDataControl()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.addAutoDataControl()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 
@@ -1532,7 +1559,7 @@ Public Class SybeVel5Manager
                 ErrorManager.SetError(_AutoDataManager.ErrorManager.ErrorMessage)
             End If
         Catch ex As Exception
-            MsgBox("Fehler in SybeVel5Manager.InvokeAutoData()" & vbNewLine & vbNewLine & ex.ToString)
+            MsgBox("Fehler in SybeVelManager.InvokeAutoData()" & vbNewLine & vbNewLine & ex.ToString)
         End Try
     End Sub
 

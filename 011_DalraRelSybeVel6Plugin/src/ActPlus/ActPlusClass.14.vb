@@ -52,8 +52,8 @@ Imports Act.Common
 
 Namespace ActPlus
 Partial Public Class ActPlusClass
-    Implements [Interface].IPlugin
-    Implements [Interface].IHasErrorManager
+    Implements IPlugin
+    Implements IHasErrorManager
 
 
 #Region "Deactivate Sections"

@@ -15,7 +15,7 @@ Imports DalraRel.SybeVel6.Plugin.MenuItems
 Namespace ActPlus
   Partial Public Class ActPlusClass
     Implements IPlugin
-    Implements Act.Shared.Diagnostics.IHasErrorManager
+    Implements IHasErrorManager
 
 #Region "   Tab Activities Context Menus"
 

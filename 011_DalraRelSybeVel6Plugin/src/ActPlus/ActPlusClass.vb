@@ -27,7 +27,7 @@ Partial Public Class ActPlusClass
     ''' detaches them. Events from an instance that is no longer held here are not handled.
     ''' </summary>
     Private WithEvents oActApp As Act.UI.ActApplication
-    Private oErrorManager As Act.Shared.Diagnostics.IErrorManager
+    Private oErrorManager As IErrorManager
     Private oActOpt As SybeVelManager
 
     Private Const PrefPath_ActPlus As String = "DalraRel/SybeVel/ActPlus"

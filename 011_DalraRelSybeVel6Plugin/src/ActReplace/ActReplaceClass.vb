@@ -1,9 +1,9 @@
 Imports Act.Shared
 Imports Act.UI
-Imports DalraRel.SybeVel5.Plugin.Entity
-Imports DalraRel.SybeVel5.Plugin.Fields
+Imports DalraRel.SybeVel6.Plugin.Entity
+Imports DalraRel.SybeVel6.Plugin.Fields
 Imports Act.UI.Options
-Imports DalraRel.SybeVel5.Plugin.Data.ContactEx
+Imports DalraRel.SybeVel6.Plugin.Data.ContactEx
 
 Namespace ActReplace
 Public Class ActReplaceClass
@@ -12,11 +12,11 @@ Public Class ActReplaceClass
 #Region "Declarations"
     Private WithEvents oActApp As ActApplication
     Private oErrorManager As IErrorManager
-    Private oActOpt As SybeVel5Manager
+    Private oActOpt As SybeVelManager
 #End Region
 
 #Region "Constructor"
-    Public Sub New(ByRef actApp As ActApplication, ByVal actOpt As SybeVel5Manager)
+    Public Sub New(ByRef actApp As ActApplication, ByVal actOpt As SybeVelManager)
         Try
             oActApp = actApp
             oActOpt = actOpt

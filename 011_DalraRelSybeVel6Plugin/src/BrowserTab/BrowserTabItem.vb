@@ -43,7 +43,7 @@ Partial Public Class BrowserTabItem
     Dim oErrorManager As IErrorManager
     Dim oPrefManager As PrefManagerDB
 
-    Public ReadOnly Property ErrorManager() As Act.Shared.Windows.Forms.IErrorManager Implements Act.Shared.Windows.Forms.IHasErrorManager.ErrorManager
+    Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
         Get
             Return oErrorManager
         End Get

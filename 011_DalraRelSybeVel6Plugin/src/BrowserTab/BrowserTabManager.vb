@@ -1252,7 +1252,7 @@ Namespace BrowserTab
 
 #Region "Allgemeine Funktionen für alle Regionen"
 
-        Public Function getFreeID(ByVal oActRegion As ActRegion) As Integer
+        Public Function getFreeID(ByVal oActRegion As ActGlobal.ActRegion) As Integer
             Try
                 Dim ID As Integer = 0
                 Select Case oActRegion
@@ -1827,7 +1827,7 @@ Namespace BrowserTab
         ''' LayoutLoaded switches it back on, so it is off only while a layout of that region loads.
         ''' Any other region returns without a change.
         ''' </summary>
-        Private Sub setBrowserTabVisibleChangedEvent(ByVal region As ActRegion, ByVal enable As Boolean)
+        Private Sub setBrowserTabVisibleChangedEvent(ByVal region As ActGlobal.ActRegion, ByVal enable As Boolean)
             Dim browserTabArray As List(Of BrowserTabItem)
             Select Case region
                 Case ActRegion.Contact

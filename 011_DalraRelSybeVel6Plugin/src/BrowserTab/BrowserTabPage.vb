@@ -18,7 +18,7 @@ Public Class BrowserTabPage
     ''' <summary>
     ''' Instanz der Remote-Kommunikationsklasse
     ''' </summary>
-    Private m_oActRemote As ACTRemote.Remote.ACTApp
+    Private m_oActRemote As DalraRel.ACTRemote.Remote.ACTApp
     Private m_lRefreshPageCounter As Integer
     Private m_lLoadCurrentURLCounter As Integer
     Private m_bIsKIBrowserMode As Boolean

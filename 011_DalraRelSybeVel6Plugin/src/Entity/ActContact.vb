@@ -17,7 +17,7 @@ Public Class ActContact
 
 #Region " declarations "
     Private WithEvents oActApp As Act.UI.ActApplication
-    Private oErrorManager As Act.Framework.IErrorManager
+    Private oErrorManager As IErrorManager
     Private _Contact As Act.Framework.Contacts.Contact
 #End Region
 
@@ -28,7 +28,7 @@ Public Class ActContact
         End Get
     End Property
 
-    Public ReadOnly Property ErrorManager() As Act.Framework.IErrorManager Implements IHasErrorManager.ErrorManager
+    Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
         Get
             Return oErrorManager
         End Get

@@ -18,7 +18,7 @@ Public Class ActContactList
 
 #Region " declarations "
     Private WithEvents oActApp As Act.UI.ActApplication
-    Private oErrorManager As Act.Framework.IErrorManager
+    Private oErrorManager As IErrorManager
     Private _ContactList As ContactList
     Private oContactManager As ContactManager
     Private oGroupManager As GroupManager
@@ -41,7 +41,7 @@ Public Class ActContactList
         End Get
     End Property
 
-    Public ReadOnly Property ErrorManager() As Act.Framework.IErrorManager Implements IHasErrorManager.ErrorManager
+    Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
         Get
             Return oErrorManager
         End Get

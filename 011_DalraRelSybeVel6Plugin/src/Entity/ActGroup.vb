@@ -5,7 +5,7 @@ Imports Act.Framework
 Namespace Entity
 
     Public Class ActGroup
-        Implements Act.Shared.IHasErrorManager
+        Implements IHasErrorManager
         Private WithEvents oActApp As ActApplication
         Private oErrorManager As IErrorManager
         Private _Group As Groups.Group
@@ -16,7 +16,7 @@ Namespace Entity
             End Get
         End Property
 
-        Public ReadOnly Property ErrorManager() As Act.Shared.IErrorManager Implements Act.Shared.IHasErrorManager.ErrorManager
+        Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
             Get
                 Return oErrorManager
             End Get

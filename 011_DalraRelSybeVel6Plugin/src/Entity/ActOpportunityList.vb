@@ -63,7 +63,7 @@ Namespace Entity
             End Get
         End Property
 
-        Public ReadOnly Property ErrorManager() As [Shared].IErrorManager Implements IHasErrorManager.ErrorManager
+        Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
             Get
                 Return oErrorManager
             End Get

@@ -14,7 +14,7 @@ Namespace MenuItems
 	''' while it is activated.
 	''' </summary>
 	Public Class ActContextMenuItem
-		Implements DalraRel.Shared.IHasErrorManager
+		Implements IHasErrorManager
 
 		Public Event ContextMenu_Collapse(ByVal sender As Object, ByVal e As EventArgs)
 		Public Event ContextMenu_Popup(ByVal sender As Object, ByVal e As EventArgs)
@@ -32,7 +32,7 @@ Namespace MenuItems
 		Public Const GET_SELECTED_ACTIVITIES As String = "GetSelectedActivities"
 		
 		Private oErrorManager As IErrorManager
-		Public ReadOnly Property ErrorManager() As IErrorManager Implements DalraRel.Shared.IHasErrorManager.ErrorManager
+		Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
 			Get
 				Return Me.oErrorManager
 			End Get
@@ -246,7 +246,7 @@ Namespace MenuItems
 				End Try
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 
 		End Sub
@@ -266,7 +266,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -281,7 +281,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -294,7 +294,7 @@ Namespace MenuItems
 				Me.checkMenuItem()
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -306,7 +306,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -317,7 +317,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -328,7 +328,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -339,7 +339,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -350,7 +350,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -361,7 +361,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -372,7 +372,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -383,7 +383,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -394,7 +394,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -407,7 +407,7 @@ Namespace MenuItems
 				Me._ContextMenu = oContextMenu
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -431,7 +431,7 @@ Namespace MenuItems
 				Me._NotesStriker = oNotesStriker
 				Me._OpportunityStriker = oOpportunityStriker
             Catch ex As System.Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -465,7 +465,7 @@ Namespace MenuItems
                     End If
                 End If
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -582,7 +582,7 @@ Namespace MenuItems
 				End If
 
 			Catch ex As System.Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -593,7 +593,7 @@ Namespace MenuItems
 				Me.bIsCreated = True
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -684,7 +684,7 @@ Namespace MenuItems
 					MsgBox("Fehler bei der Methode createContextMenuItem!" & vbNewLine & vbNewLine & ex.Message)
 				End Try
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -695,7 +695,7 @@ Namespace MenuItems
 				Me.bIsCreated = False
 
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 
@@ -725,7 +725,7 @@ Namespace MenuItems
 					MsgBox("Fehler bei der Methode createContextMenuItem!" & vbNewLine & vbNewLine & ex.Message)
 				End Try
 			Catch ex As Exception
-				DalraRel.MSGlobal.ErrorMsgBox(ex)
+				MSGlobal.ErrorMsgBox(ex)
 			End Try
 		End Sub
 

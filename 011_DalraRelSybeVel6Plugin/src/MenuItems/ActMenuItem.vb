@@ -17,7 +17,7 @@ Namespace MenuItems
   ''' it exists, removes it on deactivation and passes its clicks on through Click.
   ''' </summary>
   Public Class ActMenuItem
-    Implements ErrorManager.IHasErrorManager
+    Implements IHasErrorManager
 
 #Region "Member"
 
@@ -25,7 +25,7 @@ Namespace MenuItems
     Private WithEvents oActApp As ActApplication
 
     ' Error Manager
-    Private oErrorManager As ErrorManager.IErrorManager
+    Private oErrorManager As IErrorManager
 
     ' Menu Item Objekt
     Private WithEvents _MenuItem As CommandBarButton
@@ -230,8 +230,8 @@ Namespace MenuItems
       End Get
     End Property
 
-    Public ReadOnly Property ErrorManager() As ErrorManager.IErrorManager _
-        Implements ErrorManager.IHasErrorManager.ErrorManager
+    Public ReadOnly Property ErrorManager() As IErrorManager _
+        Implements IHasErrorManager.ErrorManager
       Get
         Return oErrorManager
       End Get

@@ -32,7 +32,7 @@ Namespace Status
 
         Private oErrorManager As IErrorManager
         '---
-        Private oActOpt As SybeVel5Manager
+        Private oActOpt As SybeVelManager
 
         '---
         Private bActivated As Boolean
@@ -41,7 +41,7 @@ Namespace Status
 
 #Region "Properties"
 
-        Public ReadOnly Property ErrorManager() As Act.Shared.Diagnostics.IErrorManager Implements Act.Shared.Diagnostics.IHasErrorManager.ErrorManager
+        Public ReadOnly Property ErrorManager() As IErrorManager Implements IHasErrorManager.ErrorManager
             Get
                 Return Me.oErrorManager
             End Get
@@ -62,7 +62,7 @@ Namespace Status
         ''' refreshCountInfo ignores them because bActivated is still False.
         ''' </summary>
         Public Sub New(ByRef actApp As ActApplication, _
-                       ByVal actOpt As SybeVel5Manager)
+                       ByVal actOpt As SybeVelManager)
             '---
             ' nur für dieses Plugin geltende New Code
             '---

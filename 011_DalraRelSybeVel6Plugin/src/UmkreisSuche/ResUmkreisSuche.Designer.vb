@@ -160,6 +160,12 @@ Namespace UmkreisSuche
             End Get
         End Property
         
+        Friend Shared ReadOnly Property ErrWhileGettingZIPcodesUsingOnTheZIPCodeList() As String
+            Get
+                Return ResourceManager.GetString("ErrWhileGettingZIPcodesUsingOnTheZIPCodeList", resourceCulture)
+            End Get
+        End Property
+        
         Friend Shared ReadOnly Property ErrWhileGettingZIPsInTheSearchArea() As String
             Get
                 Return ResourceManager.GetString("ErrWhileGettingZIPsInTheSearchArea", resourceCulture)
