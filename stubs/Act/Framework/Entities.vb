@@ -251,7 +251,7 @@ Namespace Act.Framework.MutableEntities
     End Class
 
     ''' <summary>An ordered list of records with tagged items and sort criteria.</summary>
-    Public Class MutableEntityList
+    Partial Public Class MutableEntityList
         Implements IEnumerable
 
         Friend ReadOnly Items As New List(Of MutableEntity)
@@ -365,7 +365,7 @@ Namespace Act.Framework.MutableEntities
     End Class
 
     ''' <summary>The records and fields of one region.</summary>
-    Public MustInherit Class MutableEntityManager
+    Partial Public MustInherit Class MutableEntityManager
         Friend ReadOnly Records As New List(Of MutableEntity)
         Friend ReadOnly Fields As New List(Of MutableEntityFieldDescriptor)
         Friend Framework As Act.Framework.ActFramework

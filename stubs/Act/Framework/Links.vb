@@ -5,13 +5,13 @@ Imports Act.Framework.MutableEntities
 
 Namespace Act.Framework
     Public Enum FrameworkEntityType
-        Contact
-        Group
-        Company
-        Opportunity
-        Recordhistory
-        Note
-        Activity
+        Contact = 0
+        Group = 1
+        Company = 2
+        Opportunity = 3
+        Recordhistory = 6
+        Note = 5
+        Activity = 4
     End Enum
 
     ''' <summary>The workgroup folder of the database (supplemental files).</summary>
@@ -89,18 +89,6 @@ Namespace Act.Framework
     End Class
 
     Partial Public Class AttachedItem
-        Public Function GetContacts() As Contacts.ContactList
-            Return ContactList
-        End Function
-        Public Function GetGroups() As Groups.GroupList
-            Return GroupList
-        End Function
-        Public Function GetCompanies() As Companies.CompanyList
-            Return CompanyList
-        End Function
-        Public Function GetOpportunities() As Opportunities.OpportunityList
-            Return OpportunityList
-        End Function
         Public Sub SetCompanies(list As Companies.CompanyList)
             CompanyList = list
         End Sub
@@ -170,14 +158,14 @@ Namespace Act.Framework.Opportunities
         Private Function Fw() As ActFramework
             Return Manager.Framework
         End Function
-        Public Function GetContacts() As Contacts.ContactList
-            Return Fw.Contacts.GetContactsByID(Nothing, Fw.LinkedIDs(ID, Fw.Contacts))
+        Public Function GetContacts(Optional sort As Act.Shared.Collections.SortCriteria() = Nothing) As Contacts.ContactList
+            Return Fw.Contacts.GetContactsByID(sort, Fw.LinkedIDs(ID, Fw.Contacts))
         End Function
-        Public Function GetGroups() As Groups.GroupList
-            Return Fw.Groups.GetGroupsByID(Nothing, Fw.LinkedIDs(ID, Fw.Groups))
+        Public Function GetGroups(Optional sort As Act.Shared.Collections.SortCriteria() = Nothing) As Groups.GroupList
+            Return Fw.Groups.GetGroupsByID(sort, Fw.LinkedIDs(ID, Fw.Groups))
         End Function
-        Public Function GetCompanies() As Companies.CompanyList
-            Return Fw.Companies.GetCompaniesByID(Nothing, Fw.LinkedIDs(ID, Fw.Companies))
+        Public Function GetCompanies(Optional sort As Act.Shared.Collections.SortCriteria() = Nothing) As Companies.CompanyList
+            Return Fw.Companies.GetCompaniesByID(sort, Fw.LinkedIDs(ID, Fw.Companies))
         End Function
         Public Sub UpdateContacts(add As Guid(), remove As Guid())
             Fw.UpdateLinks(ID, add, remove)

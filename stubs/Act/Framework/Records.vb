@@ -199,7 +199,7 @@ End Namespace
 
 Namespace Act.Framework.Activities
     ''' <summary>A contact scheduled on an activity.</summary>
-    Public Class ActivityContact
+    Partial Public Class ActivityContact
         Private ReadOnly _contact As Act.Framework.Contacts.Contact
         Friend Sub New(c As Act.Framework.Contacts.Contact)
             _contact = c
@@ -275,12 +275,13 @@ Namespace Act.Framework.Activities
         Friend Sub New(fw As ActFramework)
             _fw = fw
         End Sub
-        Public Function ActivityContactArrayAsContactList(contacts As IEnumerable) As Act.Framework.Contacts.ContactList
+        ''' <summary>The contacts scheduled on the activities.</summary>
+        Public Function ActivityContactArrayAsContactList(activities As Activity(), sort As Act.Shared.Collections.SortCriteria()) As Act.Framework.Contacts.ContactList
             Dim ids As New List(Of Guid)
-            For Each ac As ActivityContact In contacts
-                ids.Add(ac.ContactID)
+            For Each a In activities
+                If a IsNot Nothing Then ids.AddRange(a.Owners)
             Next
-            Return _fw.Contacts.GetContactsByID(Nothing, ids.ToArray())
+            Return _fw.Contacts.GetContactsByID(sort, ids.Distinct().ToArray())
         End Function
         Public Function GetActivities() As Activity()
             Return Items.ToArray()

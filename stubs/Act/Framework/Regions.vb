@@ -29,7 +29,7 @@ Namespace Act.Framework.Contacts
         End Function
     End Class
 
-    Public Class ContactManager
+    Partial Public Class ContactManager
         Inherits Act.Framework.MutableEntities.MutableEntityManager
         Friend Overrides ReadOnly Property RegionName As String
             Get
@@ -101,7 +101,7 @@ Namespace Act.Framework.Groups
         End Function
     End Class
 
-    Public Class GroupManager
+    Partial Public Class GroupManager
         Inherits Act.Framework.MutableEntities.MutableEntityManager
         Friend Overrides ReadOnly Property RegionName As String
             Get
@@ -173,7 +173,7 @@ Namespace Act.Framework.Companies
         End Function
     End Class
 
-    Public Class CompanyManager
+    Partial Public Class CompanyManager
         Inherits Act.Framework.MutableEntities.MutableEntityManager
         Friend Overrides ReadOnly Property RegionName As String
             Get
@@ -245,7 +245,7 @@ Namespace Act.Framework.Opportunities
         End Function
     End Class
 
-    Public Class OpportunityManager
+    Partial Public Class OpportunityManager
         Inherits Act.Framework.MutableEntities.MutableEntityManager
         Friend Overrides ReadOnly Property RegionName As String
             Get

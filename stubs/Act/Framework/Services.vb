@@ -5,7 +5,7 @@ Imports Act.Framework.MutableEntities
 
 Namespace Act.Framework.MetaData
     ''' <summary>A column of the host's SQL schema.</summary>
-    Public Class Column
+    Partial Public Class Column
         Private ReadOnly _name As String
         Private ReadOnly _table As String
         Public Sub New(table As String, name As String)
@@ -314,6 +314,13 @@ Namespace Act.Framework.Preferences
         Friend Sub New(fw As ActFramework)
             _fw = fw
         End Sub
+        ''' <summary>The folder of the user's preference files (beside the database).</summary>
+        Public Function GetPath() As String
+            Dim p = IO.Path.Combine(IO.Path.GetDirectoryName(_fw.DatabaseFile), "Preferences")
+            IO.Directory.CreateDirectory(p)
+            Return p
+        End Function
+
         ''' <summary>Sets the value for one user.</summary>
         Public Sub SetObjectValue(path As String, value As Object, userID As Guid)
             _fw.Store.PrefValues(userID.ToString() & "|" & path) = value

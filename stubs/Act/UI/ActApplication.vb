@@ -277,6 +277,8 @@ Namespace Act.UI
                 Case "CompanyListView" : Return New Act.UI.Companies.Views.CompanyListView(Me)
                 Case "OpportunityDetailView" : Return New Act.UI.OpportunityView.OpportunityDetailView(Me)
                 Case "OpportunityListView" : Return New Act.UI.OpportunityView.OpportunityListView(Me)
+                Case "TaskView" : Return New Act.UI.ActivityViews.TaskView(Me)
+                Case "CalendarView" : Return New Act.UI.Calendar.Views.CalendarView(Me)
                 Case Else : Return Nothing
             End Select
         End Function
@@ -340,13 +342,22 @@ Namespace Act.UI
                 viewMenu.AddSubItem(New Act.UI.Core.CommandBarButton(PluralOf(r) & " (detail)", Nothing, Sub() ChangeCurrentView(region & "DetailView"), "act-ui://com.act/application/menu/view/" & r.ToLower() & "detail", ""))
                 viewMenu.AddSubItem(New Act.UI.Core.CommandBarButton(PluralOf(r) & " (list)", Nothing, Sub() ChangeCurrentView(region & "ListView"), "act-ui://com.act/application/menu/view/" & r.ToLower() & "list", ""))
             Next
+            viewMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Task List", Nothing, Sub() ChangeCurrentView("TaskView"), "act-ui://com.act/application/menu/view/tasklist", ""))
+            viewMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Calendar", Nothing, Sub() ChangeCurrentView("CalendarView"), "act-ui://com.act/application/menu/view/calendar", ""))
+            viewMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Refresh", Nothing, Sub() RefreshLoadedViews(), "act-ui://com.act/application/menu/view/refresh", ""))
             Dim contactMenu = bar.ControlCollection("act-ui://com.act/application/menu/contact")
+            contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("Record &History...", Nothing, Sub() ShowDialogOf(New Act.UI.History.NuRecordHistoryDialog(Me)), "act-ui://com.act/application/menu/contact/recordhistory", ""))
+            contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("Insert &Note...", Nothing, Sub() ShowDialogOf(New Act.UI.Notes.NuInsertNoteDialog(Me)), "act-ui://com.act/application/menu/contact/insertnote", ""))
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Previous", Nothing, Sub() MoveRecord(-1), "act-ui://com.act/application/menu/contact/previous", ""))
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Next", Nothing, Sub() MoveRecord(1), "act-ui://com.act/application/menu/contact/next", ""))
             bar.ControlCollection("act-ui://com.act/application/menu/file").AddSubItem(New Act.UI.Core.CommandBarButton("E&xit", Nothing, Sub() Close(), "act-ui://com.act/application/menu/file/exit", ""))
         End Sub
 
         ''' <summary>Moves to the previous/next record of the current list in the current region.</summary>
+        Private Sub ShowDialogOf(dialog As System.Windows.Forms.Form)
+            dialog.ShowDialog(Me)
+        End Sub
+
         Private Sub MoveRecord(delta As Integer)
             Dim v = TryCast(_currentView, EntityViewBase)
             Dim region = If(v Is Nothing, "Contact", v.Region)

@@ -267,6 +267,15 @@ Namespace Act.UI
         Public Sub LookupContacts(lookup As Act.Framework.Lookups.ContactLookup, keepSort As Boolean)
             _app.ApplicationState.SetList("Contact", lookup.GetContacts(Nothing), lookup)
         End Sub
+        Public Sub LookupContacts(sort As Act.Shared.Collections.SortCriteria(), list As Act.Framework.Contacts.ContactList)
+            _app.ApplicationState.SetList("Contact", _app.ActFramework.Contacts.GetContactsByID(sort, list.Keys), Nothing)
+        End Sub
+        Public Sub LookupCompanies(lookup As Act.Framework.Lookups.CompanyLookup, keepSort As Boolean)
+            _app.ApplicationState.SetList("Company", lookup.GetCompanies(Nothing), lookup)
+        End Sub
+        Public Sub LookupGroups(lookup As Act.Framework.Lookups.GroupLookup, keepSort As Boolean)
+            _app.ApplicationState.SetList("Group", lookup.GetGroups(Nothing), lookup)
+        End Sub
         Public Sub LookupGroups(list As Act.Framework.Groups.GroupList)
             _app.ApplicationState.SetList("Group", list, Nothing)
         End Sub

@@ -397,10 +397,3 @@ Namespace Act.UI.OpportunityView
     End Class
 End Namespace
 
-Namespace Act.UI.CalendarViews
-    ''' <summary>The calendar's drawing element with its context menu.</summary>
-    Public Class CalendarViewUIElement
-        Inherits System.Windows.Forms.Control
-        Private ReadOnly CalContextMenu As New System.Windows.Forms.ContextMenu
-    End Class
-End Namespace
