@@ -194,7 +194,7 @@ Namespace Editor
         Private Sub ShowSearchDialog(ByVal bReplace As Boolean)
             If m_oSearchDialog Is Nothing OrElse m_oSearchDialog.IsDisposed Then m_oSearchDialog = New Dialogs.DlgSearch(Me)
             m_oSearchDialog.ReplaceMode = bReplace
-            If m_oText.SelectionLength > 0 Then m_oSearchDialog.FindText = Selection.SelectedText
+            If SelectionLength > 0 Then m_oSearchDialog.FindText = Selection.SelectedText
             m_oSearchDialog.Show(FindForm())
             m_oSearchDialog.Activate()
         End Sub
@@ -202,7 +202,7 @@ Namespace Editor
         ''' <summary>Selects the next occurrence after the caret (from the start when none follows).</summary>
         Friend Function FindNext(ByVal sFind As String) As Boolean
             Dim sText As String = Text
-            Dim oPos As Point = IndexToPoint(m_oText.SelectionStart + m_oText.SelectionLength)
+            Dim oPos As Point = IndexToPoint(m_oText.SelectionStart + SelectionLength)
             Dim lFrom As Integer = PointToOffset(oPos)
             Dim lFound As Integer
             If sFind = String.Empty Then Return False
@@ -247,10 +247,14 @@ Namespace Editor
             End Get
         End Property
 
+        ''' <summary>A value holding line breaks (as StringBuilder.AppendLine gives here, LF alone) becomes several lines.</summary>
         Friend Sub InsertLine(ByVal Line As Integer, ByVal sText As String)
+            Dim oNew As List(Of String) = SplitLines(sText)
             PushUndo()
-            m_oLines.Insert(Line, sText)
-            m_oReadOnly.Insert(Line, False)
+            m_oLines.InsertRange(Line, oNew)
+            For lIndex As Integer = 1 To oNew.Count
+                m_oReadOnly.Insert(Line, False)
+            Next
             WriteView()
         End Sub
 
@@ -429,12 +433,17 @@ Namespace Editor
             m_oGutterPanel.Invalidate()
         End Sub
 
+        ''' <summary>Mono's RichTextBox counts each line break of the selection twice in SelectionLength; its selected text is right.</summary>
+        Friend Function SelectionLength() As Integer
+            Return m_oText.SelectedText.Replace(ControlChars.CrLf, ControlChars.Lf).Length
+        End Function
+
         Friend Function SelectionStartPoint() As Point
             Return IndexToPoint(m_oText.SelectionStart)
         End Function
 
         Friend Function SelectionEndPoint() As Point
-            Return IndexToPoint(m_oText.SelectionStart + m_oText.SelectionLength)
+            Return IndexToPoint(m_oText.SelectionStart + SelectionLength)
         End Function
 
 #End Region
@@ -457,10 +466,10 @@ Namespace Editor
             ElseIf Not e.Control AndAlso Not e.Alt Then
                 Select Case e.KeyCode
                     Case Keys.Back
-                        If m_oText.SelectionLength = 0 AndAlso oFrom.X = 0 Then oFrom.Y -= 1
+                        If SelectionLength = 0 AndAlso oFrom.X = 0 Then oFrom.Y -= 1
                         bChanges = True
                     Case Keys.Delete
-                        If m_oText.SelectionLength = 0 AndAlso oTo.X >= m_oLines(oTo.Y).Length Then oTo.Y += 1
+                        If SelectionLength = 0 AndAlso oTo.X >= m_oLines(oTo.Y).Length Then oTo.Y += 1
                         bChanges = True
                     Case Keys.Enter, Keys.Tab, Keys.Space, Keys.Oemtilde, Keys.OemQuotes
                         bChanges = True
@@ -548,7 +557,7 @@ Namespace Editor
         Private Sub FormatText()
             If m_oText Is Nothing OrElse m_lUpdating > 0 Then Exit Sub
             Dim lSelStart As Integer = m_oText.SelectionStart
-            Dim lSelLength As Integer = m_oText.SelectionLength
+            Dim lSelLength As Integer = SelectionLength
             Dim oPainter As New TextPainter(Me)
             Dim oInfo As DrawInfo
             Dim oRect As Rectangle
@@ -696,11 +705,11 @@ Namespace Editor
         End Property
 
         Public Function CanCut() As Boolean
-            Return m_oOwner.TextBox.SelectionLength > 0 AndAlso InEditableLines
+            Return m_oOwner.SelectionLength > 0 AndAlso InEditableLines
         End Function
 
         Public Function CanCopy() As Boolean
-            Return m_oOwner.TextBox.SelectionLength > 0
+            Return m_oOwner.SelectionLength > 0
         End Function
 
         Public Function CanPaste() As Boolean
@@ -729,7 +738,7 @@ Namespace Editor
         ''' <summary>Moves the start of the selection one line up.</summary>
         Public Sub SelectLineUp()
             Dim oStart As Point = m_oOwner.SelectionStartPoint
-            If m_oOwner.TextBox.SelectionLength = 0 Then m_oAnchor = oStart
+            If m_oOwner.SelectionLength = 0 Then m_oAnchor = oStart
             SelectTo(New Point(oStart.X, Math.Max(0, oStart.Y - 1)))
         End Sub
 
