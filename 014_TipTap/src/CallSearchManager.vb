@@ -302,7 +302,7 @@ Public Class CallSearchManager : Inherits BaseErrorMessage
         Dim sValue As Object
 
         If oCallItem.CallNumber.Length = 0 Then Return oCallItem
-        m_oNumberAnalyzer.AnalyzeFast(oCallItem.CallNumber, oCallItem.CallCountryCode)
+        m_oNumberAnalyzer.AnalyzeFast(oCallItem.CallNumber, oCallItem.CallCountryCode, g_Configuration.Tapi.AddZeroToNumberWhileMissing)
 
         'find only with the same local phone number
         sLocalCallNumber = m_oNumberAnalyzer.LocalCode
@@ -735,7 +735,7 @@ Public Class CallSearchManager : Inherits BaseErrorMessage
         Dim iLength As Integer
 
         If oCallItem.CallNumber.Length = 0 Then Return Nothing
-        m_oNumberAnalyzer.AnalyzeFast(oCallItem.CallNumber, oCallItem.CallCountryCode)
+        m_oNumberAnalyzer.AnalyzeFast(oCallItem.CallNumber, oCallItem.CallCountryCode, g_Configuration.Tapi.AddZeroToNumberWhileMissing)
 
         'find only with the same local phone number
         sCountryCode = m_oNumberAnalyzer.CountryCode
@@ -843,7 +843,7 @@ Public Class CallSearchManager : Inherits BaseErrorMessage
             ' Only the filter is set here; the previous sort stays.
             m_dtSearch.DefaultView.RowFilter = "CallNumber='NULL'"
         Else
-            m_oNumberAnalyzer.AnalyzeFast(oCallItem.CallNumber, oCallItem.CallCountryCode)
+            m_oNumberAnalyzer.AnalyzeFast(oCallItem.CallNumber, oCallItem.CallCountryCode, g_Configuration.Tapi.AddZeroToNumberWhileMissing)
 
             'find only with the same local phone number
             sLocalCountryCode = m_oNumberAnalyzer.CountryCode

@@ -237,7 +237,7 @@ Public Class FormInfo
             ' evaluated.
             If oHTTPBrowser.MatchCount > 0 Then
                 For iCount = 0 To oHTTPBrowser.MatchCount - 1
-                    sVersion = oHTTPBrowser.Match(iCount, "Version")
+                    sVersion = oHTTPBrowser.Match(iCount, "Version", 0)
 
                     ' cHTTPBrowser-Fehler
                     If oHTTPBrowser.HasAnError Then

@@ -651,8 +651,8 @@ Partial Public Class FormTipTap
         If (oHttpBrowser.MatchCount > 0) Then
             For i = 0 To oHttpBrowser.MatchCount - 1
 
-                If oHttpBrowser.Item(i) > 0 Then
-                    For j = 0 To oHttpBrowser.Item(i) - 1
+                If oHttpBrowser.CaptureCount(i) > 0 Then
+                    For j = 0 To oHttpBrowser.CaptureCount(i) - 1
 
                         sName = oHttpBrowser.Match(i, "Name", j).Trim
                         sAddress = oHttpBrowser.Match(i, "Address", j).Trim

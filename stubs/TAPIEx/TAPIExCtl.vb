@@ -38,7 +38,7 @@ Public Class TAPIExCtl
         Dim oLocations As New IEnumLocation
         oLocations.Add(New LocationInfo With {.PermanentLocationID = 1, .LocationName = "Standard",
             .CountryCode = CInt(If(Environment.GetEnvironmentVariable("TAPIEX_COUNTRY"), "49")),
-            .CityCode = If(Environment.GetEnvironmentVariable("TAPIEX_CITY"), "40")})
+            .CityCode = If(Environment.GetEnvironmentVariable("TAPIEX_CITY"), "040")})
         Locations = oLocations
     End Sub
 

@@ -51,10 +51,10 @@ Public Class FormConfiguration
         For i As Integer = 0 To (Tapi.LineCount - 1)
             ' Compares names case-insensitively, so a saved name that differs only in case still
             ' selects its line.
-            If Tapi.Lines(i).ToLower = Configuration.Tapi.DeviceName.ToLower Then
-                SelectedDevice = cbxTAPIDevice.Items.Add(Tapi.Lines(i))
+            If Tapi.LineName(i).ToLower = Configuration.Tapi.DeviceName.ToLower Then
+                SelectedDevice = cbxTAPIDevice.Items.Add(Tapi.LineName(i))
             Else
-                cbxTAPIDevice.Items.Add(Tapi.Lines(i))
+                cbxTAPIDevice.Items.Add(Tapi.LineName(i))
             End If
         Next
         ' With no lines at all, a placeholder entry is added so that SelectedIndex 0 below stays
