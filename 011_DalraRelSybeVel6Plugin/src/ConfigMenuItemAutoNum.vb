@@ -157,19 +157,19 @@ Public Class ConfigMenuItemAutoNum
                 txtShortcut.Text = ShortcutManager.getKeyName(_EditItem.Shortcut)
 
                 Select Case _EditItem.ActRegion
-                    Case ActGlobal.ActRegion.Contacts
+                    Case ActGlobal.ActRegion.Contact
                         sNumFieldContact = _EditItem.NumField
                         cbRegion.Text = ResSybeVel.Contacts
 
-                    Case ActGlobal.ActRegion.Groups
+                    Case ActGlobal.ActRegion.Group
                         sNumFieldGroup = _EditItem.NumField
                         cbRegion.Text = ResSybeVel.Groups
 
-                    Case ActGlobal.ActRegion.Companies
+                    Case ActGlobal.ActRegion.Company
                         sNumFieldCompany = _EditItem.NumField
                         cbRegion.Text = ResSybeVel.Companies
 
-                    Case ActGlobal.ActRegion.Opportunities
+                    Case ActGlobal.ActRegion.Opportunity
                         sNumFieldOpportunity = _EditItem.NumField
                         cbRegion.Text = ResSybeVel.Opportunities
 
@@ -325,13 +325,13 @@ Public Class ConfigMenuItemAutoNum
             Select Case cbRegion.Text
 
                 Case ResSybeVel.Contacts
-                    ActGlobal.fillFieldComboBox(oActApp, ActGlobal.ActRegion.Contacts, cbNumField, sNumFieldContact)
+                    ActGlobal.fillFieldComboBox(oActApp, ActGlobal.ActRegion.Contact, cbNumField, sNumFieldContact)
                 Case ResSybeVel.Groups
-                    ActGlobal.fillFieldComboBox(oActApp, ActGlobal.ActRegion.Groups, cbNumField, sNumFieldGroup)
+                    ActGlobal.fillFieldComboBox(oActApp, ActGlobal.ActRegion.Group, cbNumField, sNumFieldGroup)
                 Case ResSybeVel.Companies
-                    ActGlobal.fillFieldComboBox(oActApp, ActGlobal.ActRegion.Companies, cbNumField, sNumFieldCompany)
+                    ActGlobal.fillFieldComboBox(oActApp, ActGlobal.ActRegion.Company, cbNumField, sNumFieldCompany)
                 Case ResSybeVel.Opportunities
-                    ActGlobal.fillFieldComboBox(oActApp, ActGlobal.ActRegion.Opportunities, cbNumField, sNumFieldOpportunity)
+                    ActGlobal.fillFieldComboBox(oActApp, ActGlobal.ActRegion.Opportunity, cbNumField, sNumFieldOpportunity)
 
             End Select
 

@@ -224,7 +224,7 @@ Public Class SybeVelManager
 
 #Region "ACT Events"
 
-    Private Sub oActApp_BeforeLogon(ByVal sender As Object, ByVal e As System.EventArgs) Handles oActApp.AfterLogon
+    Private Sub oActApp_BeforeLogon(ByVal sender As Object, ByVal e As System.EventArgs) Handles oActApp.BeforeLogon
         ' DoPatches runs before and outside each handler's own Try, so the patches for an event
         ' always run before the add-in's own reaction to it.
         _ACTPatcher.DoPatches(enmACTEvent.OnBeforeLogOn)

@@ -92,6 +92,13 @@ Namespace ActRemote
 		End Sub
 
 		''' <summary>
+		''' Aktiviert den Remoting Server auf einem Port, den das System wählt.
+		''' </summary>
+		Public Sub Activate()
+			Activate(0)
+		End Sub
+
+		''' <summary>
 		''' Aktiviert den Remoting Server auf dem angegebenen Port und bindet das Remoting Object an den Server.
 		''' Ist kein Name oder kein Remoting Object gesetzt, so wird ein bestehendes Marshaling und ein
 		''' bestehender ServerChannel wieder abgebaut.

@@ -112,7 +112,7 @@ Public Class ActReplaceClass
                 MsgBox("ActReplace kann nur in der Kontakt-, Gruppen-, Firmen oder Verkaufschancensicht aufgerufen werden.")
                 Exit Sub
             End If
-            Dim oActField As New ActField(oActApp)
+            Dim oActField As New ActField(oActApp.ActFramework)
             Dim oEntity As New ActMutableEntity(oActApp)
             'zu bearbeitendes Feld laden
             oActField.loadFieldByName(oActRegion, fieldName)

@@ -233,7 +233,7 @@ Partial Public Class BrowserTabItem
             oActFramework = actFramework
             ' A failure here is swallowed, leaving oErrorManager as Nothing for the rest of the
             ' constructor.
-            Try : oErrorManager = New Act.Shared.Windows.Forms.ErrorManager("Class: " + Me.GetType.FullName)
+            Try : oErrorManager = New ErrorManager("Class: " + Me.GetType.FullName)
             Catch ex As Exception : End Try
             Try : oPrefManager = New PrefManagerDB(actFramework)
             Catch ex As Exception : oErrorManager.SetError("PrefManagerDB konnte nicht initialisiert werden.") : End Try
@@ -252,7 +252,7 @@ Partial Public Class BrowserTabItem
             oActFramework = actApp.ActFramework
 
 
-            Try : oErrorManager = New Act.Shared.Windows.Forms.ErrorManager("Class: " + Me.GetType.FullName)
+            Try : oErrorManager = New ErrorManager("Class: " + Me.GetType.FullName)
             Catch ex As Exception : End Try
             Try : oPrefManager = New PrefManagerDB(oActFramework)
             Catch ex As Exception : oErrorManager.SetError("PrefManagerDB konnte nicht initialisiert werden.") : End Try

@@ -249,7 +249,7 @@ Namespace MenuItems
         ' its first line with the exception message.
         Try
           If oErrorManager Is Nothing Then
-            oErrorManager = New ErrorManager.ErrorManager("Class: " & MyClass.GetType().FullName)
+            oErrorManager = New Global.DalraRel.SybeVel6.Plugin.ErrorManager("Class: " & MyClass.GetType().FullName)
           End If
         Catch ex As Exception
         End Try
