@@ -33,6 +33,7 @@ Public Module HostMain
         Next
         app.LogOn(database, user, "")
         Console.WriteLine("Logged on to {0} as {1}", database, user)
+        Act.UI.Remoting.OfficeAddinService.Start()
         Application.Run(app)
         Return 0
     End Function

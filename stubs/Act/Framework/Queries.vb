@@ -156,6 +156,9 @@ Namespace Act.Framework.Companies
         Public Function GetCompaniesByStaticContact(contact As Act.Framework.Contacts.Contact, sort As Act.Shared.Collections.SortCriteria()) As CompanyList
             Return New CompanyList(Linked(contact), sort)
         End Function
+        Public Function GetCompaniesByID(sort As Act.Shared.Collections.SortCriteria(), id As Guid) As CompanyList
+            Return GetCompaniesByID(sort, New Guid() {id})
+        End Function
         ''' <summary>The companies linked to any contact of the list.</summary>
         Public Function GetLinkedCompanies(contacts As Act.Framework.Contacts.ContactList) As CompanyList
             Return New CompanyList(LinkedToAny(contacts), Nothing)

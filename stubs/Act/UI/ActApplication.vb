@@ -61,6 +61,7 @@ Namespace Act.UI
 
         Public Event CurrentViewChanged As EventHandler
         Public Event ViewLoaded(ByVal sender As Object, ByVal e As ViewEventArgs)
+        Public Event Open As EventHandler
         Public Event BeforeLogon As EventHandler
         Public Event AfterLogon As EventHandler
         Public Event BeforeLogoff As EventHandler
@@ -179,6 +180,7 @@ Namespace Act.UI
         End Sub
 
         Private Sub OnFrameworkLogon()
+            RaiseEvent Open(Me, EventArgs.Empty)
             _state.ResetLists()
             _uiContacts.ShowDetailView()
             RaiseEvent AfterLogon(Me, EventArgs.Empty)
