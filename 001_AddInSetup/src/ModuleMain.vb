@@ -308,6 +308,8 @@ Module ModuleMain
                             Else
                                 Console.WriteLine("Set LoadBehaviour for {0} add-in {1} to value {2} in registry hive local machine.", sOfficeApp, sAddIn, iValue)
                                 Threading.Thread.Sleep(2000)
+                                ' Exit without an error
+                                iReturnCode = 0
                             End If
                         End If
                     End If
@@ -646,7 +648,7 @@ Label_Exit:
         lRegistryKey = RegistryKey.OpenBaseKey(lRegistryHive, lRegistryView)
         ' The enum value is formatted by its member name (Outlook, Word, Excel), so renaming a
         ' member changes the registry path used here.
-        sSubKey = String.Format("Software\Microsoft\Office\{0}\AddIns\{1}", OfficeApp, AddIn)
+        sSubKey = String.Format("Software\Microsoft\Office\{0}\Addins\{1}", OfficeApp, AddIn)
         lRegistryKey = lRegistryKey.OpenSubKey(sSubKey, False)
 
         If lRegistryKey Is Nothing Then
