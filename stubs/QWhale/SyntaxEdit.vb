@@ -537,7 +537,7 @@ Namespace Editor
                 If lTop + LineHeight() >= 0 Then
                     oInfo = New DrawInfo
                     oInfo.Line = lLine
-                    oInfo.Text = m_oLines(lLine)
+                    oInfo.Text = String.Empty
                     oRect = New Rectangle(0, lTop, m_oGutterPanel.Width, LineHeight())
                     oPainter.Rect = oRect
                     RaiseEvent CustomDraw(Me, New CustomDrawEventArgs(oPainter, oRect, oInfo, DrawStage.Before, DrawState.Gutter))
