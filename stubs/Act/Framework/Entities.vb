@@ -268,7 +268,7 @@ Namespace Act.Framework.MutableEntities
                 Dim d = TryCast(sort(0).Property, MutableEntityFieldDescriptor)
                 If d IsNot Nothing Then
                     Dim sorted = Items.OrderBy(Function(e) If(d.GetValue(e), "").ToString(), StringComparer.CurrentCultureIgnoreCase).ToList()
-                    If sort(0).Direction = ComponentModel.ListSortDirection.Descending Then sorted.Reverse()
+                    If sort(0).Direction = System.ComponentModel.ListSortDirection.Descending Then sorted.Reverse()
                     Items.Clear() : Items.AddRange(sorted)
                 End If
             End If

@@ -392,10 +392,19 @@ Namespace Act.Framework.PickLists
         End Function
     End Class
 
+    ''' <summary>The entries of a picklist.</summary>
+    Public Class PickListItemCollection
+        Inherits List(Of PickListItem)
+        ''' <summary>The first entry whose value text equals the value, or Nothing.</summary>
+        Public Function FindByStringValue(value As String, ignoreCase As Boolean) As PickListItem
+            Return Me.FirstOrDefault(Function(i) String.Equals(If(i.Value, "").ToString(), value, If(ignoreCase, StringComparison.CurrentCultureIgnoreCase, StringComparison.CurrentCulture)))
+        End Function
+    End Class
+
     Public Class PickList
         Private ReadOnly _name As String
         Private ReadOnly _type As PickListType
-        Private ReadOnly _items As New List(Of PickListItem)
+        Private ReadOnly _items As New PickListItemCollection
         Public Sub New(name As String, type As PickListType)
             _name = name : _type = type
         End Sub
@@ -409,7 +418,7 @@ Namespace Act.Framework.PickLists
                 Return _type
             End Get
         End Property
-        Public ReadOnly Property Items As List(Of PickListItem)
+        Public ReadOnly Property Items As PickListItemCollection
             Get
                 Return _items
             End Get

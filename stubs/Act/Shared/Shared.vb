@@ -4,8 +4,8 @@
 Namespace Act.Shared.Collections
     Public Class SortCriteria
         Public Property [Property] As Object
-        Public Property Direction As ComponentModel.ListSortDirection
-        Public Sub New(prop As Object, direction As ComponentModel.ListSortDirection)
+        Public Property Direction As System.ComponentModel.ListSortDirection
+        Public Sub New(prop As Object, direction As System.ComponentModel.ListSortDirection)
             [Property] = prop : Me.Direction = direction
         End Sub
     End Class

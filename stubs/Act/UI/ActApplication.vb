@@ -352,10 +352,20 @@ Namespace Act.UI
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("Insert &Note...", Nothing, Sub() ShowDialogOf(New Act.UI.Notes.NuInsertNoteDialog(Me)), "act-ui://com.act/application/menu/contact/insertnote", ""))
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Previous", Nothing, Sub() MoveRecord(-1), "act-ui://com.act/application/menu/contact/previous", ""))
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Next", Nothing, Sub() MoveRecord(1), "act-ui://com.act/application/menu/contact/next", ""))
+            bar.ControlCollection("act-ui://com.act/application/menu/tools").AddSubItem(New Act.UI.Core.CommandBarButton("&Design Layouts...", Nothing, Sub() OpenLayoutDesigner(), "act-ui://com.act/application/menu/tools/designlayouts", ""))
             bar.ControlCollection("act-ui://com.act/application/menu/file").AddSubItem(New Act.UI.Core.CommandBarButton("E&xit", Nothing, Sub() Close(), "act-ui://com.act/application/menu/file/exit", ""))
         End Sub
 
         ''' <summary>Moves to the previous/next record of the current list in the current region.</summary>
+        ''' <summary>Opens the layout designer for the current view's region (contact by default).</summary>
+        Public Function OpenLayoutDesigner() As Act.UI.Designer.Layout.DesignerForm
+            Dim v = TryCast(_currentView, EntityViewBase)
+            Dim region = If(v Is Nothing OrElse v.Region = "Activity", "Contact", v.Region)
+            Dim f As New Act.UI.Designer.Layout.DesignerForm(region.ToLower())
+            f.Show(Me)
+            Return f
+        End Function
+
         Private Sub ShowDialogOf(dialog As System.Windows.Forms.Form)
             dialog.ShowDialog(Me)
         End Sub

@@ -196,6 +196,16 @@ Namespace Act.UI
             If changed Then _shown.Update()
         End Sub
 
+        ''' <summary>Places a layout control (a custom control of the layout) on the view, above the fields.</summary>
+        Public Sub AddLayoutControl(c As System.Windows.Forms.Control)
+            If layoutPanel.Parent Is Nothing Then
+                Controls.Add(layoutPanel)
+                layoutPanel.SendToBack()
+            End If
+            layoutPanel.Controls.Add(c)
+        End Sub
+        Private ReadOnly layoutPanel As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Top, .AutoSize = True}
+
         Friend Function FieldEditor(name As String) As System.Windows.Forms.TextBox
             Dim tb As System.Windows.Forms.TextBox = Nothing
             _editors.TryGetValue(name, tb)
