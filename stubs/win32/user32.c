@@ -1,0 +1,137 @@
+/* Stand-in for the user32 window functions the files declare (TipTap's popup, main window and
+ * single-instance hand-over), acting on this machine's X11 windows: the window handles of Mono's
+ * Windows Forms are X11 window ids. Called functions only. Built by the build with gcc into
+ * libuser32.so, which Mono loads for "user32"/"user32.dll". */
+#include <stddef.h>
+#include <unistd.h>
+#include <sys/syscall.h>
+
+typedef unsigned long XID;
+typedef XID Window;
+typedef XID Atom;
+typedef struct _XDisplay Display;
+typedef struct { int x, y, width, height, border_width, depth; void *visual; Window root; int c_class,
+  bit_gravity, win_gravity, backing_store; unsigned long backing_planes, backing_pixel; int save_under;
+  XID colormap; int map_installed, map_state; long all_event_masks, your_event_mask, do_not_propagate_mask;
+  int override_redirect; void *screen; } XWindowAttributes;
+typedef struct { int x, y, width, height, border_width; Window sibling; int stack_mode; } XWindowChanges;
+
+extern Display *XOpenDisplay(const char *);
+extern int XGetInputFocus(Display *, Window *, int *);
+extern int XSetInputFocus(Display *, Window, int, unsigned long);
+extern int XRaiseWindow(Display *, Window);
+extern int XLowerWindow(Display *, Window);
+extern int XMapRaised(Display *, Window);
+extern int XUnmapWindow(Display *, Window);
+extern int XIconifyWindow(Display *, Window, int);
+extern int XDefaultScreen(Display *);
+extern int XMoveResizeWindow(Display *, Window, int, int, unsigned int, unsigned int);
+extern int XMoveWindow(Display *, Window, int, int);
+extern int XResizeWindow(Display *, Window, unsigned int, unsigned int);
+extern int XGetWindowAttributes(Display *, Window, XWindowAttributes *);
+extern Atom XInternAtom(Display *, const char *, int);
+extern int XGetWindowProperty(Display *, Window, Atom, long, long, int, Atom, Atom *, int *,
+  unsigned long *, unsigned long *, unsigned char **);
+extern int XFree(void *);
+extern int XFlush(Display *);
+extern int XSync(Display *, int);
+extern void *XSetErrorHandler(void *);
+
+static Display *dpy;
+static int x_error;
+static int on_error(Display *d, void *e) { (void)d; (void)e; x_error = 1; return 0; }
+
+static Display *display(void) {
+  if (!dpy) { dpy = XOpenDisplay(NULL); if (dpy) XSetErrorHandler((void *)on_error); }
+  return dpy;
+}
+
+/* 0 when the window does not exist (like the real functions fail for an invalid handle). */
+static int valid(Window w) {
+  XWindowAttributes a;
+  if (!w || !display()) return 0;
+  x_error = 0;
+  if (!XGetWindowAttributes(dpy, w, &a)) return 0;
+  XSync(dpy, 0);
+  return !x_error;
+}
+
+static long cardinal(Window w, const char *name) {
+  Atom type; int format; unsigned long n, after; unsigned char *data = NULL; long value = -1;
+  if (XGetWindowProperty(dpy, w, XInternAtom(dpy, name, 0), 0, 1, 0, 0, &type, &format, &n, &after, &data) == 0 && data) {
+    if (n > 0) value = *(long *)data;
+    XFree(data);
+  }
+  return value;
+}
+
+void *GetForegroundWindow(void) {
+  Window w = 0; int revert;
+  if (!display()) return NULL;
+  XGetInputFocus(dpy, &w, &revert);
+  return (void *)(w > 1 ? w : 0);   /* None and PointerRoot are no window */
+}
+
+int GetWindowThreadProcessId(void *hwnd, int *pid) {
+  long owner;
+  if (!valid((Window)hwnd)) return 0;
+  owner = cardinal((Window)hwnd, "_NET_WM_PID");
+  if (pid) *pid = owner > 0 ? (int)owner : (int)getpid();
+  /* A window of another process: its process id stands for its thread. */
+  return owner > 0 && owner != getpid() ? (int)owner : (int)syscall(SYS_gettid);
+}
+
+int AttachThreadInput(int idAttach, int idAttachTo, int fAttach) {
+  (void)idAttach; (void)idAttachTo; (void)fAttach;
+  return 1;   /* one X input queue serves all threads */
+}
+
+int SetForegroundWindow(void *hwnd) {
+  Window w = (Window)hwnd;
+  if (!valid(w)) return 0;
+  XMapRaised(dpy, w);
+  XSetInputFocus(dpy, w, 2 /* RevertToParent */, 0);
+  XFlush(dpy);
+  return 1;
+}
+
+int IsIconic(void *hwnd) {
+  Window w = (Window)hwnd;
+  if (!valid(w)) return 0;
+  return cardinal(w, "WM_STATE") == 3 /* IconicState */;
+}
+
+int OpenIcon(void *hwnd) {
+  Window w = (Window)hwnd;
+  if (!valid(w)) return 0;
+  XMapRaised(dpy, w);
+  XFlush(dpy);
+  return 1;
+}
+
+int ShowWindow(void *hwnd, int cmd) {
+  Window w = (Window)hwnd; XWindowAttributes a; int was;
+  if (!valid(w)) return 0;
+  XGetWindowAttributes(dpy, w, &a);
+  was = a.map_state == 2 /* IsViewable */;
+  switch (cmd) {
+    case 0: XUnmapWindow(dpy, w); break;                                            /* SW_HIDE */
+    case 2: case 6: case 7: case 11: XIconifyWindow(dpy, w, XDefaultScreen(dpy)); break; /* minimize */
+    default: XMapRaised(dpy, w); break;                                             /* show, restore */
+  }
+  XFlush(dpy);
+  return was;
+}
+
+int SetWindowPos(void *hwnd, void *after, int x, int y, int cx, int cy, int flags) {
+  Window w = (Window)hwnd; long a = (long)after;
+  if (!valid(w)) return 0;
+  if (!(flags & 0x2) && !(flags & 0x1)) XMoveResizeWindow(dpy, w, x, y, cx, cy);
+  else if (!(flags & 0x2)) XMoveWindow(dpy, w, x, y);
+  else if (!(flags & 0x1)) XResizeWindow(dpy, w, cx, cy);
+  if (!(flags & 0x4)) { if (a == 1) XLowerWindow(dpy, w); else XRaiseWindow(dpy, w); }  /* HWND_BOTTOM / top */
+  if (flags & 0x40) XMapRaised(dpy, w);                                                  /* SWP_SHOWWINDOW */
+  if (flags & 0x80) XUnmapWindow(dpy, w);                                                /* SWP_HIDEWINDOW */
+  XFlush(dpy);
+  return 1;
+}
