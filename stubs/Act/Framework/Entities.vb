@@ -54,6 +54,7 @@ Namespace Act.Framework.MutableEntities
 
     ''' <summary>A record of one region (contact, group, company, opportunity): field values by field name.</summary>
     Public MustInherit Class MutableEntity
+        Implements Act.Shared.Collections.IData
         Private _id As Guid
         Friend ReadOnly Values As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Friend Manager As MutableEntityManager
@@ -62,7 +63,7 @@ Namespace Act.Framework.MutableEntities
             _id = Guid.NewGuid()
         End Sub
 
-        Public ReadOnly Property ID As Guid
+        Public ReadOnly Property ID As Guid Implements Act.Shared.Collections.IData.ID
             Get
                 Return _id
             End Get
@@ -252,18 +253,18 @@ Namespace Act.Framework.MutableEntities
 
     ''' <summary>An ordered list of records with tagged items and sort criteria.</summary>
     Partial Public Class MutableEntityList
+        Inherits Act.Shared.Collections.DataList(Of Act.Shared.Collections.IData)
         Implements IEnumerable
 
         Friend ReadOnly Items As New List(Of MutableEntity)
         Private ReadOnly _tagged As New TaggedItemCollection
-        Private _sort As Act.Shared.Collections.SortCriteria()
 
         Public Sub New()
         End Sub
 
         Friend Sub New(records As IEnumerable(Of MutableEntity), sort As Act.Shared.Collections.SortCriteria())
             Items.AddRange(records)
-            _sort = sort
+            SortCriteria = sort
             If sort IsNot Nothing AndAlso sort.Length > 0 AndAlso sort(0).Property IsNot Nothing Then
                 Dim d = TryCast(sort(0).Property, MutableEntityFieldDescriptor)
                 If d IsNot Nothing Then
@@ -306,14 +307,6 @@ Namespace Act.Framework.MutableEntities
             End Get
         End Property
 
-        Public Property SortCriteria As Act.Shared.Collections.SortCriteria()
-            Get
-                Return _sort
-            End Get
-            Set(value As Act.Shared.Collections.SortCriteria())
-                _sort = value
-            End Set
-        End Property
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Items.GetEnumerator()

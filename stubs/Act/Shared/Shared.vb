@@ -2,6 +2,16 @@
 ' host's grid and menu-image controls; only what the suite's parts call.
 
 Namespace Act.Shared.Collections
+    ''' <summary>A data record of a list.</summary>
+    Public Interface IData
+        ReadOnly Property ID As Guid
+    End Interface
+
+    ''' <summary>A sorted list of data records.</summary>
+    Public Class DataList(Of T As IData)
+        Public Property SortCriteria As SortCriteria()
+    End Class
+
     Public Class SortCriteria
         Public Property [Property] As Object
         Public Property Direction As System.ComponentModel.ListSortDirection
