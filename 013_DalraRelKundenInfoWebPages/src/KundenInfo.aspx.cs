@@ -668,7 +668,7 @@ namespace DalraRel.KundenInfo.Web.Pages
         sError = sError.Replace(System.Environment.NewLine, String.Empty);
         sError = sError.Replace("display:none", "display:");
 
-        Server.Transfer(oSession.AppPath + resKundenInfo.constErrorPagePath + sError, true);
+        Server.Transfer(oSession.AppPath + resKundenInfo.constErrorPagePath + HttpUtility.UrlEncode(sError), true);
       }
     }
 

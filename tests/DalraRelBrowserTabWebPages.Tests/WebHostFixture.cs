@@ -16,7 +16,9 @@ public class WebHostFixture : IDisposable
     private readonly Process m_oProcess;
     private readonly CookieContainer m_oCookies = new CookieContainer();
 
-    public WebHostFixture(params string[] tabs)
+    public WebHostFixture() : this(new string[0]) { }
+
+    protected WebHostFixture(params string[] tabs)
     {
         string root = AppDomain.CurrentDomain.BaseDirectory;
         while (!File.Exists(Path.Combine(root, "Directory.Build.props"))) root = Path.GetDirectoryName(root.TrimEnd('/'));
