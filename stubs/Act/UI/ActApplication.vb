@@ -181,6 +181,8 @@ Namespace Act.UI
 
         Private Sub OnFrameworkLogon()
             RaiseEvent Open(Me, EventArgs.Empty)
+            Text = "Act! - " & _fw.DatabaseName
+            _statusBar.Panels(0).Text = _fw.CurrentUser.Name
             _state.ResetLists()
             _uiContacts.ShowDetailView()
             RaiseEvent AfterLogon(Me, EventArgs.Empty)
@@ -247,13 +249,13 @@ Namespace Act.UI
         ''' <summary>Switches the view area to a view by class name (ContactDetailView, GroupListView, ...).</summary>
         Public Sub ChangeCurrentView(viewName As String)
             Dim v As EntityViewBase = Nothing
+            Dim created = False
             If Not _views.TryGetValue(viewName, v) Then
                 v = CreateView(viewName)
                 If v Is Nothing Then Throw New ArgumentException("Unknown view: " & viewName)
                 _views(viewName) = v
                 _viewArea.Controls.Add(v)
-                v.RefreshView()
-                RaiseEvent ViewLoaded(Me, New ViewEventArgs(v))
+                created = True
             End If
             Dim old = TryCast(_currentView, EntityDetailViewBase)
             If old IsNot Nothing Then old.SaveEdits()
@@ -265,7 +267,12 @@ Namespace Act.UI
             Next
             If _currentView IsNot v Then
                 _currentView = v
+                If created Then RaiseEvent ViewLoaded(Me, New ViewEventArgs(v))
                 RaiseEvent CurrentViewChanged(Me, EventArgs.Empty)
+                ' A detail view loads its layout when it is first shown.
+                If created AndAlso TypeOf v Is EntityDetailViewBase Then
+                    _state.LoadLayout(New Act.UI.LayoutDesigner.LayoutFileInfo(v.Region, CType([Enum].Parse(GetType(Act.UI.LayoutDesigner.LayoutType), viewName), Act.UI.LayoutDesigner.LayoutType)))
+                End If
             End If
         End Sub
 

@@ -163,7 +163,7 @@ Namespace Act.UI
             PanelDetail.SuspendLayout()
             PanelDetail.Controls.Clear() : _editors.Clear()
             Dim fields = Manager().GetMutableEntityFieldDescriptors()
-            PanelDetail.RowCount = CInt(Math.Ceiling(fields.Length / 2))
+            PanelDetail.RowCount = CInt(Math.Ceiling(fields.Length / 2)) + 1
             For Each f In fields
                 PanelDetail.Controls.Add(New System.Windows.Forms.Label With {.Text = f.DisplayName, .AutoSize = True, .Anchor = System.Windows.Forms.AnchorStyles.Left})
                 Dim tb As New System.Windows.Forms.TextBox With {.Name = f.Name, .Width = 220, .ReadOnly = f.IsReadOnly OrElse e Is Nothing}
