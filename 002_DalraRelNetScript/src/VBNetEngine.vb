@@ -38,7 +38,7 @@ Public Class VBNetEngine
            ' Matches comment lines like ' AddReference("System.Xml.Linq"), which captures
            ' System.Xml.Linq in the Reference group. Other lines are consumed by the (.*) branch.
            ' ExplicitCapture keeps the named group as the only one besides group 0.
-           sPattern = "^(\s*'\s*(AddReference\s*\(\s*(""\s*(?<Reference>[0-9A-Za-z_]+[^)]*)""\s*\,?)+\))|(.*)\s*)+"
+           sPattern = "^(\s*'\s*(AddReference\s*\(\s*(""\s*(?<Reference>[0-9A-Za-z_/]+[^)]*)""\s*\,?)+\))|(.*)\s*)+"
 
            m_oRegExReferences = New Regex(sPattern, RegexOptions.IgnoreCase Or _
                                            RegexOptions.Multiline Or _
