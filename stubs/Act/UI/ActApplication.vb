@@ -177,7 +177,10 @@ Namespace Act.UI
         Public Sub LogOn(databaseFile As String, userName As String, password As String)
             RaiseEvent BeforeLogon(Me, EventArgs.Empty)
             _fw.LogOn(databaseFile, userName, password)
+            _lastLogOn = {databaseFile, userName, password}
         End Sub
+
+        Private _lastLogOn As String()
 
         Private Sub OnFrameworkLogon()
             RaiseEvent Open(Me, EventArgs.Empty)
@@ -360,7 +363,10 @@ Namespace Act.UI
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Previous", Nothing, Sub() MoveRecord(-1), "act-ui://com.act/application/menu/contact/previous", ""))
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Next", Nothing, Sub() MoveRecord(1), "act-ui://com.act/application/menu/contact/next", ""))
             bar.ControlCollection("act-ui://com.act/application/menu/tools").AddSubItem(New Act.UI.Core.CommandBarButton("&Design Layouts...", Nothing, Sub() OpenLayoutDesigner(), "act-ui://com.act/application/menu/tools/designlayouts", ""))
-            bar.ControlCollection("act-ui://com.act/application/menu/file").AddSubItem(New Act.UI.Core.CommandBarButton("E&xit", Nothing, Sub() Close(), "act-ui://com.act/application/menu/file/exit", ""))
+            Dim fileMenu = bar.ControlCollection("act-ui://com.act/application/menu/file")
+            fileMenu.AddSubItem(New Act.UI.Core.CommandBarButton("Log &On", Nothing, Sub() If Not _fw.IsLoggedOn AndAlso _lastLogOn IsNot Nothing Then LogOn(_lastLogOn(0), _lastLogOn(1), _lastLogOn(2)), "act-ui://com.act/application/menu/file/logon", ""))
+            fileMenu.AddSubItem(New Act.UI.Core.CommandBarButton("Log O&ff", Nothing, Sub() LogOff(), "act-ui://com.act/application/menu/file/logoff", ""))
+            fileMenu.AddSubItem(New Act.UI.Core.CommandBarButton("E&xit", Nothing, Sub() Close(), "act-ui://com.act/application/menu/file/exit", ""))
         End Sub
 
         ''' <summary>Moves to the previous/next record of the current list in the current region.</summary>
