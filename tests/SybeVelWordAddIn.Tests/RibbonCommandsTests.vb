@@ -79,4 +79,16 @@ Public Class RibbonCommandsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Save_NewHostTemplate_WithoutHostRunning_ShowsTheMistakeAndDoesNotSave()
+        ' The host's service runs only while HostCommandsTests run.
+        Using s As New WordSession()
+            Dim oDoc As Word.Document = s.App.Documents.Add()
+            oDoc.Variables.Add("ACTNewTemplate", "1")
+            s.Click(s.Ribbon.ButtonActSave)
+            Assert.StartsWith("Error while executing the remoting method 'GetSaveDirectory'.", s.Messages.Single())
+            Assert.Equal(String.Empty, oDoc.Path)
+        End Using
+    End Sub
+
 End Class
