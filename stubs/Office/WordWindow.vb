@@ -6,13 +6,13 @@ Namespace Microsoft.Office.Interop.Word
         Inherits Form
 
         Private ReadOnly m_oApp As Application
-        Private ReadOnly m_oRibbon As New TabControl With {.Dock = DockStyle.Top, .Height = 90}
+        Private ReadOnly m_oRibbon As New TabControl With {.Dock = DockStyle.Top, .Height = 110}
         Private ReadOnly m_oText As New TextBox With {.Dock = DockStyle.Fill, .Multiline = True, .ScrollBars = ScrollBars.Vertical}
 
         Friend Sub New(ByVal app As Application)
             m_oApp = app
             Name = "OpusApp"
-            Size = New Size(720, 480)
+            Size = New Size(760, 480)
             Controls.Add(m_oText)
             Controls.Add(m_oRibbon)
             AddHandler m_oText.TextChanged, Sub() If m_oApp.ActiveDocument IsNot Nothing Then m_oApp.ActiveDocument.Content.Text = m_oText.Text
@@ -25,8 +25,8 @@ Namespace Microsoft.Office.Interop.Word
                 Dim oPage As New TabPage(oTab.Label) With {.Name = oTab.Name}
                 Dim oGroups As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
                 For Each oGroup As Tools.Ribbon.RibbonGroup In oTab.Groups
-                    Dim oBox As New GroupBox With {.Text = oGroup.Label, .Name = oGroup.Name, .AutoSize = True}
-                    Dim oItems As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True}
+                    Dim oBox As New GroupBox With {.Text = oGroup.Label, .Name = oGroup.Name, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
+                    Dim oItems As New FlowLayoutPanel With {.Location = New Point(6, 18), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
                     For Each oButton As Tools.Ribbon.RibbonButton In oGroup.Items.OfType(Of Tools.Ribbon.RibbonButton)()
                         Dim oRibbonButton As Tools.Ribbon.RibbonButton = oButton
                         Dim oControl As New Button With {.Text = oButton.Label, .Name = oButton.Name, .AutoSize = True,
