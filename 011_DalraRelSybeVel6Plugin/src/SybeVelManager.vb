@@ -174,6 +174,7 @@ Public Class SybeVelManager
     Public Overloads Sub OnLoad(ByVal oApp As Act.UI.ActApplication) Implements Act.UI.IPlugin.OnLoad
         Try
             Me.oActApp = oApp
+            ActGlobal.setACTVersion(oApp)
 
             Try
                 ' A failure here is only recorded in oErrorManager and no message is shown. Later
@@ -625,7 +626,7 @@ Public Class SybeVelManager
     ''' <summary>
     ''' Die licenz überprüfen.
     ''' </summary>
-    Private Sub oActApp_Open(ByVal sender As Object, ByVal e As System.EventArgs) Handles oActApp.AfterLogon
+    Private Sub oActApp_Open(ByVal sender As Object, ByVal e As System.EventArgs) Handles oActApp.Open
         Try
             _Registration.checkRegistrierung()
             ' Before logon the managers are Nothing and checkRegMode would fail on them, so only

@@ -27,5 +27,29 @@ Namespace AutoNum
                 Return CType(ResourceManager.GetObject("IconAutoNum", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
+
+        Friend Shared ReadOnly Property msgNoCurrentRecord() As String
+            Get
+                Return ResourceManager.GetString("msgNoCurrentRecord", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property msgUnknownField() As String
+            Get
+                Return ResourceManager.GetString("msgUnknownField", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property msgValueTooLong() As String
+            Get
+                Return ResourceManager.GetString("msgValueTooLong", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property msgOverwriteValue() As String
+            Get
+                Return ResourceManager.GetString("msgOverwriteValue", resourceCulture)
+            End Get
+        End Property
     End Class
 End Namespace

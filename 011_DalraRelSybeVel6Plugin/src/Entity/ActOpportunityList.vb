@@ -79,7 +79,7 @@ Namespace Entity
                 'ErrorManager
                 Try
                     If oErrorManager Is Nothing Then
-                        oErrorManager = New [Shared].ErrorManager("Class: " & Me.GetType.FullName)
+                        oErrorManager = New ErrorManager("Class: " & Me.GetType.FullName)
                     End If
                 Catch ex As Exception
                 End Try

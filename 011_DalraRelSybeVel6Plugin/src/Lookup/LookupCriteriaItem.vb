@@ -3,13 +3,13 @@ Namespace Lookup
     ''' One criterion of a lookup: field, operator and value.
     ''' </summary>
     Public Class LookupCriteriaItem
-        Public Sub New(ByVal Field As Fields.ActField, ByVal LookupOperator As Act.Framework.Lookups.OperatorEnum, ByVal SearchString As String)
+        Public Sub New(ByVal Field As Fields.ActField, ByVal LookupOperator As Act.Framework.Lookups.OperatorEnum, ByVal Value As String)
             Me.Field = Field
-            Me.LookupOperator = LookupOperator
-            Me.SearchString = SearchString
+            Me.[Operator] = LookupOperator
+            Me.Value = Value
         End Sub
         Public Property Field As Fields.ActField
-        Public Property LookupOperator As Act.Framework.Lookups.OperatorEnum
-        Public Property SearchString As String
+        Public Property [Operator] As Act.Framework.Lookups.OperatorEnum
+        Public Property Value As String
     End Class
 End Namespace

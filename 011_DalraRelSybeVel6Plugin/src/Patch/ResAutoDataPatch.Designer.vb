@@ -27,5 +27,11 @@ Namespace Patch
                 Return ResourceManager.GetString("msgAreYouSureToDeleteTheAutoDataPatch", resourceCulture)
             End Get
         End Property
+
+        Friend Shared ReadOnly Property msgUnableToLoadX() As String
+            Get
+                Return ResourceManager.GetString("msgUnableToLoadX", resourceCulture)
+            End Get
+        End Property
     End Class
 End Namespace

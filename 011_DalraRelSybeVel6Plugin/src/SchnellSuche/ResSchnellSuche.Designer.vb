@@ -27,5 +27,17 @@ Namespace SchnellSuche
                 Return CType(ResourceManager.GetObject("IconSchnellSuche", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
+
+        Friend Shared ReadOnly Property msgNoSearchText() As String
+            Get
+                Return ResourceManager.GetString("msgNoSearchText", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property msgNoFields() As String
+            Get
+                Return ResourceManager.GetString("msgNoFields", resourceCulture)
+            End Get
+        End Property
     End Class
 End Namespace

@@ -364,13 +364,13 @@ CleanUp:
     End Function
 
     Private Function TrySQLConnection() As Boolean
-        Dim oSQLConnection As ACTSQLConnection
+        Dim oSQLConnection As Patch.ACTDB.ACTSQLConnection
         Dim sDatabaseName As String
 
         TrySQLConnection = False
         sDatabaseName = ResMSGeoDat.ConstDatabaseNameMSGeoDat
         Try
-            oSQLConnection = New ACTSQLConnection(Nothing)
+            oSQLConnection = New Patch.ACTDB.ACTSQLConnection(Nothing)
             oSQLConnection.Connect(m_oACT.ActFramework.CurrentHost, sDatabaseName)
             ' Connect reports failure through HasAnError instead of throwing.
             If oSQLConnection.HasAnError Then
