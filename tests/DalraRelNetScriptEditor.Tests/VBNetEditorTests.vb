@@ -181,7 +181,7 @@ Public Class VBNetEditorTests
 
         Assert.StartsWith(String.Format("' AddReference(""{0}"")", sDll), oEditor.GetCustomCode())
         oEditor.DoCmdRunScript()
-        Assert.True(oEditor.TextBoxOutput.Text = "&lt;World&gt;", oEditor.TextBoxOutput.Text & oEditor.GetCustomCode())
+        Assert.Equal("&lt;World&gt;", oEditor.TextBoxOutput.Text)
     End Sub
 
     <Fact>
