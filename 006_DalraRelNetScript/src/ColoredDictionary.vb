@@ -52,8 +52,11 @@ Public Class ColoredDictionary
         End Get
     End Property
 
+    ''' <summary>
+    ''' A value given twice keeps the last description.
+    ''' </summary>
     Public Sub Add(ByVal Value As String, ByVal Description As String)
-        m_oDictionary.Add(Value, Description)
+        m_oDictionary(Value) = Description
     End Sub
 
 End Class
