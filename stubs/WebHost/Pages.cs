@@ -43,7 +43,7 @@ namespace WebHost
         private static void SaveTabs(ACTSessionManager session)
         {
             var fw = session.Framework;
-            var prefs = new PrefManagerDB(fw);
+            var prefs = new PrefManagerDB(ref fw);
             foreach (var region in Host.Tabs.Select(t => t.Split('|')).GroupBy(t => t[0]))
             {
                 var actRegion = (ActGlobal.ActRegion)Enum.Parse(typeof(ActGlobal.ActRegion), region.Key, true);
