@@ -22,7 +22,8 @@ Namespace Microsoft.Office.Interop.Word
         ''' <summary>Raised before a document is saved; an add-in may cancel the save.</summary>
         Public Event DocumentBeforeSave(ByVal Doc As Document, ByRef SaveAsUI As Boolean, ByRef Cancel As Boolean)
 
-        Friend Function BeforeSave(ByVal doc As Document, ByVal saveAsUI As Boolean) As Boolean
+        ''' <summary>False when an add-in cancelled the save; an add-in may also ask for the Save-As dialog.</summary>
+        Friend Function BeforeSave(ByVal doc As Document, ByRef saveAsUI As Boolean) As Boolean
             Dim bCancel As Boolean = False
             RaiseEvent DocumentBeforeSave(doc, saveAsUI, bCancel)
             Return Not bCancel
@@ -65,6 +66,10 @@ Namespace Microsoft.Office.Interop.Word
         ''' <summary>Word's Save-As dialog for the document; saves it where the user says.</summary>
         Public Function ShowSaveAsDialog(ByVal doc As Document) As Boolean
             If Not BeforeSave(doc, True) Then Return False
+            Return RunSaveAsDialog(doc)
+        End Function
+
+        Friend Function RunSaveAsDialog(ByVal doc As Document) As Boolean
             Using oDialog As New SaveAsDialog(Me, doc)
                 If oDialog.ShowDialog(Window) <> DialogResult.OK Then Return False
                 doc.SaveAs2(oDialog.FileName)
@@ -160,11 +165,13 @@ Namespace Microsoft.Office.Interop.Word
         Public ReadOnly Property Variables As New Variables
         Public ReadOnly Property Content As Range
 
-        ''' <summary>Saves in place; a never saved document asks for a name in the Save-As dialog.</summary>
+        ''' <summary>Saves in place; a never saved document (or one an add-in asks it for) goes through the Save-As dialog.</summary>
         Public Sub Save()
-            If Path = String.Empty Then
-                m_oApp.ShowSaveAsDialog(Me)
-            ElseIf m_oApp.BeforeSave(Me, False) Then
+            Dim bSaveAsUI As Boolean = (Path = String.Empty)
+            If Not m_oApp.BeforeSave(Me, bSaveAsUI) Then Return
+            If bSaveAsUI Then
+                m_oApp.RunSaveAsDialog(Me)
+            Else
                 SaveAs2(FullName)
             End If
         End Sub

@@ -54,7 +54,7 @@ Public Class RibbonCommandsTests
             Assert.Contains("SybeVel Word Add-In Version 1.0.0.0", sInfo)
             Assert.Contains("Copyright © SybeVel 2026 by SybeVel", sInfo)
             Assert.Contains("COM-AddIns: 1", sInfo)
-            Assert.Contains(WordSession.HostAddInProgId, sInfo)
+            Assert.Contains(WordExample.WordExample.HostAddInProgId, sInfo)
             Assert.Contains("ActiveDocument.FullName: Document1", sInfo)
             Assert.Contains("ACTTemplate: 42", sInfo)
         End Using
@@ -88,6 +88,47 @@ Public Class RibbonCommandsTests
             s.Click(s.Ribbon.ButtonActSave)
             Assert.StartsWith("Error while executing the remoting method 'GetSaveDirectory'.", s.Messages.Single())
             Assert.Equal(String.Empty, oDoc.Path)
+        End Using
+    End Sub
+
+    Private Shared Function ExistingHostTemplate(ByVal s As WordSession) As Word.Document
+        Dim oDoc As Word.Document = s.App.Documents.Add()
+        oDoc.Variables.Add("ACTTemplate", "1")
+        oDoc.SaveAs2(IO.Path.Combine(s.Folder, "Offer.dotx"))
+        oDoc.Content.Text = "changed"
+        Return oDoc
+    End Function
+
+    <Fact>
+    Public Sub Save_ExistingHostTemplate_TheAddInSavesItThroughTheHostsSaveAsDialog()
+        Using s As New WordSession()
+            Dim oDoc As Word.Document = ExistingHostTemplate(s)
+            ' The user leaves the dialog to the add-in.
+            s.Click(s.Ribbon.ButtonActSave, Function(f) False)
+            Assert.Empty(s.Messages)
+            Assert.True(oDoc.Saved)
+            Assert.Contains("changed", IO.File.ReadAllText(oDoc.FullName))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveAs_ExistingHostTemplate_TypesFolderAndNameAndLeavesTheSaveToTheUser()
+        Using s As New WordSession()
+            Dim oDoc As Word.Document = ExistingHostTemplate(s)
+            Dim iStep As Integer = 0
+            ' The user watches the add-in type the folder, clear the name box and type the name, then saves.
+            s.Click(s.Ribbon.ButtonActSaveAs,
+                    Function(f)
+                        Dim sText As String = f.Controls("Edit").Text
+                        If iStep = 0 AndAlso sText.Contains(IO.Path.DirectorySeparatorChar) Then iStep = 1
+                        If iStep = 1 AndAlso sText = String.Empty Then iStep = 2
+                        If iStep <> 2 OrElse sText <> "Offer.dotx" Then Return False
+                        WordSession.PressAccept(f)
+                        Return True
+                    End Function)
+            Assert.Empty(s.Messages)
+            Assert.True(oDoc.Saved)
+            Assert.Contains("changed", IO.File.ReadAllText(IO.Path.Combine(s.Folder, "Offer.dotx")))
         End Using
     End Sub
 

@@ -9,17 +9,13 @@ Imports Word = Microsoft.Office.Interop.Word
 Friend Class WordSession
     Implements IDisposable
 
-    Public Const HostAddInProgId As String = "Act.Office.Addin.Word23"
     Public ReadOnly App As New Word.Application
     Public ReadOnly Ribbon As SybeVel.Word.AddIn.RibbonAddIns
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "p007-" & Guid.NewGuid().ToString("N"))).FullName
 
     Public Sub New(Optional ByVal hostAddIn As Boolean = True)
-        If hostAddIn Then
-            App.COMAddIns.Add(HostAddInProgId, "The host's Word add-in")
-            App.SaveAsDialogCaption = "Act! - Speichern unter"
-        End If
+        If hostAddIn Then WordExample.WordExample.LoadHostAddIn(App)
         App.Visible = True
         Dim oAddIn As New SybeVel.Word.AddIn.AOWAddIn(New Microsoft.Office.Tools.Word.Factory, App)
         Ribbon = CType(oAddIn.GetRibbons().Single(), SybeVel.Word.AddIn.RibbonAddIns)

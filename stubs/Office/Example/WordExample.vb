@@ -5,9 +5,10 @@
 '   --host-addin  Word has the host's Word add-in loaded (its ProgId in COMAddIns, its Save-As dialog)
 '   --new         a new, never saved document (the default)
 '   --var         adds a document variable to the document, as the host does for its templates
-Module WordExample
+Public Module WordExample
 
-    Private Const HostAddInProgId As String = "Act.Office.Addin.Word23"
+    Public Const HostAddInProgId As String = "Act.Office.Addin.Word23"
+    Public Const HostTemplateVariable As String = "ACTTemplate"
 
     <STAThread()>
     Sub Main(ByVal args() As String)
@@ -29,8 +30,7 @@ Module WordExample
         While i < args.Length
             Select Case args(i)
                 Case "--host-addin"
-                    oApp.COMAddIns.Add(HostAddInProgId, "The host's Word add-in")
-                    oApp.SaveAsDialogCaption = "Act! - Speichern unter"
+                    LoadHostAddIn(oApp)
                 Case "--new"
                     oApp.Documents.Add()
                 Case "--var"
@@ -61,6 +61,17 @@ Module WordExample
         For Each oRibbon As Microsoft.Office.Tools.Ribbon.RibbonBase In oRibbons
             oRibbon.PerformClose()
         Next
+    End Sub
+
+    ''' <summary>The host's Word add-in (stand-in): listed in COMAddIns, and it saves the host's
+    ''' documents (those with its template variable) through its own Save-As dialog.</summary>
+    Public Sub LoadHostAddIn(ByVal oApp As Microsoft.Office.Interop.Word.Application)
+        oApp.COMAddIns.Add(HostAddInProgId, "The host's Word add-in")
+        oApp.SaveAsDialogCaption = "Act! - Speichern unter"
+        AddHandler oApp.DocumentBeforeSave,
+            Sub(ByVal oDoc As Microsoft.Office.Interop.Word.Document, ByRef bSaveAsUI As Boolean, ByRef bCancel As Boolean)
+                If oDoc.Variables.Cast(Of Microsoft.Office.Interop.Word.Variable)().Any(Function(v) v.Name = HostTemplateVariable) Then bSaveAsUI = True
+            End Sub
     End Sub
 
 End Module
