@@ -38,7 +38,6 @@ Public Class ErrorManager
         If CurrentException IsNot Nothing Then
             m_sErrorMessage += " " + CurrentException.Message
         End If
-        LogMessage("Error: {0}", m_sErrorMessage)
     End Sub
 
     Public Sub ClearError()
