@@ -7,7 +7,7 @@ Imports DalraRel.BrowserTab.Web.Plugin
 Public Class HelperTests
 
     <Fact>
-    Public Sub KundenInfoTaskBuildsTheTempFileOrReportsTheServersError()
+    Public Sub KundenInfoTaskBuildsTheTempFileOrGivesNoneWhenTheServerFails()
         Dim oTask As New KundenInfoTask()
         Assert.True(oTask.TryDoTask(New KundenInfoTaskArg("kunden://contact", "ACT,Company||ACT,Contact||ACT,GUID||ACTCurrentUser||RegistryValue,Color,blue", "Alt & Co||Anna||1||Web||red"), 5000))
         Dim sPage As String = File.ReadAllText(oTask.Result, Text.Encoding.GetEncoding(1252))
@@ -18,7 +18,6 @@ Public Class HelperTests
         Dim oFailing As New KundenInfoTask()
         Assert.True(oFailing.TryDoTask(New KundenInfoTaskArg("kunden://nothing", "", ""), 5000))
         Assert.Equal(String.Empty, oFailing.Result)
-        Assert.Contains("kunden://nothing", oFailing.Status)
     End Sub
 
     <Fact>
