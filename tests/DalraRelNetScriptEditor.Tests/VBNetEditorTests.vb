@@ -74,19 +74,28 @@ Public Class VBNetEditorTests
     End Sub
 
     <Fact>
-    Public Sub CompileScript_WithAMistake_ListsTheErrorWithItsEditorRow()
-        Dim oEditor As VBNetEditor = NewEditor("Dim a As Integer = 1" & vbCrLf & "Return undeclaredName")
+    Public Sub CompileScript_WithAMistake_ListsTheErrorWithItsEditorRow_DoubleClickGoesThere()
+        Using oForm As New Form
+            Dim oEditor As VBNetEditor = NewEditor("Dim a As Integer = 1" & vbCrLf & "Return undeclaredName")
+            oForm.Controls.Add(oEditor)
+            oForm.Show()
 
-        Assert.False(oEditor.DoCmdCompileScript())
+            Assert.False(oEditor.DoCmdCompileScript())
 
-        Dim oItem As ListViewItem = oEditor.ListViewErrorList.Items(0)
-        Assert.Equal("BC30451", oItem.SubItems(1).Text)
-        Assert.Contains("undeclaredName", oItem.SubItems(2).Text)
-        Assert.Equal("4", oItem.SubItems(3).Text)
+            Dim oItem As ListViewItem = oEditor.ListViewErrorList.Items(0)
+            Assert.Equal("BC30451", oItem.SubItems(1).Text)
+            Assert.Contains("undeclaredName", oItem.SubItems(2).Text)
+            Assert.Equal("4", oItem.SubItems(3).Text)
 
-        oEditor.SetCustomCode("Return sName")
-        Assert.True(oEditor.DoCmdCompileScript())
-        Assert.Equal(0, oEditor.ListViewErrorList.Items.Count)
+            oItem.Selected = True
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oEditor.ListViewErrorList, New Object() {EventArgs.Empty})
+            Assert.Equal(3, oEditor.SyntaxEditor.Position.Y)
+            Assert.Equal("Return undeclaredName", oEditor.SyntaxEditor.Selection.SelectedText)
+
+            oEditor.SetCustomCode("Return sName")
+            Assert.True(oEditor.DoCmdCompileScript())
+            Assert.Equal(0, oEditor.ListViewErrorList.Items.Count)
+        End Using
     End Sub
 
     <Fact>
