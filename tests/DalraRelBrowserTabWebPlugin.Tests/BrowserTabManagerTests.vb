@@ -25,6 +25,7 @@ Public Class BrowserTabManagerTests
             Path.Combine(sRoot, "stubs/WebHost/bin/Debug/WebHost.exe"), iPort, Path.Combine(sTemp, "db.xml"))) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         oStart.EnvironmentVariables("MONO_MANAGED_WATCHER") = "disabled"
         oStart.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(sTemp, "registry")
+        oStart.EnvironmentVariables("TMPDIR") = sTemp
         Dim oHost As Process = Process.Start(oStart)
         Try
             Dim oLine = oHost.StandardOutput.ReadLineAsync()
