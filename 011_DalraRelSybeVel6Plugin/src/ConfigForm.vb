@@ -260,19 +260,20 @@ Public Class ConfigForm
     ''' controls (name, tooltip, description, command bar, menu, index, separator, shortcut,
     ''' global storage, needed role); AutoNum and AutoData add their own.
     ''' </summary>
-    Friend Sub applyDialog(ByVal oDialog As Object, ByVal oItem As IMenuItemPlugin)
-        oItem.Name = oDialog.txtName.Text
-        oItem.Tooltip = oDialog.txtTooltip.Text
-        oItem.Description = oDialog.txtDescription.Text
-        Dim oBar As ComboItem = TryCast(oDialog.cbCommandBar.SelectedItem, ComboItem)
+    Friend Sub applyDialog(ByVal oDialog As Form, ByVal oItem As IMenuItemPlugin)
+        oItem.Name = findControl(Of TextBox)(oDialog, "txtName").Text
+        oItem.Tooltip = findControl(Of TextBox)(oDialog, "txtTooltip").Text
+        oItem.Description = findControl(Of TextBox)(oDialog, "txtDescription").Text
+        Dim oBar As ComboItem = TryCast(findControl(Of ComboBox)(oDialog, "cbCommandBar").SelectedItem, ComboItem)
         oItem.CommandBar = If(oBar Is Nothing, ACTApp.Explorer.CONNECTED_MENUBAR, oBar.Value)
-        Dim oMenu As ComboItem = TryCast(oDialog.cbMenu.SelectedItem, ComboItem)
+        Dim oMenu As ComboItem = TryCast(findControl(Of ComboBox)(oDialog, "cbMenu").SelectedItem, ComboItem)
         If oMenu IsNot Nothing Then oItem.Menu = oMenu.Value
-        oItem.Index = CInt(oDialog.numIndex.Value)
-        oItem.Separator = oDialog.chkSeparator.Checked
-        oItem.Shortcut = oDialog.oShortcutKey
-        oItem.GlobalPref = oDialog.chkGlobalPref.Checked
-        If oDialog.cbNeededRole.SelectedIndex >= 0 Then oItem.NeededRole = oDialog.cbNeededRole.SelectedIndex
+        oItem.Index = CInt(findControl(Of NumericUpDown)(oDialog, "numIndex").Value)
+        oItem.Separator = findControl(Of CheckBox)(oDialog, "chkSeparator").Checked
+        oItem.Shortcut = CObj(oDialog).oShortcutKey
+        oItem.GlobalPref = findControl(Of CheckBox)(oDialog, "chkGlobalPref").Checked
+        Dim lRole As Integer = findControl(Of ComboBox)(oDialog, "cbNeededRole").SelectedIndex
+        If lRole >= 0 Then oItem.NeededRole = lRole
         If TypeOf oItem Is MenuItemAutoNum Then
             Dim oAutoNum As MenuItemAutoNum = CType(oItem, MenuItemAutoNum)
             Dim oDlg As ConfigMenuItemAutoNum = CType(oDialog, ConfigMenuItemAutoNum)
@@ -294,6 +295,13 @@ Public Class ConfigForm
             CType(oItem, MenuItemAutoData).IconName = oDlg.lbIcon.Text
         End If
     End Sub
+
+    ''' <summary>
+    ''' A control of the dialog by its name (the item dialogs name their common controls alike).
+    ''' </summary>
+    Private Shared Function findControl(Of T As Control)(ByVal oDialog As Form, ByVal sName As String) As T
+        Return CType(oDialog.Controls.Find(sName, True)(0), T)
+    End Function
 
     Private Sub addBrowserTab(ByVal eRegion As ActGlobal.ActRegion)
         Try

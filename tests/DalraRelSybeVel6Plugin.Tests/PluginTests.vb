@@ -1,0 +1,86 @@
+Imports DalraRel.SybeVel6.Plugin
+
+Public Class PluginTests
+
+    ''' <summary>
+    ''' Load: the host start loads 011; logon activates it. Without a licence (the licence
+    ''' stand-in refuses) only the Help menu's Info item is there, not the Tools menu's settings;
+    ''' logoff removes the plug-in's items again.
+    ''' </summary>
+    <Fact>
+    Public Sub HostLoadsPlugin_LogonShowsInfoOnly_LogoffRemovesItems()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oInfo As Act.UI.Core.CommandBarControl = h.FindCommand(ResSybeVel.URN_SybeVel_Info)
+            Assert.NotNull(oInfo)
+            Assert.Contains(oInfo, h.FindCommand(MenuItems.ResMenuItems.MenuHelp).SubItems)
+            Assert.Null(h.FindCommand(ResSybeVel.URN_SybeVel_Config))
+            Assert.Equal(RegistrationMode.Blocked, h.Manager.Registration.RegistrierungsModus)
+
+            h.App.LogOff()
+            Assert.Null(h.FindCommand(ResSybeVel.URN_SybeVel_Info))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Info: the Help menu item opens the Info dialog with the licence state; its register button
+    ''' starts the registration, which the stand-in refuses, so the dialog comes back unregistered
+    ''' and the settings stay off.
+    ''' </summary>
+    <Fact>
+    Public Sub InfoShowsLicenceRefused_RegisterIsRefused()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim lStates As New List(Of String)
+            h.OnDialog = Function(f)
+                             Dim oInfo As InfoForm = TryCast(f, InfoForm)
+                             If oInfo Is Nothing Then Return True
+                             lStates.Add(String.Join("|", oInfo.lvRegistrierung.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text)))
+                             ' First time the register button, then OK.
+                             If lStates.Count = 1 Then
+                                 Assert.True(oInfo.cmdReg.Enabled)
+                                 oInfo.cmdReg.PerformClick()
+                             Else
+                                 oInfo.cmdOK.PerformClick()
+                             End If
+                             Return False
+                         End Function
+            h.FindCommand(ResSybeVel.URN_SybeVel_Info).PerformClick()
+
+            Assert.Equal(New String() {"Nicht registriert", "Nicht registriert"}, lStates.ToArray())
+            Assert.Null(h.FindCommand(ResSybeVel.URN_SybeVel_Config))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Settings: an AutoNum item added in the Settings window is stored in the host's user
+    ''' preferences and is there again after the host is restarted on the same database.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsItemAddedIsBackAfterRestart()
+        Using h As New TestHost()
+            h.LogOn()
+            h.ActivateMenuItems()
+            Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+                Dim oDialog As ConfigMenuItemAutoNum = CType(oConfig.createDialog(MenuItemManager.enmMenuFunction.AutoNum), ConfigMenuItemAutoNum)
+                oDialog.txtName.Text = "Kundennummer vergeben"
+                oDialog.txtPrefix.Text = "K-"
+                oDialog.nNumLength.Value = 5
+                oConfig.addMenuItem(MenuItemManager.enmMenuFunction.AutoNum, oDialog)
+            End Using
+            h.Quit()
+
+            h.Start()
+            h.LogOn()
+            h.ActivateMenuItems()
+            Using lv As New ListView
+                h.Manager.fillConfigListView(lv)
+                Dim oItem As MenuItemAutoNum = lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Tag).OfType(Of MenuItemAutoNum).Single()
+                Assert.Equal("Kundennummer vergeben", oItem.Name)
+                Assert.Equal("K-", oItem.Prefix)
+                Assert.Equal(5, oItem.NumLength)
+            End Using
+        End Using
+    End Sub
+
+End Class
