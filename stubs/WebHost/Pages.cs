@@ -37,7 +37,8 @@ namespace WebHost
         }
 
         /// <summary>
-        /// What the desktop plug-in's BrowserTab settings would have stored: each "--tab Region|Name|URL" becomes a tab
+        /// What the desktop plug-in's BrowserTab settings would have stored: each "--tab Region|Name|URL[|NeededRole[|Enabled]]"
+        /// becomes a tab
         /// (IDs 1, 2, ... per region) saved through 011's BrowserTabItem, and the region's ID list.
         /// </summary>
         private static void SaveTabs(ACTSessionManager session)
@@ -50,7 +51,8 @@ namespace WebHost
                 int id = 0;
                 foreach (string[] tab in region)
                 {
-                    var item = new BrowserTabItem(fw) { ActRegion = (int)actRegion, ID = ++id, Name = tab[1], URL = tab[2], Enabled = true };
+                    var item = new BrowserTabItem(fw) { ActRegion = (int)actRegion, ID = ++id, Name = tab[1], URL = tab[2], Enabled = tab.Length < 5 || bool.Parse(tab[4]) };
+                    if (tab.Length > 3) item.NeededRole = int.Parse(tab[3]);
                     item.savePref(PrefManagerDB.SaveMode.SaveStandard, PrefOptionAttribute.SyncType.ALL_DATA);
                 }
                 string path = actRegion == ActGlobal.ActRegion.Company ? ResBrowserTab.constPrevPathBrowserTabCompany

@@ -16,7 +16,7 @@ namespace WebHost
     {
         public const string VirtualDir = "/APFW";
 
-        /// <summary>Usage: WebHost.exe [--port N] [--db file] [--user name] [--password pw] [--tab Region|Name|URL]...;
+        /// <summary>Usage: WebHost.exe [--port N] [--db file] [--user name] [--password pw] [--tab Region|Name|URL[|NeededRole[|Enabled]]]...;
         /// prints the base URL and serves until killed.</summary>
         public static int Main(string[] args)
         {

@@ -4,24 +4,25 @@ Imports System.Text.RegularExpressions
 Imports DalraRel.BrowserTab.Web.Plugin
 
 ' 005's Init as the web host stand-in runs it for a new web session (over HTTP on 127.0.0.1), with two contact tabs
-' in the user's preferences; the licence stand-in refuses.
+' in the user's preferences (and a disabled one and one for managers, which a standard user doesn't see); the licence
+' stand-in refuses.
 Public Class BrowserTabManagerTests
 
     <Fact>
-    Public Sub InitGivesEachTabOnceAndLeadsToTheLicenceTextWhenUnregistered()
+    Public Sub InitGivesEachAllowedTabOnceAndLeadsToTheLicenceTextWhenUnregistered()
         Dim sTemp As String = Path.Combine(Path.GetTempPath(), "webhost-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sTemp)
         Dim sRoot As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(sRoot, "Directory.Build.props"))
             sRoot = Path.GetDirectoryName(sRoot.TrimEnd("/"c))
         Loop
-        File.WriteAllText(Path.Combine(sTemp, "db.xml"), "<Database name=""WebTest""><User id=""33333333-3333-3333-3333-333333333333"" name=""Web"" role=""Administrator"" password="""" />" &
+        File.WriteAllText(Path.Combine(sTemp, "db.xml"), "<Database name=""WebTest""><User id=""33333333-3333-3333-3333-333333333333"" name=""Web"" role=""Standard"" password="""" />" &
             "<Region name=""Contact""><Field name=""COMPANYNAME"" display=""Company"" /><Record id=""11111111-1111-1111-1111-111111111111""><V f=""COMPANYNAME"">Alt</V></Record></Region></Database>")
         Dim oListener As New Sockets.TcpListener(IPAddress.Loopback, 0)
         oListener.Start()
         Dim iPort As Integer = CType(oListener.LocalEndpoint, IPEndPoint).Port
         oListener.Stop()
-        Dim oStart As New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --db ""{2}"" --user Web --tab ""Contact|News|http://127.0.0.1:9/n"" --tab ""Contact|Maps|http://127.0.0.1:9/m""",
+        Dim oStart As New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --db ""{2}"" --user Web --tab ""Contact|News|http://127.0.0.1:9/n"" --tab ""Contact|Maps|http://127.0.0.1:9/m"" --tab ""Contact|Off|http://127.0.0.1:9/o|4|false"" --tab ""Contact|Boss|http://127.0.0.1:9/b|1""",
             Path.Combine(sRoot, "stubs/WebHost/bin/Debug/WebHost.exe"), iPort, Path.Combine(sTemp, "db.xml"))) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         oStart.EnvironmentVariables("MONO_MANAGED_WATCHER") = "disabled"
         oStart.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(sTemp, "registry")
