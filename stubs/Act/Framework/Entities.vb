@@ -246,6 +246,22 @@ Namespace Act.Framework.MutableEntities
             Return value
         End Function
 
+        ''' <summary>A value read from the database file (written invariant).</summary>
+        Friend Function FromStore(text As String) As Object
+            Dim t = PropertyType
+            If t Is GetType(String) OrElse text = "" Then Return Convert(text)
+            If t Is GetType(Nullable(Of DateTime)) Then Return DateTime.Parse(text, Globalization.CultureInfo.InvariantCulture)
+            If t Is GetType(Byte()) Then Return System.Convert.FromBase64String(text)
+            Return System.Convert.ChangeType(text, t, Globalization.CultureInfo.InvariantCulture)
+        End Function
+
+        ''' <summary>A value as written to the database file (invariant).</summary>
+        Friend Shared Function ToStore(value As Object) As String
+            If TypeOf value Is DateTime Then Return CDate(value).ToString("s")
+            If TypeOf value Is Byte() Then Return System.Convert.ToBase64String(DirectCast(value, Byte()))
+            Return System.Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)
+        End Function
+
         Public Overrides Function ToString() As String
             Return _displayName
         End Function

@@ -59,7 +59,7 @@ Namespace Act.Framework
                     e.SetID(New Guid(Att(rec, "id")))
                     For Each v In rec.Elements("V")
                         Dim d = m.GetMutableEntityFieldDescriptor(Att(v, "f"), False)
-                        If d IsNot Nothing Then e.Values(d.Name) = d.Convert(v.Value) Else e.Values(Att(v, "f")) = v.Value
+                        If d IsNot Nothing Then e.Values(d.Name) = d.FromStore(v.Value) Else e.Values(Att(v, "f")) = v.Value
                     Next
                     m.Records.Add(e)
                 Next
@@ -102,14 +102,33 @@ Namespace Act.Framework
             End Select
         End Function
 
+        ''' <summary>A preference value back from its type name and text (as PrefEncode wrote them).</summary>
         Private Shared Function PrefDecode(type As String, text As String) As Object
+            Dim inv = Globalization.CultureInfo.InvariantCulture
             Select Case type
-                Case "Int32" : Return CInt(text)
-                Case "Boolean" : Return CBool(text)
                 Case "Char[]" : Return text.ToCharArray()
+                Case "Byte[]" : Return Convert.FromBase64String(text)
                 Case "Guid" : Return New Guid(text)
-                Case Else : Return text
+                Case "DateTime" : Return DateTime.Parse(text, inv, Globalization.DateTimeStyles.RoundtripKind)
             End Select
+            If type.StartsWith("enum:") Then
+                Dim name = type.Substring(5)
+                Dim t = AppDomain.CurrentDomain.GetAssemblies().Select(Function(a) a.GetType(name, False)).FirstOrDefault(Function(x) x IsNot Nothing)
+                Return If(t Is Nothing, CObj(CLng(text)), [Enum].ToObject(t, CLng(text)))
+            End If
+            Dim prim = System.Type.GetType("System." & type, False)
+            If prim Is Nothing OrElse prim Is GetType(String) Then Return text
+            Return Convert.ChangeType(text, prim, inv)
+        End Function
+
+        ''' <summary>Type name and text of a preference value for the database file.</summary>
+        Private Shared Function PrefEncode(v As Object) As String()
+            Dim inv = Globalization.CultureInfo.InvariantCulture
+            If TypeOf v Is Char() Then Return {"Char[]", New String(DirectCast(v, Char()))}
+            If TypeOf v Is Byte() Then Return {"Byte[]", Convert.ToBase64String(DirectCast(v, Byte()))}
+            If TypeOf v Is DateTime Then Return {"DateTime", CDate(v).ToString("o", inv)}
+            If TypeOf v Is [Enum] Then Return {"enum:" & v.GetType().FullName, Convert.ToInt64(v, inv).ToString(inv)}
+            Return {v.GetType().Name, Convert.ToString(v, inv)}
         End Function
 
         ''' <summary>Writes everything back to the sample database file.</summary>
@@ -128,7 +147,7 @@ Namespace Act.Framework
                 For Each e In m.Records
                     Dim rec As New XElement("Record", New XAttribute("id", e.ID))
                     For Each kv In e.Values
-                        If kv.Value IsNot Nothing Then rec.Add(New XElement("V", New XAttribute("f", kv.Key), If(TypeOf kv.Value Is DateTime, CDate(kv.Value).ToString("s"), kv.Value.ToString())))
+                        If kv.Value IsNot Nothing Then rec.Add(New XElement("V", New XAttribute("f", kv.Key), MutableEntityFieldDescriptor.ToStore(kv.Value)))
                     Next
                     r.Add(rec)
                 Next
@@ -156,9 +175,8 @@ Namespace Act.Framework
             For Each kv In PrefValues
                 Dim sep = kv.Key.IndexOf("|"c)
                 Dim v = kv.Value
-                Dim t = If(TypeOf v Is Char(), "Char[]", v.GetType().Name)
-                Dim text = If(TypeOf v Is Char(), New String(DirectCast(v, Char())), v.ToString())
-                root.Add(New XElement("Pref", New XAttribute("user", kv.Key.Substring(0, sep)), New XAttribute("path", kv.Key.Substring(sep + 1)), New XAttribute("type", t), text))
+                Dim enc = PrefEncode(kv.Value)
+                root.Add(New XElement("Pref", New XAttribute("user", kv.Key.Substring(0, sep)), New XAttribute("path", kv.Key.Substring(sep + 1)), New XAttribute("type", enc(0)), enc(1)))
             Next
             Dim tmp = FileName & ".tmp"
             root.Save(tmp)
