@@ -7,7 +7,7 @@ Imports DalraRel.BrowserTab.Web.Plugin
 Public Class HelperTests
 
     <Fact>
-    Public Sub KundenInfoTaskBuildsTheTempFileOrGivesNoneWhenTheServerFails()
+    Public Sub KundenInfoTaskBuildsTheTempFileOrGivesNoneWhenTheServerFailsOrTimesOut()
         Dim oTask As New KundenInfoTask()
         Assert.True(oTask.TryDoTask(New KundenInfoTaskArg("kunden://contact", "ACT,Company||ACT,Contact||ACT,GUID||ACTCurrentUser||RegistryValue,Color,blue", "Alt & Co||Anna||1||Web||red"), 5000))
         Dim sPage As String = File.ReadAllText(oTask.Result, Text.Encoding.GetEncoding(1252))
@@ -18,6 +18,20 @@ Public Class HelperTests
         Dim oFailing As New KundenInfoTask()
         Assert.True(oFailing.TryDoTask(New KundenInfoTaskArg("kunden://nothing", "", ""), 5000))
         Assert.Equal(String.Empty, oFailing.Result)
+
+        ' A server that does not answer (its definition file is a pipe nobody writes to) runs into the timeout.
+        Dim sPipe As String = Path.Combine(Path.GetTempPath(), "ki-" & Guid.NewGuid().ToString("N"))
+        Process.Start("mkfifo", sPipe).WaitForExit()
+        Environment.SetEnvironmentVariable("KUNDENINFO4_DEFINITIONS", sPipe)
+        Try
+            Dim oSlow As New KundenInfoTask()
+            Assert.False(oSlow.TryDoTask(New KundenInfoTaskArg("kunden://contact", "", ""), 2500))
+            Assert.Equal("The task took longer than 2 seconds.", oSlow.Status)
+        Finally
+            Environment.SetEnvironmentVariable("KUNDENINFO4_DEFINITIONS", Nothing)
+            File.WriteAllText(sPipe, "")
+            File.Delete(sPipe)
+        End Try
     End Sub
 
     <Fact>
