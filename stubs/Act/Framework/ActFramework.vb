@@ -53,6 +53,7 @@ Namespace Act.Framework
                 Throw New UnauthorizedAccessException("Invalid user name or password.")
             End If
             _user = u
+            SqlTables.Publish(Me)
             RaiseEvent AfterLogon(Me, EventArgs.Empty)
         End Sub
 

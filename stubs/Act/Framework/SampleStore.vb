@@ -182,6 +182,7 @@ Namespace Act.Framework
             root.Save(tmp)
             IO.File.Copy(tmp, FileName, True)
             IO.File.Delete(tmp)
+            SqlTables.Publish(_fw)
         End Sub
 
         Friend Sub AddLink(a As Guid, b As Guid)
