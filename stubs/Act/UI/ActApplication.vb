@@ -357,6 +357,15 @@ Namespace Act.UI
             viewMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Task List", Nothing, Sub() ChangeCurrentView("TaskView"), "act-ui://com.act/application/menu/view/tasklist", ""))
             viewMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Calendar", Nothing, Sub() ChangeCurrentView("CalendarView"), "act-ui://com.act/application/menu/view/calendar", ""))
             viewMenu.AddSubItem(New Act.UI.Core.CommandBarButton("&Refresh", Nothing, Sub() RefreshLoadedViews(), "act-ui://com.act/application/menu/view/refresh", ""))
+            Dim lookupMenu = bar.ControlCollection("act-ui://com.act/application/menu/lookup")
+            For Each r In {"Contact", "Group", "Company", "Opportunity"}
+                Dim region = r
+                lookupMenu.AddSubItem(New Act.UI.Core.CommandBarButton("All " & PluralOf(r), Nothing, Sub()
+                                                                                                        Dim m = ManagerOf(region)
+                                                                                                        _state.SetList(region, m.ListOf(m.Records, Nothing), Nothing)
+                                                                                                        ChangeCurrentView(region & "ListView")
+                                                                                                    End Sub, "act-ui://com.act/application/menu/lookup/all" & r.ToLower(), ""))
+            Next
             Dim contactMenu = bar.ControlCollection("act-ui://com.act/application/menu/contact")
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("Record &History...", Nothing, Sub() ShowDialogOf(New Act.UI.History.NuRecordHistoryDialog(Me)), "act-ui://com.act/application/menu/contact/recordhistory", ""))
             contactMenu.AddSubItem(New Act.UI.Core.CommandBarButton("Insert &Note...", Nothing, Sub() ShowDialogOf(New Act.UI.Notes.NuInsertNoteDialog(Me)), "act-ui://com.act/application/menu/contact/insertnote", ""))
