@@ -168,6 +168,7 @@ Namespace Act.UI
                 PanelDetail.Controls.Add(New System.Windows.Forms.Label With {.Text = f.DisplayName, .AutoSize = True, .Anchor = System.Windows.Forms.AnchorStyles.Left})
                 Dim tb As New System.Windows.Forms.TextBox With {.Name = f.Name, .Width = 220, .ReadOnly = f.IsReadOnly OrElse e Is Nothing}
                 If e IsNot Nothing Then tb.Text = CStr(If(f.GetValue(e), ""))
+                tb.Tag = tb.Text
                 _editors(f.Name) = tb
                 PanelDetail.Controls.Add(tb)
             Next
@@ -182,14 +183,14 @@ Namespace Act.UI
             Next
         End Sub
 
-        ''' <summary>Writes the edited field values of the shown record back (as the host does when the record is left).</summary>
+        ''' <summary>Writes the fields the user edited in the view back to the shown record (as the host does when the record is left).</summary>
         Friend Sub SaveEdits()
             If _shown Is Nothing OrElse _shown.Manager Is Nothing OrElse Not _shown.Manager.Records.Contains(_shown) Then Return
             Dim changed = False
             For Each kv In _editors
                 Dim f = Manager().GetMutableEntityFieldDescriptor(kv.Key, False)
                 If f Is Nothing OrElse f.IsReadOnly Then Continue For
-                If CStr(If(f.GetValue(_shown), "")) <> kv.Value.Text Then
+                If kv.Value.Text <> CStr(kv.Value.Tag) Then
                     f.SetValue(_shown, kv.Value.Text) : changed = True
                 End If
             Next
