@@ -201,8 +201,8 @@ Public Class SybeVelManager
                 menuConfig.CommandBar = menuConfig.getConnectedMenuBar
                 menuConfig.URNDestination = menuConfig.getActMenuURN(ActGlobal.ActMenus.Tools)
                 menuConfig.URNMenu = ResSybeVel.URN_SybeVel_Config
-                menuConfig.Text = "&DalraRel SybeVel5 Einstellungen..."
-                menuConfig.ToolTip = "Öffnet den DalraRel SybeVel5 Einstellungen Dialog"
+                menuConfig.Text = ResSybeVel.txtSybeVelPreferences
+                menuConfig.ToolTip = ResSybeVel.tipSybeVelPreferences
                 menuConfig.Icon = ResSybeVel.IconSybeVel
                 menuConfig.Seperator = False
 
@@ -210,8 +210,8 @@ Public Class SybeVelManager
                 menuInfo.CommandBar = menuConfig.getConnectedMenuBar
                 menuInfo.URNDestination = menuConfig.getActMenuURN(ActGlobal.ActMenus.Help)
                 menuInfo.URNMenu = ResSybeVel.URN_SybeVel_Info
-                menuInfo.Text = "Infos über DalraRel SybeVel5..."
-                menuInfo.ToolTip = "Infos über DalraRel SybeVel5"
+                menuInfo.Text = ResSybeVel.txtSybeVelInfos
+                menuInfo.ToolTip = ResSybeVel.tipSybeVelInfos
                 menuInfo.Icon = ResSybeVel.IconSybeVel
                 menuInfo.Seperator = True
 
