@@ -1,0 +1,109 @@
+''' <summary>
+''' Runs one job of TipTap as a program beside TipTap's files (areacode data, user32 stand-in),
+''' since TipTap finds them beside the running program: TipTap.Tests.exe JOB RESULTFILE. The job
+''' drives the windows from a timer of their own message loop and writes what it saw as lines
+''' "name=value" to RESULTFILE.
+''' </summary>
+Public Module Driver
+
+    Private m_Results As New List(Of String)
+
+    Public Function Main(ByVal Args() As String) As Integer
+        Select Case Args(0)
+            Case "start" : StartAndClose()
+            Case "ce" : CallEventNoteAndDelete()
+            Case "prefs" : ChangePreferences(Args(2))
+            Case "numbers" : SplitNumbers()
+        End Select
+        IO.File.WriteAllLines(Args(1), m_Results)
+        Return 0
+    End Function
+
+    Private Sub Note(ByVal Name As String, ByVal Value As Object)
+        m_Results.Add(Name & "=" & Convert.ToString(Value))
+    End Sub
+
+    ''' <summary>Calls Check on every tick of the running message loop until it returns True.</summary>
+    Private Sub WhenReady(ByVal Check As Func(Of Boolean))
+        Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler oTimer.Tick, Sub()
+                                    oTimer.Stop()
+                                    If Not Check() Then oTimer.Start()
+                                End Sub
+        oTimer.Start()
+    End Sub
+
+    Private Function MainWindow() As FormTipTap
+        Return Application.OpenForms.OfType(Of FormTipTap)().FirstOrDefault(Function(f) f.Visible)
+    End Function
+
+    Private Sub StartAndClose()
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing Then Return False
+                      Note("HistoryRows", oForm.lvCallHistory.Items.Count)
+                      Note("SearchColumns", oForm.lvCallSearch.Columns.Count)
+                      Note("TapiActive", g_Tapi.IsActive)
+                      g_Configuration.FormTipTap.RemoveOldCalls = 7
+                      oForm.Close()
+                      Return True
+                  End Function)
+        ModuleMain.Main(New String() {})
+    End Sub
+
+    Private Sub CallEventNoteAndDelete()
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      Dim oItem = oForm.lvCallHistory.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = "0410212345")
+                      If oItem Is Nothing Then Return False
+                      Dim oCall As CallHistoryItem = g_CallHistory.GetItem(DirectCast(oItem.Tag, Guid))
+                      Note("CallID", oCall.CallID)
+                      Note("Area", oCall.CallArea)
+                      ' The note is typed into the box under the list and kept when the list gets the focus back.
+                      oItem.Selected = True
+                      oForm.txbDescription.Focus()
+                      oForm.txbDescription.Text = "Rückruf am Montag"
+                      oForm.lvCallHistory.Focus()
+                      g_CallHistory.Connect()
+                      Dim r = g_CallHistory.GetSQLQuery("Select RecordDescription From TBL_TipTap_CallHistory Where CallID = '{" & oCall.CallID.ToString & "}'")
+                      If r.Read() AndAlso Not r.IsDBNull(0) Then Note("StoredNote", r.GetString(0))
+                      r.Close()
+                      g_CallHistory.Disconnect()
+                      oItem.Selected = True
+                      oForm.tsmRemoveCallItem.PerformClick()
+                      Note("RowsAfterDelete", oForm.lvCallHistory.Items.Count)
+                      oForm.Close()
+                      Return True
+                  End Function)
+        ModuleMain.Main(New String() {"ce", "0410212345"})
+    End Sub
+
+    Private Sub ChangePreferences(ByVal ConfigFile As String)
+        g_Configuration = TipTap.Configuration.TipTapConfiguration.Load(ConfigFile)
+        g_Configuration.SpeedDialList.Reset()
+        g_Configuration.CheckColumns()
+        Dim oTapi As New TapiManager()
+        Using oForm As New TipTap.Configuration.FormConfiguration
+            oForm.SetConfigurationValues(oTapi)
+            oForm.Show()
+            oForm.ckStartMinimized.Checked = True
+            oForm.txbSpeedDialNumber3.Text = "040123456"
+            oForm.cmdAccept.PerformClick()
+            oForm.Close()
+        End Using
+        g_Configuration.Save(ConfigFile)
+    End Sub
+
+    Private Sub SplitNumbers()
+        g_Configuration = New TipTap.Configuration.TipTapConfiguration
+        g_Tapi = New TapiManager()
+        Note("TapiError", g_Tapi.ErrorMessage.Replace(vbCr, " ").Replace(vbLf, " "))
+        Dim oAnalyzer As New NumberAnalyzer
+        For Each sNumber As String In {"04102 12345", "0043 1 5879", "0151 1234567"}
+            oAnalyzer.Analyze(sNumber)
+            Note(sNumber, String.Join("|", oAnalyzer.CountryCode, oAnalyzer.AreaCode, oAnalyzer.LocalCode, oAnalyzer.Area))
+        Next
+    End Sub
+
+End Module

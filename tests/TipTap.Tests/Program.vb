@@ -1,0 +1,42 @@
+''' <summary>Starts a driver job of TipTap as its own program and reads what it saw.</summary>
+Friend Module Program
+
+    ''' <summary>A fresh home for TipTap's preferences and call history (ApplicationData).</summary>
+    Public Function NewConfigHome() As String
+        Return IO.Path.Combine(IO.Path.GetTempPath(), "tiptap-test-" & Guid.NewGuid.ToString("N"))
+    End Function
+
+    ''' <summary>TipTap's folder in that home: ApplicationData\Company\Product.</summary>
+    Public Function AppFolder(ByVal ConfigHome As String) As String
+        Return IO.Path.Combine(ConfigHome, "DalraRel", "TipTap")
+    End Function
+
+    ''' <summary>Preferences with the stand-in's first line, as a user chose it.</summary>
+    Public Function WriteConfig(ByVal ConfigHome As String) As String
+        Dim oConfig As New TipTap.Configuration.TipTapConfiguration
+        oConfig.Tapi.DeviceName = "TAPIEx Simulated Line 1"
+        Dim sFile As String = IO.Path.Combine(AppFolder(ConfigHome), "config.xml")
+        oConfig.Save(sFile)
+        Return sFile
+    End Function
+
+    Public Function RunJob(ByVal ConfigHome As String, ByVal ParamArray Args() As String) As Dictionary(Of String, String)
+        Dim sResult As String = IO.Path.GetTempFileName()
+        Dim sExe As String = New Uri(GetType(Program).Assembly.CodeBase).LocalPath
+        Dim oStart As New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" {3}", sExe, Args(0), sResult, String.Join(" ", Args.Skip(1).Select(Function(a) """" & a & """"))))
+        oStart.UseShellExecute = False
+        oStart.RedirectStandardError = True
+        oStart.WorkingDirectory = IO.Path.GetDirectoryName(sExe)
+        oStart.EnvironmentVariables("XDG_CONFIG_HOME") = ConfigHome
+        oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using oProcess As Process = Process.Start(oStart)
+            If Not oProcess.WaitForExit(90000) Then
+                oProcess.Kill()
+                Throw New TimeoutException("The job " & Args(0) & " did not end.")
+            End If
+            Assert.True(oProcess.ExitCode = 0, oProcess.StandardError.ReadToEnd())
+        End Using
+        Return IO.File.ReadAllLines(sResult).Select(Function(l) l.Split({"="c}, 2)).ToDictionary(Function(p) p(0), Function(p) p(1))
+    End Function
+
+End Module

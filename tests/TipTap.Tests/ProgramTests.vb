@@ -1,0 +1,56 @@
+Imports TipTap.Configuration
+
+''' <summary>The jobs of TipTap, each run as the program runs them.</summary>
+Public Class ProgramTests
+
+    <Fact>
+    Public Sub StartShowsTheWindowWithBothListsAndSavesThePreferencesOnClose()
+        Dim sHome As String = NewConfigHome()
+        Dim sConfig As String = WriteConfig(sHome)
+        Dim oSeen = RunJob(sHome, "start")
+        ' An empty history shows its sample row; the search list has its columns; the line is open.
+        Assert.Equal("1", oSeen("HistoryRows"))
+        Assert.NotEqual("0", oSeen("SearchColumns"))
+        Assert.Equal("True", oSeen("TapiActive"))
+        Assert.True(IO.File.Exists(IO.Path.Combine(AppFolder(sHome), "callhistory.mdb")))
+        Assert.Equal(7, TipTapConfiguration.Load(sConfig).FormTipTap.RemoveOldCalls)
+    End Sub
+
+    ''' <summary>The "ce" start command rings a call in; its note is kept and the call can be deleted.</summary>
+    <Fact>
+    Public Sub CeCommandAddsACallWhoseNoteIsStoredAndWhichCanBeDeleted()
+        Dim sHome As String = NewConfigHome()
+        WriteConfig(sHome)
+        Dim oSeen = RunJob(sHome, "ce")
+        Assert.Equal("Ahrensburg", oSeen("Area"))
+        Assert.Equal("Rückruf am Montag", oSeen("StoredNote"))
+        Assert.Equal("1", oSeen("RowsAfterDelete"))
+        ' The next start no longer finds the deleted call.
+        g_Configuration = New TipTapConfiguration
+        Dim oHistory As New CallHistoryManager(IO.Path.Combine(AppFolder(sHome), "callhistory.mdb"), "TBL_TipTap_CallHistory")
+        oHistory.Load()
+        Assert.False(oHistory.CallExists(New Guid(oSeen("CallID"))))
+    End Sub
+
+    <Fact>
+    Public Sub AnOptionChangedInThePreferencesIsSavedAndThereAfterARestart()
+        Dim sHome As String = NewConfigHome()
+        Dim sConfig As String = IO.Path.Combine(AppFolder(sHome), "config.xml")
+        Call New TipTapConfiguration().Save(sConfig)
+        RunJob(sHome, "prefs", sConfig)
+        Dim oReloaded As TipTapConfiguration = TipTapConfiguration.Load(sConfig)
+        Assert.True(oReloaded.FormTipTap.StartMinimized)
+        Assert.Equal("040123456", oReloaded.SpeedDialList(3).Number)
+        Assert.Equal("TAPIEx Simulated Line 1", oReloaded.Tapi.DeviceName)
+    End Sub
+
+    <Fact>
+    Public Sub NumbersAreSplitIntoCountryAreaAndLocalPartFromTheAreaCodeData()
+        Dim oSeen = RunJob(NewConfigHome(), "numbers")
+        Assert.Equal("", oSeen("TapiError"))
+        Assert.Equal("49|04102|12345|Ahrensburg", oSeen("04102 12345"))
+        Assert.Equal("43|01|5879|Wien", oSeen("0043 1 5879"))
+        Assert.Equal("49|0151|1234567|Mobilfunk", oSeen("0151 1234567"))
+    End Sub
+
+End Class
