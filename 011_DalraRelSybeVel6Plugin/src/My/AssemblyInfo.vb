@@ -13,3 +13,4 @@ Imports System.Runtime.InteropServices
 <Assembly: AssemblyVersion("6.0.0.0")>
 <Assembly: AssemblyFileVersion("6.0.0.0")>
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.Tests")>
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.MenuCommands.Tests")>
