@@ -29,7 +29,8 @@ Public Class HelperTests
             Assert.Equal("The task took longer than 2 seconds.", oSlow.Status)
         Finally
             Environment.SetEnvironmentVariable("KUNDENINFO4_DEFINITIONS", Nothing)
-            File.WriteAllText(sPipe, "")
+            Dim oWriter As Process = Process.Start("sh", "-c "": > '" & sPipe & "'""")
+            If Not oWriter.WaitForExit(5000) Then oWriter.Kill()
             File.Delete(sPipe)
         End Try
     End Sub
