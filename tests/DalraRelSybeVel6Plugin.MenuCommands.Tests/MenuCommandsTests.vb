@@ -9,13 +9,22 @@ Public Class MenuCommandsTests
     Private Shared Function AddItem(ByVal h As TestHost, ByVal eKind As MenuItemManager.enmMenuFunction, Optional ByVal oDialog As Form = Nothing) As IMenuItemPlugin
         h.ActivateMenuItems()
         Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
-            Return oConfig.addMenuItem(eKind, oDialog)
+            Dim oItem As IMenuItemPlugin = oConfig.addMenuItem(eKind, oDialog)
+            If String.IsNullOrEmpty(oItem.Menu) Then
+                ' (the menu a user picks in the item's settings dialog)
+                oItem.Name = eKind.ToString()
+                oItem.CommandBar = h.App.Explorer.CONNECTED_MENUBAR
+                oItem.Menu = MenuItems.ResMenuItems.MenuTools
+                oItem.refreshActMenuItem()
+                oItem.activate()
+            End If
+            Return oItem
         End Using
     End Function
 
     Private Shared Sub Click(ByVal h As TestHost, ByVal sURNBase As String, ByVal oItem As IMenuItemPlugin)
         Dim oCommand As Act.UI.Core.CommandBarControl = h.FindCommand(sURNBase & oItem.ID.ToString())
-        Assert.NotNull(oCommand)
+        Assert.True(oCommand IsNot Nothing, String.Format("{0} {1} {2} {3} {4} {5}", oItem.ID, oItem.Name, oItem.Menu, oItem.CommandBar, oItem.Enabled, String.Join("|", h.Dialogs)))
         h.Dialogs.Clear()
         oCommand.PerformClick()
     End Sub
@@ -24,6 +33,28 @@ Public Class MenuCommandsTests
     Private Shared Function Shown(ByVal h As TestHost) As String()
         ' (011's culture patches report on every view change while their patch data is missing: not these commands' dialogs.)
         Return h.Dialogs.Select(Function(s) s.Substring(s.IndexOf(": ") + 2)).Where(Function(s) Not s.StartsWith("Error while executing culture patch")).ToArray()
+    End Function
+
+    Private Shared Function Contact(ByVal h As TestHost, ByVal sName As String) As Act.Framework.Contacts.Contact
+        Return h.App.ActFramework.Contacts.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).Single(Function(c) c.FullName = sName)
+    End Function
+
+    ''' <summary>An AutoNum item numbering the contacts' User 1 field as K-nnnnn/26.</summary>
+    Private Shared Function AddAutoNum(ByVal h As TestHost) As MenuItemAutoNum
+        Dim oItem As MenuItemAutoNum = CType(AddItem(h, MenuItemManager.enmMenuFunction.AutoNum), MenuItemAutoNum)
+        oItem.ActRegion = ActGlobal.ActRegion.Contact
+        oItem.NumField = "TBL_CONTACT.USER1"
+        oItem.Prefix = "K-"
+        oItem.Suffix = "/26"
+        oItem.NumLength = 5
+        Return oItem
+    End Function
+
+    ''' <summary>Shows the contact and clicks the AutoNum item; returns the field's value.</summary>
+    Private Shared Function Number(ByVal h As TestHost, ByVal oItem As MenuItemAutoNum, ByVal sContact As String) As String
+        h.App.UIContactManager.ShowContact(Contact(h, sContact))
+        Click(h, "ms-ui://DalraRel/SybeVel/AutoNum/", oItem)
+        Return CStr(Contact(h, sContact)("TBL_CONTACT.USER1"))
     End Function
 
     Private Shared Function Names(ByVal oList As IEnumerable) As String()
@@ -54,6 +85,58 @@ Public Class MenuCommandsTests
             Assert.Equal(New String() {"Anna Becker", "Jonas Weber", "Maria Huber"}, Names(h.App.ApplicationState.CurrentContactList))
             Assert.Equal("Berlin Wien", oItem.SearchHistory(0))
             Assert.Equal(LookupManager.PhraseModus.oneWord, CType(oItem.PhraseModus, LookupManager.PhraseModus))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' AutoNum: the current contact's field gets prefix, the counter padded to its length and suffix;
+    ''' the counter is stored and goes up with each record.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoNum_NumbersCurrentRecord_CounterPaddedAndStored()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oItem As MenuItemAutoNum = AddAutoNum(h)
+            Assert.Equal("K-00001/26", Number(h, oItem, "Peter Schmidt"))
+            Assert.Equal("K-00002/26", Number(h, oItem, "Maria Huber"))
+            Assert.Empty(Shown(h))
+            oItem.NextNumber = 0
+            oItem.loadPref(PrefManagerDB.LoadMode.LoadNormal, PrefOptionAttribute.SyncType.HistoryData)
+            Assert.Equal(3, oItem.NextNumber)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A field that already holds a value is only overwritten after a Yes; after No value and
+    ''' counter stay. The settings dialog's reset makes the counter start at 1 again.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoNum_FieldWithValueAsked_ResetInSettingsStartsAgain()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oItem As MenuItemAutoNum = AddAutoNum(h)
+            Assert.Equal("K-00001/26", Number(h, oItem, "Peter Schmidt"))
+            Dim eAnswer As DialogResult = DialogResult.No
+            h.OnDialog = Function(f)
+                             f.DialogResult = eAnswer
+                             Return True
+                         End Function
+            Assert.Equal("K-00001/26", Number(h, oItem, "Peter Schmidt"))
+            Assert.Single(Shown(h))
+            Assert.Equal(2, oItem.NextNumber)
+            eAnswer = DialogResult.Yes
+            Assert.Equal("K-00002/26", Number(h, oItem, "Peter Schmidt"))
+
+            Using oDialog As New ConfigMenuItemAutoNum With {.ACTApp = h.App, .EditItem = oItem}
+                oDialog.Show()
+                Dim oPage As Control = oDialog.cmdNextNumberReset
+                Do Until TypeOf oPage Is TabPage
+                    oPage = oPage.Parent
+                Loop
+                oDialog.TabControl1.SelectedTab = CType(oPage, TabPage)
+                oDialog.cmdNextNumberReset.PerformClick()
+            End Using
+            Assert.Equal("K-00001/26", Number(h, oItem, "Maria Huber"))
         End Using
     End Sub
 
