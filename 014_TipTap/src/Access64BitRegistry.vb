@@ -58,6 +58,8 @@ Module Access64BitRegistry
         Dim info As Reflection.FieldInfo = keyType.GetField( _
             "hkey", Reflection.BindingFlags.NonPublic Or _
             Reflection.BindingFlags.Instance)
+        ' Mono's RegistryKey has no "hkey" (no Windows key handle): no handle, so no key is opened.
+        If info Is Nothing Then Return IntPtr.Zero
         Dim handle As Runtime.InteropServices.SafeHandle = _
             CType(info.GetValue(registryKey), _
             Runtime.InteropServices.SafeHandle)
