@@ -60,7 +60,7 @@ Public Class PluginTests
     Public Sub SettingsItemAddedIsBackAfterRestart()
         Using h As New TestHost()
             h.LogOn()
-            h.ActivateMenuItems()
+            h.ActivatePart("_MenuItemManager")
             Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
                 Dim oDialog As ConfigMenuItemAutoNum = CType(oConfig.createDialog(MenuItemManager.enmMenuFunction.AutoNum), ConfigMenuItemAutoNum)
                 oDialog.txtName.Text = "Kundennummer vergeben"
@@ -72,7 +72,7 @@ Public Class PluginTests
 
             h.Start()
             h.LogOn()
-            h.ActivateMenuItems()
+            h.ActivatePart("_MenuItemManager")
             Using lv As New ListView
                 h.Manager.fillConfigListView(lv)
                 Dim oItem As MenuItemAutoNum = lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Tag).OfType(Of MenuItemAutoNum).Single()
@@ -80,6 +80,22 @@ Public Class PluginTests
                 Assert.Equal("K-", oItem.Prefix)
                 Assert.Equal(5, oItem.NumLength)
             End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Status bar: in the contact list view panel 1 shows "x of y" contacts, the current list
+    ''' against all contacts.
+    ''' </summary>
+    <Fact>
+    Public Sub StatusBarCountsCurrentContactList()
+        Using h As New TestHost()
+            h.LogOn()
+            h.ActivatePart("_StatusPlugin")
+            h.App.ChangeCurrentView("ContactListView")
+            Dim lAll As Integer = h.App.ActFramework.Contacts.GetContacts().Count
+            Assert.True(lAll > 1)
+            Assert.Equal(String.Format("{0} Kontakte von {0} Kontakte", lAll), h.App.StatusBar.Panels(1).Text)
         End Using
     End Sub
 

@@ -50,11 +50,14 @@ Public Class TestHost
         Return App.Explorer.CommandBarCollection.GetBarControl(sURN)
     End Function
 
-    ''' <summary>The manager's own menu item manager, activated as a licensed logon does (tests begin behind the licence check).</summary>
-    Public Function ActivateMenuItems() As MenuItemManager
-        Dim oMenuItems As MenuItemManager = CType(GetType(SybeVelManager).GetField("_MenuItemManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Manager), MenuItemManager)
-        oMenuItems.activate()
-        Return oMenuItems
+    ''' <summary>
+    ''' Activates one of the manager's own parts (e.g. "_MenuItemManager", "_StatusPlugin") as a
+    ''' licensed logon does: tests begin behind the licence check.
+    ''' </summary>
+    Public Function ActivatePart(ByVal sField As String) As Object
+        Dim oPart As Object = GetType(SybeVelManager).GetField(sField, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Manager)
+        oPart.activate()
+        Return oPart
     End Function
 
     Private Sub CloseDialogs(ByVal sender As Object, ByVal e As EventArgs)
