@@ -14,6 +14,7 @@ Public Module Driver
             Case "ce" : CallEventNoteAndDelete()
             Case "prefs" : ChangePreferences(Args(2))
             Case "numbers" : SplitNumbers()
+            Case "match" : CallerFromTheSearchCache(Args(2))
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -77,6 +78,27 @@ Public Module Driver
                       Return True
                   End Function)
         ModuleMain.Main(New String() {"ce", "0410212345"})
+    End Sub
+
+    Private Sub CallerFromTheSearchCache(ByVal Number As String)
+        Dim iTicksSeen As Integer = 0
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      Dim oItem = oForm.lvCallHistory.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = Number)
+                      If oItem Is Nothing Then Return False
+                      ' The similar numbers are looked up on a later tick of the call buffer (250 ms).
+                      iTicksSeen += 1
+                      If iTicksSeen < 6 Then Return False
+                      Dim oCall As CallHistoryItem = g_CallHistory.GetItem(DirectCast(oItem.Tag, Guid))
+                      Note("RecordName", oCall.RecordName)
+                      Note("RecordType", oCall.RecordType)
+                      Note("RecordSource", oCall.RecordSource)
+                      Note("SearchRows", oForm.lvCallSearch.Items.Count)
+                      oForm.Close()
+                      Return True
+                  End Function)
+        ModuleMain.Main(New String() {"ce", Number})
     End Sub
 
     Private Sub ChangePreferences(ByVal ConfigFile As String)

@@ -1,3 +1,6 @@
+' The jobs run one after another: each is a TipTap program, and a second one would hand over to the first.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>Starts a driver job of TipTap as its own program and reads what it saw.</summary>
 Friend Module Program
 
@@ -21,6 +24,11 @@ Friend Module Program
     End Function
 
     Public Function RunJob(ByVal ConfigHome As String, ByVal ParamArray Args() As String) As Dictionary(Of String, String)
+        Return RunJobWithHostData(ConfigHome, Nothing, Args)
+    End Function
+
+    ''' <summary>SqlServerDir: the folder of the host's SQL databases (stubs/Data's SqlClient).</summary>
+    Public Function RunJobWithHostData(ByVal ConfigHome As String, ByVal SqlServerDir As String, ByVal ParamArray Args() As String) As Dictionary(Of String, String)
         Dim sResult As String = IO.Path.GetTempFileName()
         Dim sExe As String = New Uri(GetType(Program).Assembly.CodeBase).LocalPath
         Dim oStart As New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" {3}", sExe, Args(0), sResult, String.Join(" ", Args.Skip(1).Select(Function(a) """" & a & """"))))
@@ -29,6 +37,7 @@ Friend Module Program
         oStart.WorkingDirectory = IO.Path.GetDirectoryName(sExe)
         oStart.EnvironmentVariables("XDG_CONFIG_HOME") = ConfigHome
         oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        If SqlServerDir IsNot Nothing Then oStart.EnvironmentVariables("DATASTANDIN_SQLSERVER_DIR") = SqlServerDir
         Using oProcess As Process = Process.Start(oStart)
             If Not oProcess.WaitForExit(90000) Then
                 oProcess.Kill()
