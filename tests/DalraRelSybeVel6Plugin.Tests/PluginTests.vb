@@ -84,6 +84,38 @@ Public Class PluginTests
     End Sub
 
     ''' <summary>
+    ''' Migration: an old SybeVel3 config.xml is imported (with the progress window) into the v6
+    ''' items: its AutoNum settings become the contact AutoNum item, without an error message.
+    ''' </summary>
+    <Fact>
+    Public Sub OldConfigIsImported()
+        Using h As New TestHost()
+            h.LogOn()
+            h.ActivatePart("_MenuItemManager")
+            Dim oOld As New OldConfig.clConfiguration()
+            oOld.conf_AutoNum.sNumFieldContact = "TBL_CONTACT.USER1"
+            oOld.conf_AutoNum.sPraefixContact = "KD"
+            oOld.conf_AutoNum.lStellenContact = 6
+            Dim sPath As String = IO.Path.Combine(IO.Path.GetTempPath(), "SybeVel3-" & Guid.NewGuid().ToString("N") & ".xml")
+            oOld.Save(sPath)
+            h.Dialogs.Clear()
+            h.OnDialog = Function(f) Not TypeOf f Is StatusForm2
+
+            h.Manager.LoadOldConfig(sPath)
+
+            Assert.DoesNotContain(h.Dialogs, Function(d) d.Contains("Fehler"))
+            Using lv As New ListView
+                h.Manager.fillConfigListView(lv)
+                Dim oItem As MenuItemAutoNum = lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Tag).OfType(Of MenuItemAutoNum).Single()
+                Assert.Equal("TBL_CONTACT.USER1", oItem.NumField)
+                Assert.Equal("KD", oItem.Prefix)
+                Assert.Equal(6, oItem.NumLength)
+                Assert.Equal(ActGlobal.ActRegion.Contact, CType(oItem.ActRegion, ActGlobal.ActRegion))
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Status bar: in the contact list view panel 1 shows "x of y" contacts, the current list
     ''' against all contacts.
     ''' </summary>
