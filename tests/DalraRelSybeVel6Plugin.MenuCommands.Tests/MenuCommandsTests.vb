@@ -57,6 +57,27 @@ Public Class MenuCommandsTests
         Return CStr(Contact(h, sContact)("TBL_CONTACT.USER1"))
     End Function
 
+    ''' <summary>
+    ''' Shows the contact and clicks the radius search item; its dialog gets the postcode (Nothing:
+    ''' the contact's) and the radius typed, the status window runs the search.
+    ''' </summary>
+    Private Shared Sub SearchAround(ByVal h As TestHost, ByVal sContact As String, ByVal sZIP As String, ByVal sRadius As String)
+        Dim oItem As MenuItemUmkreisSuche = CType(AddItem(h, MenuItemManager.enmMenuFunction.UmkreisSuche), MenuItemUmkreisSuche)
+        oItem.FieldPLZ = "TBL_CONTACT.BUSINESS_POSTALCODE"
+        oItem.FieldLand = "TBL_CONTACT.BUSINESS_COUNTRY"
+        h.App.UIContactManager.ShowContact(Contact(h, sContact))
+        h.OnDialog = Function(f)
+                         If TypeOf f Is StatusForm1 Then Return False
+                         Dim frm As UmkreisSuche.FormUmkreisSuche = TryCast(f, UmkreisSuche.FormUmkreisSuche)
+                         If frm Is Nothing Then Return True
+                         If sZIP IsNot Nothing Then frm.txbZIP.Text = sZIP
+                         frm.numRadius.Text = sRadius
+                         frm.DialogResult = DialogResult.OK
+                         Return True
+                     End Function
+        Click(h, "ms-ui://DalraRel/SybeVel/UmkreisSuche/", oItem)
+    End Sub
+
     Private Shared Function Names(ByVal oList As IEnumerable) As String()
         Return oList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).OrderBy(Function(s) s).ToArray()
     End Function
@@ -137,6 +158,21 @@ Public Class MenuCommandsTests
                 oDialog.cmdNextNumberReset.PerformClick()
             End Using
             Assert.Equal("K-00001/26", Number(h, oItem, "Maria Huber"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Radius search: the contacts whose postcode lies within the radius around the current
+    ''' contact's postcode become the current list; the count is shown in the status bar.
+    ''' </summary>
+    <Fact>
+    Public Sub UmkreisSuche_ContactsWithinRadius_ListAndStatusBar()
+        Using h As New TestHost()
+            h.LogOn()
+            SearchAround(h, "Anna Becker", Nothing, "10")
+            Assert.Equal(New String() {"FormUmkreisSuche"}, Shown(h))
+            Assert.Equal(New String() {"Anna Becker", "Jonas Weber"}, Names(h.App.ApplicationState.CurrentContactList))
+            Assert.Contains("2", h.App.StatusBar.Panels(1).Text)
         End Using
     End Sub
 

@@ -119,7 +119,7 @@ CleanUp:
         ' The invariant culture with "." keeps the SQL literals independent of the user's locale.
         ' For example, 48.1234567 becomes "48.12346". "N" adds group separators, so 1234.5 would
         ' become "1,234.50000".
-        Dim oFormatInfo As NumberFormatInfo = CultureInfo.CreateSpecificCulture("").NumberFormat
+        Dim oFormatInfo As NumberFormatInfo = CType(CultureInfo.CreateSpecificCulture("").NumberFormat.Clone(), NumberFormatInfo)
         oFormatInfo.NumberDecimalSeparator = "."
         oFormatInfo.NumberDecimalDigits = 5
         m_sSQL = String.Format( _
