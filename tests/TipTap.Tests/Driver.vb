@@ -15,6 +15,7 @@ Public Module Driver
             Case "prefs" : ChangePreferences(Args(2))
             Case "numbers" : SplitNumbers()
             Case "match" : CallerFromTheSearchCache(Args(2))
+            Case "dial" : DialAndHangUp(Args(2))
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -99,6 +100,30 @@ Public Module Driver
                       Return True
                   End Function)
         ModuleMain.Main(New String() {"ce", Number})
+    End Sub
+
+    ''' <summary>dn dials the number on the line; once the far end answered, the call is dropped.</summary>
+    Private Sub DialAndHangUp(ByVal Number As String)
+        Dim oCall As CallHistoryItem = Nothing
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      Dim oItem = oForm.lvCallHistory.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = Number)
+                      If oItem Is Nothing Then Return False
+                      oCall = g_CallHistory.GetItem(DirectCast(oItem.Tag, Guid))
+                      If oCall.CallState = CallHistoryItemStates.Connected Then
+                          oItem.Selected = True
+                          oForm.DoCommandAnswerOrDropCall()
+                          Return False
+                      End If
+                      If oCall.CallEndDate = g_dZeroDate Then Return False
+                      Note("Direction", oCall.CallDirection)
+                      Note("State", oCall.CallState)
+                      Note("Area", oCall.CallArea)
+                      oForm.Close()
+                      Return True
+                  End Function)
+        ModuleMain.Main(New String() {"dn", Number})
     End Sub
 
     Private Sub ChangePreferences(ByVal ConfigFile As String)

@@ -32,6 +32,17 @@ Public Class ProgramTests
         Assert.False(oHistory.CallExists(New Guid(oSeen("CallID"))))
     End Sub
 
+    ''' <summary>"dn" places the call on the line; answered by the far end and dropped, it ends completed (with its end date).</summary>
+    <Fact>
+    Public Sub DnDialsTheNumberAndTheDroppedCallKeepsItsDuration()
+        Dim sHome As String = NewConfigHome()
+        WriteConfig(sHome)
+        Dim oSeen = RunJob(sHome, "dial", "040123456")
+        Assert.Equal(CallHistoryItemDirection.Outgoing.ToString, oSeen("Direction"))
+        Assert.Equal(CallHistoryItemStates.Call_Completed.ToString, oSeen("State"))
+        Assert.Equal("Hamburg", oSeen("Area"))
+    End Sub
+
     <Fact>
     Public Sub AnOptionChangedInThePreferencesIsSavedAndThereAfterARestart()
         Dim sHome As String = NewConfigHome()
