@@ -176,4 +176,39 @@ Public Class MenuCommandsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A radius typed above the dialog's maximum is searched with the maximum (1000 km): the
+    ''' contacts in Hamburg and Vienna (another country code) are found too, Scottsdale is not.
+    ''' </summary>
+    <Fact>
+    Public Sub UmkreisSuche_RadiusAboveMaximum_SearchesMaximumAcrossCountries()
+        Using h As New TestHost()
+            h.LogOn()
+            SearchAround(h, "Anna Becker", Nothing, "5000")
+            Assert.Equal(New String() {"Anna Becker", "Jonas Weber", "Maria Huber", "Peter Schmidt"}, Names(h.App.ApplicationState.CurrentContactList))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An unknown postcode and a record without postcode are reported, and the current list stays.
+    ''' </summary>
+    <Fact>
+    Public Sub UmkreisSuche_UnknownOrMissingPostcode_Reported()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim iCount As Integer = h.App.ApplicationState.CurrentContactList.Count
+            SearchAround(h, "Anna Becker", "99999", "10")
+            Assert.Equal(2, Shown(h).Length)
+            Assert.Contains(String.Format(UmkreisSuche.ResMSGeoDat.ErrNoCoordinatesFoundForZIPAndCountryCode, "99999", 49), Shown(h)(1))
+
+            Dim oContact As Act.Framework.Contacts.Contact = Contact(h, "Peter Schmidt")
+            oContact("TBL_CONTACT.BUSINESS_POSTALCODE") = ""
+            oContact.Update()
+            SearchAround(h, "Peter Schmidt", Nothing, "10")
+            Assert.Equal(2, Shown(h).Length)
+            Assert.Contains(UmkreisSuche.ResMSGeoDat.ErrMissingZIP, Shown(h)(1))
+            Assert.Equal(iCount, h.App.ApplicationState.CurrentContactList.Count)
+        End Using
+    End Sub
+
 End Class
