@@ -40,4 +40,26 @@ Public Class SearchCacheTests
         Assert.Equal("", oSeen("RecordName"))
     End Sub
 
+    ''' <summary>With speech on the popup, the popup of an incoming call is spoken (espeak-ng writes it to a wave file here).</summary>
+    <Fact>
+    Public Sub ThePopupOfAnIncomingCallIsSpoken()
+        Dim sHome As String = NewConfigHome()
+        Dim oConfig As New TipTapConfiguration
+        oConfig.Tapi.DeviceName = "TAPIEx Simulated Line 1"
+        oConfig.SpeechSynthesizer.SpeakCallInfoOnPopup = True
+        oConfig.Save(IO.Path.Combine(AppFolder(sHome), "config.xml"))
+        Dim sWave As String = IO.Path.Combine(sHome, "speech.wav")
+        Environment.SetEnvironmentVariable("SPEECH_STANDIN_WAV", sWave)
+        Try
+            RunJob(sHome, "match", "0401234567")
+        Finally
+            Environment.SetEnvironmentVariable("SPEECH_STANDIN_WAV", Nothing)
+        End Try
+        For i As Integer = 1 To 50
+            If IO.File.Exists(sWave) AndAlso New IO.FileInfo(sWave).Length > 1000 Then Exit For
+            Threading.Thread.Sleep(200)
+        Next
+        Assert.True(New IO.FileInfo(sWave).Length > 1000)
+    End Sub
+
 End Class
