@@ -3,7 +3,7 @@ Imports DalraRel.SybeVel6.Plugin
 Public Class PluginTests
 
     ''' <summary>
-    ''' Load: the host start loads 011; logon activates it. Without a licence (the licence
+    ''' Load: the host start loads 011 and logs on without an error message; logon activates it. Without a licence (the licence
     ''' stand-in refuses) only the Help menu's Info item is there, not the Tools menu's settings;
     ''' logoff removes the plug-in's items again.
     ''' </summary>
@@ -11,6 +11,8 @@ Public Class PluginTests
     Public Sub HostLoadsPlugin_LogonShowsInfoOnly_LogoffRemovesItems()
         Using h As New TestHost()
             h.LogOn()
+            Application.DoEvents()
+            Assert.Empty(h.Dialogs)
             Dim oInfo As Act.UI.Core.CommandBarControl = h.FindCommand(ResSybeVel.URN_SybeVel_Info)
             Assert.NotNull(oInfo)
             Assert.Contains(oInfo, h.FindCommand(MenuItems.ResMenuItems.MenuHelp).SubItems)
