@@ -297,8 +297,16 @@ Namespace Act.UI
         Public Sub AddTabToCurrentLayout(page As System.Windows.Forms.TabPage)
             Dim v = TryCast(_app.CurrentView, EntityDetailViewBase)
             If v Is Nothing Then Throw New InvalidOperationException("The current view has no layout.")
-            Dim tabs = v.Controls.OfType(Of System.Windows.Forms.Panel)().SelectMany(Function(p) p.Controls.OfType(Of Act.UI.TabPage.ActTabControl)()).First()
+            Dim tabs = FindTabs(v)
             If Not tabs.TabPages.Contains(page) Then tabs.TabPages.Add(page)
         End Sub
+
+        Private Shared Function FindTabs(c As System.Windows.Forms.Control) As Act.UI.TabPage.ActTabControl
+            For Each child As System.Windows.Forms.Control In c.Controls
+                Dim t = If(TryCast(child, Act.UI.TabPage.ActTabControl), FindTabs(child))
+                If t IsNot Nothing Then Return t
+            Next
+            Return Nothing
+        End Function
     End Class
 End Namespace

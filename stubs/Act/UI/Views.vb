@@ -398,7 +398,19 @@ Namespace Act.UI.OpportunityView
         Implements Act.UI.IOpportunityDetailView
         Public Sub New(app As Act.UI.ActApplication)
             MyBase.New(app, "Opportunity", New String() {"Contact", "Group", "Company"})
+            ' The opportunity view splits fields and tabs with a split container.
+            Controls.Remove(PanelDetail) : Controls.Remove(DetailSplitter) : Controls.Remove(tabPanel)
+            splitter.Dock = System.Windows.Forms.DockStyle.Fill
+            splitter.Orientation = System.Windows.Forms.Orientation.Horizontal
+            splitter.Panel1MinSize = 25
+            tabPanel.Dock = System.Windows.Forms.DockStyle.Fill
+            splitter.Panel1.Controls.Add(PanelDetail)
+            splitter.Panel2.Controls.Add(tabPanel)
+            Controls.Add(splitter)
+            AddHandler Layout, Sub() If splitter.Height > 300 AndAlso Not _sized Then splitter.SplitterDistance = splitter.Height - 240 : _sized = True
         End Sub
+        Private ReadOnly splitter As New Act.UI.Widgets.ThemedSplitContainer
+        Private _sized As Boolean
     End Class
     Public Class OpportunityListView
         Inherits Act.UI.EntityListViewBase
