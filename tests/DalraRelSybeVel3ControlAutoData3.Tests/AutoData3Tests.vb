@@ -1,0 +1,193 @@
+Imports System.ComponentModel
+Imports DalraRel.SybeVel6.Plugin
+
+''' <summary>
+''' The jobs of the AutoData3 layout control, run through the control's own code on the host
+''' stand-in's contact detail view (behind the licence check, as the click runs them).
+''' </summary>
+Public Class AutoData3Tests
+
+    <Fact>
+    Public Sub RunAutoData_JoinsTwoFieldsIntoTargetOfEachContact()
+        Using h As New TestHost, d As New DialogCloser
+            h.Control.Source = "Return ""{!First Name} {!Last Name}"""
+            h.Control.TargetFields = "User 1"
+            For i As Integer = 0 To 1
+                h.Show(h.Contact(i))
+                Dim sExpected As String = h.Value("First Name") & " " & h.Value("Last Name")
+                Assert.Equal(sExpected, h.Run())
+                Assert.Equal(sExpected, h.Value("User 1"))
+            Next
+            Assert.Empty(d.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Load_RegistersControlWithPluginForContactRegion()
+        Using h As New TestHost
+            Assert.Equal(ActGlobal.ActRegion.Contact, DirectCast(h.Control, IAutoData).ActRegion)
+            Assert.True(h.Control.Button.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScriptWithCompileError_StopsWithoutWriting()
+        Using h As New TestHost, d As New DialogCloser
+            h.Control.Source = "Return undefinedName("
+            h.Control.TargetFields = "User 1"
+            h.SetValue("User 1", "before")
+            Assert.Null(h.Run())
+            Assert.Equal("before", h.Value("User 1"))
+            Assert.Contains("Fehler beim Auswerten des Quellcodes", d.Texts.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MissingPlaceholderField_StopsBeforeCompiling()
+        Using h As New TestHost, d As New DialogCloser
+            h.Control.Source = "Return ""{!No Such Field}"""
+            h.Control.TargetFields = "User 1"
+            h.SetValue("User 1", "before")
+            Assert.Null(h.Run())
+            Assert.Equal("before", h.Value("User 1"))
+            Assert.Contains("Fehler beim Ersetzen der Feldplatzhalter", d.Texts.Last())
+            Assert.Contains("No Such Field", d.Texts.Last())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MissingTargetField_IsSkippedAndOthersWritten()
+        Using h As New TestHost, d As New DialogCloser
+            h.Control.Source = "Return ""x"""
+            h.Control.TargetFields = "No Such Field;User 2"
+            Assert.Equal("x", h.Run())
+            Assert.Equal("x", h.Value("User 2"))
+            Assert.Contains("No Such Field", d.Texts.Last())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlaceholderQuotes_AreDoubledInsideTheScript()
+        Using h As New TestHost
+            h.SetValue("User 3", "say ""hi""")
+            h.Control.Source = "Return ""<{!User 3}>"""
+            Assert.Equal("<say ""hi"">", h.Control.calcSource(h.Control.Source, ActGlobal.ActRegion.Contact))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScriptApi_GetAndSetFieldValue()
+        Using h As New TestHost
+            h.Control.Source = "AutoData.setFieldValue(""User 2"", AutoData.getFieldValue(""City"") & ""!"")" & vbCrLf & "Return ""ok"""
+            Assert.Equal("ok", h.Control.calcSource(h.Control.Source, ActGlobal.ActRegion.Contact))
+            Assert.Equal(h.Value("City") & "!", h.Value("User 2"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SetFieldValue_InTestModeOnlyReports()
+        Using h As New TestHost, d As New DialogCloser
+            h.SetValue("User 2", "old")
+            Dim oScript As New AutoDataScript(h.App, h.Control, ActGlobal.ActRegion.Contact, True)
+            oScript.setFieldValue("User 2", "new")
+            Assert.Equal("old", h.Value("User 2"))
+            Assert.Contains("new", d.Texts.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SetFieldValue_WithoutOverwriteAlways_AsksBeforeReplacing()
+        Using h As New TestHost, d As New DialogCloser(DialogCloser.Press("No"))
+            h.Control.OverwriteAlways = False
+            h.SetValue("User 2", "old")
+            h.Control.m_oAutoData.setFieldValue("User 2", "new")
+            Assert.Equal("old", h.Value("User 2"))
+            h.SetValue("User 2", "")
+            h.Control.m_oAutoData.setFieldValue("User 2", "new")
+            Assert.Equal("new", h.Value("User 2"))
+            Assert.Single(d.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UsePicklist_SingleEntryOfKeyIsTakenWithoutForm()
+        Using h As New TestHost
+            h.AddPicklist("Branches", "DE=Berlin", "AT=Wien")
+            Assert.Equal("Berlin", h.Control.m_oAutoData.usePicklist("Branches", "DE", "", "", False, False))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Click_WithPicklist_ShowsEntriesOfScriptResultAndWritesChoice()
+        Using h As New TestHost
+            h.AddPicklist("Branches", "DE=Berlin", "DE=Hamburg", "AT=Wien")
+            h.Control.Source = "Return ""DE"""
+            h.Control.Picklist = "Branches"
+            h.Control.TargetFields = "User 1"
+            h.Control.Expandable = False
+            Dim asShown As New List(Of String)
+            Using d As New DialogCloser(Sub(f)
+                                            Dim lv = DirectCast(f, AutoData3Form).lvListe
+                                            asShown.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(x) x.Text))
+                                            lv.Items(1).Selected = True
+                                            f.DialogResult = DialogResult.OK
+                                        End Sub)
+                Dim sSource As String = h.Control.calcSource(h.Control.Source, ActGlobal.ActRegion.Contact)
+                Dim sChoice As String = h.Control.m_oAutoData.usePicklist("Branches", sSource, "", "User 1", False, False)
+                h.Control.displayOutput(sChoice, ActGlobal.ActRegion.Contact, "User 1", True, False, False)
+            End Using
+            Assert.Equal({"Berlin", "Hamburg"}, asShown.ToArray())
+            Assert.Equal("Hamburg", h.Value("User 1"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UsePicklist_MissingPicklistIsAnError()
+        Using h As New TestHost, d As New DialogCloser
+            Assert.Equal("", h.Control.m_oAutoData.usePicklist("No Such List", "DE", "", "", False, False))
+            Assert.True(h.Control.m_oAutoData.hasAnError)
+            Assert.Contains("No Such List", d.Texts.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectString_SingleEntryIsReturnedAndCancelIsReported()
+        Using h As New TestHost
+            Assert.Equal("A", h.Control.m_oAutoData.selectString("A", ""))
+            Using d As New DialogCloser(Sub(f) f.DialogResult = DialogResult.Cancel)
+                Assert.Equal("", h.Control.m_oAutoData.selectString("A;B", ""))
+            End Using
+            Assert.True(h.Control.m_oAutoData.Canceled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoData3Form_AddsKeyedEntryAndRejectsTooLong()
+        Using h As New TestHost, d As New DialogCloser
+            h.AddPicklist("Branches", "DE=Berlin")
+            Dim f As New AutoData3Form With {.m_ACTApp = h.App, .m_res = New clRes("locStrings"), .sSuchWort = "DE", .sPickList = "Branches"}
+            f.addTolist("Köln")
+            f.addTolist(New String("x"c, 62))
+            Dim items = h.App.ActFramework.PickLists.GetPickList("Branches").Items.Select(Function(i) i.Value.ToString()).ToArray()
+            Assert.Equal({"DE=Berlin", "DE=Köln"}, items)
+            Assert.Single(d.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Properties_AreLocalizedAndContainerPropertiesHidden()
+        Using c As New AutoData3
+            Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(c)
+            Assert.Equal("Quelle", props("Source").DisplayName)
+            Assert.Equal("AutoData - Eingabe", props("Source").Category)
+            Assert.Null(props("Anchor"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GetSize_TakesTheLargerSideEach()
+        Using c As New AutoData3
+            Assert.Equal(New Drawing.Size(120, 40), c.getSize(New Drawing.Size(100, 40), New Drawing.Size(120, 30)))
+        End Using
+    End Sub
+End Class
