@@ -211,4 +211,45 @@ Public Class MenuCommandsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' AutoData: the item's VB source runs with the host application; here it writes into the
+    ''' current contact.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoData_RunsItemsScriptOnCurrentRecord()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oItem As MenuItemAutoData = CType(AddItem(h, MenuItemManager.enmMenuFunction.AutoData), MenuItemAutoData)
+            oItem.SourceCode = "Dim c As Act.Framework.Contacts.Contact = ACTApp.ApplicationState.CurrentContact" & vbLf &
+                               "c(""TBL_CONTACT.USER2"") = ""Rückruf "" & c.FullName" & vbLf & "c.Update()"
+            h.App.UIContactManager.ShowContact(Contact(h, "Maria Huber"))
+            Click(h, "ms-ui://DalraRel/SybeVel/AutoData/", oItem)
+            Assert.Empty(Shown(h))
+            Assert.Equal("Rückruf Maria Huber", Contact(h, "Maria Huber")("TBL_CONTACT.USER2"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A script that does not compile is shown with the compiler's error, and changes
+    ''' nothing; an item without source says so.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoData_CompileErrorAndMissingSourceShown()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oItem As MenuItemAutoData = CType(AddItem(h, MenuItemManager.enmMenuFunction.AutoData), MenuItemAutoData)
+            oItem.SourceCode = "ACTApp.ApplicationState.CurrentContact(""TBL_CONTACT.USER2"") = 1 +"
+            h.App.UIContactManager.ShowContact(Contact(h, "Maria Huber"))
+            Click(h, "ms-ui://DalraRel/SybeVel/AutoData/", oItem)
+            Dim sShown As String = Shown(h).Single()
+            Assert.StartsWith(AutoData.ResAutoData.msgErrorWhileRunningVBCode, sShown)
+            Assert.Contains("BC", sShown)
+            Assert.Equal("", Contact(h, "Maria Huber")("TBL_CONTACT.USER2"))
+
+            oItem.SourceCode = ""
+            Click(h, "ms-ui://DalraRel/SybeVel/AutoData/", oItem)
+            Assert.StartsWith(AutoData.ResAutoData.msgMisingVBCode, Shown(h).Single())
+        End Using
+    End Sub
+
 End Class

@@ -14,6 +14,12 @@ Public Class TestHost
     Private ReadOnly m_oCloser As New Timer With {.Interval = 100}
 
     Public Sub New(Optional ByVal sDatabase As String = Nothing)
+        ' Mono's VB compiler for the scripts (vbnc) is the stand-in in stubs/vbnc.
+        Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until sDir Is Nothing OrElse IO.Directory.Exists(IO.Path.Combine(sDir, "stubs", "vbnc"))
+            sDir = IO.Path.GetDirectoryName(sDir.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        If sDir IsNot Nothing Then Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(sDir, "stubs", "vbnc") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Database = sDatabase
         If Database Is Nothing Then
             Database = IO.Path.Combine(IO.Path.GetTempPath(), "SybeVel6Tests-" & Guid.NewGuid().ToString("N") & ".xml")
