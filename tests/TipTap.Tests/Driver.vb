@@ -16,6 +16,7 @@ Public Module Driver
             Case "numbers" : SplitNumbers()
             Case "match" : CallerFromTheSearchCache(Args(2))
             Case "dial" : DialAndHangUp(Args(2))
+            Case "lookup" : LookUpTheCaller(Args(2))
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -124,6 +125,25 @@ Public Module Driver
                       Return True
                   End Function)
         ModuleMain.Main(New String() {"dn", Number})
+    End Sub
+
+    ''' <summary>The caller's number is looked up from the call's context menu ("Search number").</summary>
+    Private Sub LookUpTheCaller(ByVal Number As String)
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      Dim oItem = oForm.lvCallHistory.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = Number)
+                      If oItem Is Nothing Then Return False
+                      oItem.Selected = True
+                      oForm.lvCallHistory.Focus()
+                      oForm.ContextMenuStripListViews.Show(oForm.lvCallHistory, New Point(20, 20))
+                      oForm.tsmSearchNumber.PerformClick()
+                      oForm.ContextMenuStripListViews.Close()
+                      Note("Description", g_CallHistory.GetItem(DirectCast(oItem.Tag, Guid)).RecordDescription)
+                      oForm.Close()
+                      Return True
+                  End Function)
+        ModuleMain.Main(New String() {"ce", Number})
     End Sub
 
     Private Sub ChangePreferences(ByVal ConfigFile As String)
