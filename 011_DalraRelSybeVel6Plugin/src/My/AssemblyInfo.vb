@@ -14,3 +14,4 @@ Imports System.Runtime.InteropServices
 <Assembly: AssemblyFileVersion("6.0.0.0")>
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.Tests")>
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.MenuCommands.Tests")>
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.BrowserTab.Tests")>
