@@ -148,6 +148,7 @@ Public Class ConfigForm
                 oTab.Enabled = bEnabled
                 If bEnabled Then oTab.activate() Else oTab.deactivate()
                 savePref(oTab, oTab.GlobalPref)
+                oTab.refreshSettings()
             ElseIf TypeOf oTag Is ActPlus.ActPlusClass Then
                 Dim oActPlus As ActPlus.ActPlusClass = CType(oTag, ActPlus.ActPlusClass)
                 oActPlus.Enabled = bEnabled
@@ -354,6 +355,7 @@ Public Class ConfigForm
                 If oDialog.ShowDialog(Me) <> DialogResult.OK Then Return
                 applyBrowserTabDialog(oDialog, oTab)
                 savePref(oTab, oTab.GlobalPref)
+                oTab.refreshSettings()
             ElseIf TypeOf oTag Is ActRemote.ActRemoteClass Then
                 Dim oActRemote As ActRemote.ActRemoteClass = CType(oTag, ActRemote.ActRemoteClass)
                 Dim oDialog As New ConfigActRemote With {.ACTApp = ACTApp, .EditItem = oActRemote}

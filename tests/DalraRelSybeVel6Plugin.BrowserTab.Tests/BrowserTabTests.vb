@@ -90,4 +90,57 @@ Public Class BrowserTabTests
             Assert.True(WaitFor(Function() Shown(oPage) = "http://127.0.0.1/map?city=Scottsdale&name=Huffman"), Shown(oPage))
         End Using
     End Sub
+
+    ''' <summary>The tabs (name=template) as the Settings window lists them.</summary>
+    Private Shared Function Listed(ByVal h As TestHost) As String()
+        Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+            oConfig.refreshList()
+            Return oConfig.lvItems.Items.Cast(Of ListViewItem).Where(Function(i) TypeOf i.Tag Is BrowserTabItem).Select(Function(i) CType(i.Tag, BrowserTabItem).Name & "=" & CType(i.Tag, BrowserTabItem).URL).ToArray()
+        End Using
+    End Function
+
+    ''' <summary>Selects the tab in the Settings window and clicks one of its buttons.</summary>
+    Private Shared Sub Click(ByVal h As TestHost, ByVal sName As String, ByVal fButton As Func(Of ConfigForm, Button))
+        Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+            oConfig.Show(h.App)
+            oConfig.lvItems.Items.Cast(Of ListViewItem).Single(Function(i) TypeOf i.Tag Is BrowserTabItem AndAlso CType(i.Tag, BrowserTabItem).Name = sName).Selected = True
+            fButton(oConfig).PerformClick()
+        End Using
+        h.OnDialog = Function(f) True
+    End Sub
+
+    <Fact>
+    Public Sub TabsAddedEditedMovedAndRemovedAreBackAfterARestart()
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "Map", Template)
+            AddTab(h, "Search", "http://127.0.0.1/search?q={!ACT.Contact.Company}")
+            AddTab(h, "Old", "http://127.0.0.1/old")
+            AddTab(h, "Map", "http://127.0.0.1/second")
+            Assert.Equal({"Map", "Search", "Old", "Map (2)"}, Pages(h).Select(Function(p) p.Text))
+
+            Click(h, "Search", Function(c) c.cmdUp)
+            h.OnDialog = Function(f)
+                             Dim d As ConfigBrowserTab = TryCast(f, ConfigBrowserTab)
+                             If d IsNot Nothing Then d.txtURL.Text = "http://127.0.0.1/find?q={!ACT.Contact.Company}" : d.DialogResult = DialogResult.OK
+                             Return True
+                         End Function
+            Click(h, "Search", Function(c) c.cmdEdit)
+            Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+                oConfig.refreshList()
+                oConfig.removeItem(oConfig.lvItems.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Old").Tag)
+            End Using
+            Assert.Equal("http://127.0.0.1/find?q=Becker Büro GmbH", Shown(Open(h, "Search")))
+
+            h.Quit()
+            h.Start()
+            Start(h)
+            Assert.Equal({"Search=http://127.0.0.1/find?q={!ACT.Contact.Company}", "Map=" & Template, "Map (2)=http://127.0.0.1/second"}, Listed(h))
+            h.App.UIContactManager.ShowContact(Contact(h, "Jonas Weber"))
+            Assert.Equal({"Search", "Map", "Map (2)"}, Pages(h).Select(Function(p) p.Text))
+            Dim oMap As BrowserTabPage = Open(h, "Map")
+            Assert.True(WaitFor(Function() Shown(oMap) = "http://127.0.0.1/map?city=Berlin&name=Weber"), Shown(oMap))
+        End Using
+    End Sub
 End Class
