@@ -31,7 +31,7 @@ Public Class ConfigForm
         StartPosition = FormStartPosition.CenterParent
         ShowInTaskbar = False
         MinimizeBox = False
-        ClientSize = New Size(760, 440)
+        ClientSize = New Size(780, 440)
 
         lvItems.SetBounds(12, 12, 590, 416)
         lvItems.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
@@ -57,7 +57,7 @@ Public Class ConfigForm
 
         Dim lTop As Integer = 12
         For Each oButton As Button In New Button() {cmdAdd, cmdEdit, cmdRemove, cmdUp, cmdDown, cmdXmlSave, cmdXmlLoad, cmdResetActPlus, cmdResetActRemote, cmdPatch}
-            oButton.SetBounds(614, lTop, 134, 26)
+            oButton.SetBounds(614, lTop, 154, 26)
             oButton.Anchor = AnchorStyles.Top Or AnchorStyles.Right
             lTop += 32
         Next
@@ -73,7 +73,7 @@ Public Class ConfigForm
         cmdPatch.Text = "Patches..."
         cmdClose.Text = ResSybeVel.txtOK
         cmdClose.DialogResult = DialogResult.OK
-        cmdClose.SetBounds(614, 402, 134, 26)
+        cmdClose.SetBounds(614, 402, 154, 26)
         cmdClose.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
         Controls.Add(lvItems)
         Controls.AddRange(New Control() {cmdAdd, cmdEdit, cmdRemove, cmdUp, cmdDown, cmdXmlSave, cmdXmlLoad, cmdResetActPlus, cmdResetActRemote, cmdPatch, cmdClose})
@@ -114,7 +114,9 @@ Public Class ConfigForm
 
     Private Sub refreshButtons()
         Dim oTag As Object = SelectedTag
-        cmdEdit.Enabled = oTag IsNot Nothing AndAlso Not TypeOf oTag Is ActPlus.ActPlusClass
+        cmdEdit.Enabled = TypeOf oTag Is BrowserTab.BrowserTabItem OrElse TypeOf oTag Is ActRemote.ActRemoteClass OrElse
+                          (TypeOf oTag Is IMenuItemPlugin AndAlso CType(oTag, IMenuItemPlugin).MenuFunction <> MenuItemManager.enmMenuFunction.SchnellSuche AndAlso
+                           CType(oTag, IMenuItemPlugin).MenuFunction <> MenuItemManager.enmMenuFunction.UmkreisSuche)
         cmdRemove.Enabled = TypeOf oTag Is IMenuItemPlugin OrElse TypeOf oTag Is BrowserTab.BrowserTabItem
         cmdUp.Enabled = cmdRemove.Enabled
         cmdDown.Enabled = cmdRemove.Enabled
@@ -340,10 +342,6 @@ Public Class ConfigForm
             If TypeOf oTag Is IMenuItemPlugin Then
                 Dim oItem As IMenuItemPlugin = CType(oTag, IMenuItemPlugin)
                 Dim oDialog As Form = createDialog(oItem.MenuFunction)
-                If oDialog Is Nothing Then
-                    MsgBox(String.Format(ResSybeVel.msgRefreshXConfiguration, oItem.Name), MsgBoxStyle.Information)
-                    Return
-                End If
                 CObj(oDialog).EditItem = oItem
                 If oDialog.ShowDialog(Me) <> DialogResult.OK Then Return
                 applyDialog(oDialog, oItem)
