@@ -1,5 +1,5 @@
 /* Stand-in for the user32 window functions the files declare (TipTap's popup, main window and
- * single-instance hand-over), acting on this machine's X11 windows: the window handles of Mono's
+ * single-instance hand-over, 011's editor and file explorer), acting on this machine's X11 windows: the window handles of Mono's
  * Windows Forms are X11 window ids. Called functions only. Built by the build with gcc into
  * libuser32.so, which Mono loads for "user32"/"user32.dll". */
 #include <stddef.h>
@@ -36,6 +36,9 @@ extern int XFree(void *);
 extern int XFlush(Display *);
 extern int XSync(Display *, int);
 extern void *XSetErrorHandler(void *);
+extern int XQueryTree(Display *, Window, Window *, Window *, Window **, unsigned int *);
+typedef struct { char *res_name; char *res_class; } XClassHint;
+extern int XGetClassHint(Display *, Window, XClassHint *);
 
 static Display *dpy;
 static int x_error;
@@ -134,4 +137,57 @@ int SetWindowPos(void *hwnd, void *after, int x, int y, int cx, int cy, int flag
   if (flags & 0x80) XUnmapWindow(dpy, w);                                                /* SWP_HIDEWINDOW */
   XFlush(dpy);
   return 1;
+}
+
+/* No window procedure handles messages on X11: a message a window does not process gives 0 (a POINT*
+ * in lParam stays as it is). */
+long SendMessage(void *hwnd, unsigned int msg, void *wParam, void *lParam) {
+  (void)hwnd; (void)msg; (void)wParam; (void)lParam;
+  return 0;
+}
+long SendMessageA(void *hwnd, unsigned int msg, void *wParam, void *lParam) { return SendMessage(hwnd, msg, wParam, lParam); }
+long SendMessageW(void *hwnd, unsigned int msg, void *wParam, void *lParam) { return SendMessage(hwnd, msg, wParam, lParam); }
+
+typedef int (*EnumProc)(void *hwnd, void *lParam);
+
+/* Depth first over the descendants; 0 from the callback stops the walk. */
+static int enum_children(Window w, EnumProc proc, void *lParam) {
+  Window root, parent, *children = NULL; unsigned int n = 0, i; int go = 1;
+  if (!XQueryTree(dpy, w, &root, &parent, &children, &n)) return 1;
+  for (i = 0; i < n && go; i++) {
+    go = proc((void *)children[i], lParam) != 0;
+    if (go) go = enum_children(children[i], proc, lParam);
+  }
+  if (children) XFree(children);
+  return go;
+}
+
+int EnumChildWindows(void *parent, EnumProc proc, void *lParam) {
+  if (!proc || !valid((Window)parent)) return 0;
+  enum_children((Window)parent, proc, lParam);
+  return 1;
+}
+
+/* The window's class (WM_CLASS res_class) into buf, cut to cch - 1 characters; its length, 0 if none. */
+static unsigned int window_class(void *hwnd, char *out, unsigned int cch) {
+  XClassHint hint = { NULL, NULL }; unsigned int n = 0;
+  if (!out || cch == 0 || !valid((Window)hwnd)) return 0;
+  if (XGetClassHint(dpy, (Window)hwnd, &hint) && hint.res_class) {
+    while (hint.res_class[n] && n < cch - 1) { out[n] = hint.res_class[n]; n++; }
+  }
+  out[n] = 0;
+  if (hint.res_name) XFree(hint.res_name);
+  if (hint.res_class) XFree(hint.res_class);
+  return n;
+}
+
+unsigned int RealGetWindowClass(void *hwnd, char *buf, unsigned int cch) { return window_class(hwnd, buf, cch); }
+unsigned int RealGetWindowClassA(void *hwnd, char *buf, unsigned int cch) { return window_class(hwnd, buf, cch); }
+unsigned int RealGetWindowClassW(void *hwnd, unsigned short *buf, unsigned int cch) {
+  char tmp[256]; unsigned int n, i;
+  if (!buf || cch == 0) return 0;
+  n = window_class(hwnd, tmp, cch < sizeof tmp ? cch : sizeof tmp);
+  for (i = 0; i < n; i++) buf[i] = (unsigned char)tmp[i];
+  buf[n] = 0;
+  return n;
 }
