@@ -453,18 +453,24 @@ Public Class ConfigForm
 
     Private Sub cmdXmlLoad_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdXmlLoad.Click
         Using oDialog As New OpenFileDialog With {.Title = ResSybeVel.ItemLoadDialogTitle, .Filter = ResSybeVel.txtXMLFileFilter}
-            If oDialog.ShowDialog(Me) <> DialogResult.OK Then Return
-            Dim oPrefXML As New PrefManagerXML()
-            Dim oRoot As XmlItem = oPrefXML.loadXML(oDialog.FileName)
-            Using oSelection As New ConfigItemLoadSelection()
-                oSelection.Text = ResSybeVel.ItemLoadTitle
-                oSelection.gbItemLoad.Text = ResSybeVel.ItemLoadGroupTitle
-                oPrefXML.fillListViewXml(oSelection.lvXmlItems, oRoot)
-                If oSelection.ShowDialog(Me) <> DialogResult.OK Then Return
-                For Each oListItem As ListViewItem In oSelection.lvXmlItems.CheckedItems
-                    oPrefXML.loadSybeVelItem(CType(oListItem.Tag, XmlItem), ACTApp, ActOpt)
-                Next
-            End Using
+            If oDialog.ShowDialog(Me) = DialogResult.OK Then loadXml(oDialog.FileName)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Lists the items of an XML file in ConfigItemLoadSelection and loads the ones ticked there.
+    ''' </summary>
+    Friend Sub loadXml(ByVal sPath As String)
+        Dim oPrefXML As New PrefManagerXML()
+        Dim oRoot As XmlItem = oPrefXML.loadXML(sPath)
+        Using oSelection As New ConfigItemLoadSelection()
+            oSelection.Text = ResSybeVel.ItemLoadTitle
+            oSelection.gbItemLoad.Text = ResSybeVel.ItemLoadGroupTitle
+            oPrefXML.fillListViewXml(oSelection.lvXmlItems, oRoot)
+            If oSelection.ShowDialog(Me) <> DialogResult.OK Then Return
+            For Each oListItem As ListViewItem In oSelection.lvXmlItems.CheckedItems
+                oPrefXML.loadSybeVelItem(CType(oListItem.Tag, XmlItem), ACTApp, ActOpt)
+            Next
         End Using
         refreshList()
     End Sub

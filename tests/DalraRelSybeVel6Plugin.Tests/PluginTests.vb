@@ -86,6 +86,58 @@ Public Class PluginTests
     End Sub
 
     ''' <summary>
+    ''' Settings, XML: the items exported to an XML file come back when the file is imported and
+    ''' its entries are picked in the selection dialog.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsXmlExportImportRestoresItem()
+        Using h As New TestHost()
+            h.LogOn()
+            h.ActivatePart("_MenuItemManager")
+            Dim sPath As String = IO.Path.Combine(IO.Path.GetTempPath(), "SybeVel6Items-" & Guid.NewGuid().ToString("N") & ".xml")
+            Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+                Dim oDialog As ConfigMenuItemActReplace = CType(oConfig.createDialog(MenuItemManager.enmMenuFunction.ACTReplace), ConfigMenuItemActReplace)
+                oDialog.txtName.Text = "Ersetzen in Firma"
+                Dim oItem As IMenuItemPlugin = oConfig.addMenuItem(MenuItemManager.enmMenuFunction.ACTReplace, oDialog)
+                oConfig.refreshList()
+                oConfig.saveXml(sPath)
+                oConfig.removeItem(oItem)
+                Assert.DoesNotContain(oConfig.lvItems.Items.Cast(Of ListViewItem), Function(i) i.Text = "Ersetzen in Firma")
+
+                h.OnDialog = Function(f)
+                                 Dim oSelection As ConfigItemLoadSelection = TryCast(f, ConfigItemLoadSelection)
+                                 If oSelection Is Nothing Then Return True
+                                 For Each oEntry As ListViewItem In oSelection.lvXmlItems.Items
+                                     oEntry.Checked = (oEntry.Text = "Ersetzen in Firma")
+                                 Next
+                                 oSelection.cmdLoad.PerformClick()
+                                 Return False
+                             End Function
+                oConfig.loadXml(sPath)
+                Assert.Contains(oConfig.lvItems.Items.Cast(Of ListViewItem), Function(i) i.Text = "Ersetzen in Firma" AndAlso TypeOf i.Tag Is MenuItemActReplace)
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Roles: an item's needed role is met by the user's role or a higher one (Administrator is
+    ''' the highest, Browse the lowest).
+    ''' </summary>
+    <Fact>
+    Public Sub RoleManagerComparesCurrentUsersRole()
+        Using h As New TestHost()
+            h.App.LogOn(h.Database, "Allison Mikola", "")
+            Dim oRoles As New RoleManager(h.App.ActFramework)
+            Assert.True(oRoles.checkRole(RoleManager.enmRoles.Browse))
+            Assert.True(oRoles.checkRole(RoleManager.enmRoles.Standard))
+            Assert.False(oRoles.checkRole(RoleManager.enmRoles.Manager))
+            h.App.LogOff()
+            h.LogOn()
+            Assert.True(New RoleManager(h.App.ActFramework).checkRole(RoleManager.enmRoles.Administrator))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Migration: an old SybeVel3 config.xml is imported (with the progress window) into the v6
     ''' items: its AutoNum settings become the contact AutoNum item, without an error message.
     ''' </summary>
