@@ -289,8 +289,9 @@ Public Class SingletonController
         ' Get this process.
         Dim hwndMain As IntPtr = Diagnostics.Process.GetCurrentProcess().MainWindowHandle
 
-        ' No window found.
-        If hwndMain.Equals(IntPtr.Zero) Then Return Nothing
+        ' No window found. Mono gives no process a main window handle: there the first visible
+        ' form of the process is its main window.
+        If hwndMain.Equals(IntPtr.Zero) Then Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible)
 
         ' Return the form.
         Return DirectCast(Control.FromHandle(hwndMain), Form)
