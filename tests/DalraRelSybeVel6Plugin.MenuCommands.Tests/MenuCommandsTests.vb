@@ -78,6 +78,35 @@ Public Class MenuCommandsTests
         Click(h, "ms-ui://DalraRel/SybeVel/UmkreisSuche/", oItem)
     End Sub
 
+    ''' <summary>
+    ''' Clicks the ACTReplace item in the contact view; in its window the field (Nothing: none),
+    ''' search and replacement texts are entered over all contacts and Replace is pressed. Returns
+    ''' the window's status line.
+    ''' </summary>
+    Private Shared Function Replace(ByVal h As TestHost, ByVal sField As String, ByVal sFind As String, ByVal sReplace As String) As String
+        Dim oItem As IMenuItemPlugin = AddItem(h, MenuItemManager.enmMenuFunction.ACTReplace)
+        h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+        Dim sStatus As String = Nothing
+        h.OnDialog = Function(f)
+                         Dim frm As ActReplace.ActReplaceForm = TryCast(f, ActReplace.ActReplaceForm)
+                         If frm Is Nothing Then Return True
+                         If sStatus IsNot Nothing Then Return sStatus.Length > 0
+                         sStatus = ""
+                         ' Pressed after this timer tick, so that the closer sees its messages.
+                         frm.BeginInvoke(Sub()
+                                             If sField IsNot Nothing Then frm.cbField.SelectedItem = frm.cbField.Items.Cast(Of ComboItem).Single(Function(i) i.Value = sField)
+                                             frm.cbSuchen.Text = sFind
+                                             frm.cbErsetzen.Text = sReplace
+                                             frm.optCompleteList.Checked = True
+                                             frm.cmdErsetzen.PerformClick()
+                                             sStatus = frm.lblStatus.Text & " "
+                                         End Sub)
+                         Return False
+                     End Function
+        Click(h, "ms-ui://DalraRel/SybeVel/ActReplace/", oItem)
+        Return sStatus.TrimEnd()
+    End Function
+
     Private Shared Function Names(ByVal oList As IEnumerable) As String()
         Return oList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).OrderBy(Function(s) s).ToArray()
     End Function
@@ -249,6 +278,35 @@ Public Class MenuCommandsTests
             oItem.SourceCode = ""
             Click(h, "ms-ui://DalraRel/SybeVel/AutoData/", oItem)
             Assert.StartsWith(AutoData.ResAutoData.msgMisingVBCode, Shown(h).Single())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' ACTReplace: the text found in the chosen field of all contacts is replaced in the host's
+    ''' records and the count is reported.
+    ''' </summary>
+    <Fact>
+    Public Sub ActReplace_ReplacesInFieldOfAllRecords_CountReported()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim sStatus As String = Replace(h, "TBL_CONTACT.BUSINESS_CITY", "berlin", "Berlin-Mitte")
+            Assert.Equal("6 von 6 geprüft (2 ersetzt).", sStatus)
+            Assert.Equal("Berlin-Mitte", Contact(h, "Jonas Weber")("TBL_CONTACT.BUSINESS_CITY"))
+            Assert.Equal("Hamburg", Contact(h, "Peter Schmidt")("TBL_CONTACT.BUSINESS_CITY"))
+            Assert.Equal(New String() {"ActReplaceForm"}, Shown(h))
+        End Using
+    End Sub
+
+    ''' <summary>Without a field, or without a search text, nothing is replaced and the user is told.</summary>
+    <Fact>
+    Public Sub ActReplace_NoFieldOrEmptyText_Refused()
+        Using h As New TestHost()
+            h.LogOn()
+            Replace(h, Nothing, "Berlin", "X")
+            Assert.Equal(New String() {ActReplace.ResActReplace.fehlerFeld, "ActReplaceForm"}, Shown(h))
+            Replace(h, "TBL_CONTACT.BUSINESS_CITY", "", "X")
+            Assert.Equal(New String() {ActReplace.ResActReplace.fehlerSuchbegriff, "ActReplaceForm"}, Shown(h))
+            Assert.Equal("Berlin", Contact(h, "Jonas Weber")("TBL_CONTACT.BUSINESS_CITY"))
         End Using
     End Sub
 
