@@ -310,4 +310,29 @@ Public Class MenuCommandsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Quick search without text, or with an item that names no field, is refused with its message
+    ''' and leaves the current list as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub SchnellSuche_EmptyTextOrNoField_Refused()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim iCount As Integer = h.App.ApplicationState.CurrentContactList.Count
+            Dim oItem As MenuItemSchnellSuche = CType(AddItem(h, MenuItemManager.enmMenuFunction.SchnellSuche), MenuItemSchnellSuche)
+            oItem.FieldArray = New String() {"TBL_CONTACT.BUSINESS_CITY"}
+            h.OnDialog = Function(f)
+                             If TypeOf f Is SchnellSuche.SchnellSucheForm Then f.DialogResult = DialogResult.OK
+                             Return True
+                         End Function
+            Click(h, "ms-ui://DalraRel/SybeVel/SchnellSuche/", oItem)
+            Assert.Equal(New String() {"SchnellSucheForm", SchnellSuche.ResSchnellSuche.msgNoSearchText}, Shown(h))
+
+            oItem.FieldArray = New String() {}
+            Click(h, "ms-ui://DalraRel/SybeVel/SchnellSuche/", oItem)
+            Assert.Equal(New String() {String.Format(SchnellSuche.ResSchnellSuche.msgNoFields, oItem.Name)}, Shown(h))
+            Assert.Equal(iCount, h.App.ApplicationState.CurrentContactList.Count)
+        End Using
+    End Sub
+
 End Class
