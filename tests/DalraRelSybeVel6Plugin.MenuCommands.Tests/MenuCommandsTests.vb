@@ -335,4 +335,48 @@ Public Class MenuCommandsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The item's settings dialog, opened from the Settings window, shows the item's source; the
+    ''' source edited there and the menu icon chosen in the icon selection are saved to the item,
+    ''' and the next click runs the new source.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoData_SettingsDialogOpensAndSavesSourceAndIcon()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oItem As MenuItemAutoData = CType(AddItem(h, MenuItemManager.enmMenuFunction.AutoData), MenuItemAutoData)
+            oItem.SourceCode = "' noch leer"
+            Dim sOpened As String = Nothing
+            h.OnDialog = Function(f)
+                             If TypeOf f Is Icons.FormIconSelection Then
+                                 CType(f, Icons.FormIconSelection).ListViewIcons.Items("Communication_Phone").Selected = True
+                                 f.DialogResult = DialogResult.OK
+                                 Return True
+                             End If
+                             Dim dlg As ConfigMenuItemAutoData = TryCast(f, ConfigMenuItemAutoData)
+                             If dlg Is Nothing Then Return True
+                             If sOpened IsNot Nothing Then Return False
+                             sOpened = dlg.Editor.GetCustomCode()
+                             dlg.BeginInvoke(Sub()
+                                                 dlg.TabControl1.SelectedIndex = 0
+                                                 dlg.cmdSelectIcon.PerformClick()
+                                                 dlg.TabControl1.SelectedIndex = 1
+                                                 dlg.Editor.SetCustomCode("ACTApp.ApplicationState.CurrentContact(""TBL_CONTACT.USER3"") = ""neu""" & vbCrLf & "ACTApp.ApplicationState.CurrentContact.Update()")
+                                                 dlg.DialogResult = DialogResult.OK
+                                             End Sub)
+                             Return False
+                         End Function
+            Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+                GetType(ConfigForm).GetMethod("editItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oConfig, New Object() {oItem})
+            End Using
+            Assert.Equal("' noch leer", sOpened.Trim())
+            Assert.Equal("Communication_Phone", oItem.IconName)
+
+            h.App.UIContactManager.ShowContact(Contact(h, "Peter Schmidt"))
+            Click(h, "ms-ui://DalraRel/SybeVel/AutoData/", oItem)
+            Assert.Empty(Shown(h))
+            Assert.Equal("neu", Contact(h, "Peter Schmidt")("TBL_CONTACT.USER3"))
+        End Using
+    End Sub
+
 End Class

@@ -28,21 +28,21 @@ Namespace Icons
             End Get
         End Property
 
-        Friend Shared ReadOnly Property IconDefault() As System.Drawing.Icon
+        Friend Shared ReadOnly Property General_Default() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("IconDefault", resourceCulture), System.Drawing.Icon)
+                Return CType(ResourceManager.GetObject("General_Default", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
 
-        Friend Shared ReadOnly Property IconScript() As System.Drawing.Icon
+        Friend Shared ReadOnly Property General_Script() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("IconScript", resourceCulture), System.Drawing.Icon)
+                Return CType(ResourceManager.GetObject("General_Script", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
 
-        Friend Shared ReadOnly Property IconPhone() As System.Drawing.Icon
+        Friend Shared ReadOnly Property Communication_Phone() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("IconPhone", resourceCulture), System.Drawing.Icon)
+                Return CType(ResourceManager.GetObject("Communication_Phone", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
     End Class
