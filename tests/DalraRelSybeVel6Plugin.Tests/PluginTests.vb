@@ -120,6 +120,32 @@ Public Class PluginTests
     End Sub
 
     ''' <summary>
+    ''' Settings, enable and reset: switching ACTPlus off and on in the list is stored in the
+    ''' user's preferences; "reset ACTPlus" stores the defaults again, with ACTPlus off.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsEnableActPlusIsStored_ResetTurnsItOff()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oActPlus As ActPlus.ActPlusClass = CType(h.ActivatePart("_ActPlus"), ActPlus.ActPlusClass)
+            Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+                oConfig.setEnabled(oActPlus, False)
+                oActPlus.Enabled = True
+                oActPlus.loadPref(PrefManagerDB.LoadMode.LoadNormal, PrefOptionAttribute.SyncType.ALL_DATA)
+                Assert.False(oActPlus.Enabled)
+                oConfig.setEnabled(oActPlus, True)
+                oActPlus.Enabled = False
+                oActPlus.loadPref(PrefManagerDB.LoadMode.LoadNormal, PrefOptionAttribute.SyncType.ALL_DATA)
+                Assert.True(oActPlus.Enabled)
+
+                h.Manager.resetActPlus()
+                oActPlus.loadPref(PrefManagerDB.LoadMode.LoadNormal, PrefOptionAttribute.SyncType.ALL_DATA)
+                Assert.False(oActPlus.Enabled)
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Roles: an item's needed role is met by the user's role or a higher one (Administrator is
     ''' the highest, Browse the lowest).
     ''' </summary>
