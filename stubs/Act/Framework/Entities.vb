@@ -21,32 +21,32 @@ Namespace Act.Framework.Database
         Blob = 15
         Picklist = 16
         PhoneNumber = 17
-        [Integer] = 18
-        Number = 19
-        CurrencyFormatted = 20
-        CurrencyRaw = 21
-        DateDM = 22
-        DateFormatted = 23
-        DateYear = 24
-        DateYMD = 25
-        Text = 26
-        FormattedText = 27
-        TextField = 28
-        Memo = 29
-        LongText = 30
-        String50 = 31
-        Type = 32
-        AppointmentState = 33
-        CharString = 34
-        WideText = 35
-        WideString = 36
-        Formatted = 37
-        [Long] = 38
-        Float = 39
-        Url = 40
-        RowId = 41
-        PickListMultiple = 42
-        DateTime4 = 43
+        [Integer] = 7
+        Number = 9
+        CurrencyFormatted = 8
+        CurrencyRaw = 6
+        DateDM = 10
+        DateFormatted = 12
+        DateYear = 11
+        DateYMD = 13
+        Text = 1
+        FormattedText = 16
+        TextField = 2
+        Memo = 3
+        LongText = 5
+        String50 = 17
+        Type = 4
+        AppointmentState = 18
+        CharString = 19
+        WideText = 20
+        WideString = 21
+        Formatted = 22
+        [Long] = 23
+        Float = 24
+        Url = 25
+        RowId = 26
+        PickListMultiple = 27
+        DateTime4 = 28
     End Enum
 End Namespace
 
@@ -194,12 +194,11 @@ Namespace Act.Framework.MutableEntities
             Get
                 Select Case _type
                     Case Database.FieldDataType.Boolean : Return GetType(Boolean)
-                    Case Database.FieldDataType.Date, Database.FieldDataType.DateTime, Database.FieldDataType.DateTime4, Database.FieldDataType.Time, Database.FieldDataType.TimeStamp,
-                         Database.FieldDataType.DateDM, Database.FieldDataType.DateFormatted, Database.FieldDataType.DateYear, Database.FieldDataType.DateYMD
+                    Case Database.FieldDataType.Date, Database.FieldDataType.DateTime, Database.FieldDataType.DateTime4, Database.FieldDataType.Time, Database.FieldDataType.TimeStamp
                         Return GetType(Nullable(Of DateTime))
-                    Case Database.FieldDataType.Integer8, Database.FieldDataType.Long, Database.FieldDataType.Number64, Database.FieldDataType.Integer, Database.FieldDataType.Number
+                    Case Database.FieldDataType.Integer8, Database.FieldDataType.Number64, Database.FieldDataType.Long
                         Return GetType(Integer)
-                    Case Database.FieldDataType.Float, Database.FieldDataType.Currency, Database.FieldDataType.CurrencyFormatted, Database.FieldDataType.CurrencyRaw
+                    Case Database.FieldDataType.Currency, Database.FieldDataType.Float
                         Return GetType(Decimal)
                     Case Database.FieldDataType.Image, Database.FieldDataType.Blob : Return GetType(Byte())
                     Case Else : Return GetType(String)

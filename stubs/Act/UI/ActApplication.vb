@@ -414,7 +414,7 @@ Namespace Act.UI
 
         Private Function ToMenuItem(c As Act.UI.Core.CommandBarControl) As System.Windows.Forms.MenuItem
             Dim mi As New System.Windows.Forms.MenuItem(c.Text) With {.Enabled = c.Enabled, .Tag = c}
-            If c.SubItems IsNot Nothing Then
+            If c.SubItems.Length > 0 OrElse Not TypeOf c Is Act.UI.Core.CommandBarButton Then
                 For Each s In c.SubItems
                     If Not s.IsVisible Then Continue For
                     If s.HasSeparator AndAlso mi.MenuItems.Count > 0 Then mi.MenuItems.Add("-")

@@ -41,10 +41,10 @@ Namespace Act.UI.Core
             End Set
         End Property
 
-        ''' <summary>The sub-items (Nothing when there are none).</summary>
+        ''' <summary>The sub-items (an empty array when there are none).</summary>
         Public ReadOnly Property SubItems As CommandBarControl()
             Get
-                Return If(_subItems.Count = 0, Nothing, _subItems.ToArray())
+                Return _subItems.ToArray()
             End Get
         End Property
 
