@@ -379,4 +379,38 @@ Public Class MenuCommandsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The search mode chosen in the dialog narrows the current lookup or adds to it instead of
+    ''' replacing it.
+    ''' </summary>
+    <Fact>
+    Public Sub SchnellSuche_NarrowsAndAddsToCurrentLookup()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oItem As MenuItemSchnellSuche = CType(AddItem(h, MenuItemManager.enmMenuFunction.SchnellSuche), MenuItemSchnellSuche)
+            oItem.FieldArray = New String() {"TBL_CONTACT.FULLNAME", "TBL_CONTACT.BUSINESS_CITY"}
+            Dim sText As String = Nothing
+            Dim eMode As LookupManager.ACTSuchModus
+            h.OnDialog = Function(f)
+                             Dim frm As SchnellSuche.SchnellSucheForm = TryCast(f, SchnellSuche.SchnellSucheForm)
+                             If frm Is Nothing Then Return True
+                             frm.cbSuche.Text = sText
+                             frm.optSuchModusErsetzen.Checked = (eMode = LookupManager.ACTSuchModus.Ersetzen)
+                             frm.optSuchModusEingrenzen.Checked = (eMode = LookupManager.ACTSuchModus.Eingrenzen)
+                             frm.optSuchModusHinzufügen.Checked = (eMode = LookupManager.ACTSuchModus.Hinzufügen)
+                             frm.DialogResult = DialogResult.OK
+                             Return True
+                         End Function
+            For Each oStep As Tuple(Of String, LookupManager.ACTSuchModus, String()) In {
+                    Tuple.Create("Berlin", LookupManager.ACTSuchModus.Ersetzen, New String() {"Anna Becker", "Jonas Weber"}),
+                    Tuple.Create("Weber", LookupManager.ACTSuchModus.Eingrenzen, New String() {"Jonas Weber"}),
+                    Tuple.Create("Wien", LookupManager.ACTSuchModus.Hinzufügen, New String() {"Jonas Weber", "Maria Huber"})}
+                sText = oStep.Item1
+                eMode = oStep.Item2
+                Click(h, "ms-ui://DalraRel/SybeVel/SchnellSuche/", oItem)
+                Assert.Equal(oStep.Item3, Names(h.App.ApplicationState.CurrentContactList))
+            Next
+        End Using
+    End Sub
+
 End Class
