@@ -82,6 +82,7 @@ Public Class PluginTests
                 Assert.Equal("K-", oItem.Prefix)
                 Assert.Equal(5, oItem.NumLength)
             End Using
+            Assert.Empty(h.Dialogs)
         End Using
     End Sub
 
