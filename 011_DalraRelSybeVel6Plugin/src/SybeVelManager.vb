@@ -147,6 +147,7 @@ Public Class SybeVelManager
                 ' takes its "no registration" branch, which disables all features.
                 _Registration = New Registration()
                 _Registration.init(ResSybeVel.DemoTextTitel & vbNewLine & ResSybeVel.DemoTextAutoNum & vbNewLine & ResSybeVel.DemoTextACTReplace)
+                MSGlobal.ProductDisplayName = MSGlobal.GetProductDisplayName(_Registration)
             Catch ex As Exception
                 MsgBox("Es konnte nicht die DalraRel Registrierung initalisiert werden." & vbNewLine & vbNewLine & ex.Message)
             End Try
