@@ -23,10 +23,46 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub Load_RegistersControlWithPluginForContactRegion()
-        Using h As New TestHost
-            Assert.Equal(ActGlobal.ActRegion.Contact, DirectCast(h.Control, IAutoData).ActRegion)
-            Assert.True(h.Control.Button.Enabled)
+    Public Sub InvokeAutoData_ClicksRegisteredControlWhichStopsAtRefusedLicence()
+        Using h As New TestHost, d As New DialogCloser
+            h.Control.Source = "Return ""x"""
+            h.Control.TargetFields = "User 1"
+            h.SetValue("User 1", "before")
+            h.Plugin.InvokeAutoData("adTest")
+            Assert.Equal("before", h.Value("User 1"))
+            Assert.Contains("Demoversion", d.Texts.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SourceEditor_TestRunsScriptOnCurrentRecordWithoutWriting()
+        Using h As New TestHost, d As New DialogCloser
+            Dim f As New SourceSelectionForm With {.oActRegion = ActGlobal.ActRegion.Contact}
+            f.Show()
+            h.SetValue("User 2", "old")
+            Dim sResult As String = f.calcSource("AutoData.setFieldValue(""User 2"", ""new"")" & vbCrLf & "Return ""{!First Name}""", f.lFormularMode)
+            Assert.Equal(h.Value("First Name"), sResult)
+            Assert.Equal("old", h.Value("User 2"))
+            Assert.Contains("new", d.Texts.Single())
+            f.DialogResult = DialogResult.OK
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LayoutDesigner_EditSourceVerbWritesEditorTextIntoSource()
+        Using h As New TestHost, d As New DialogCloser(Sub(f)
+                                                           Dim sf = TryCast(f, SourceSelectionForm)
+                                                           If sf Is Nothing Then Return
+                                                           sf.txtCode.Text = "Return ""x""" & vbCrLf
+                                                           sf.DialogResult = DialogResult.OK
+                                                       End Sub)
+            Dim df As New Act.UI.Designer.Layout.DesignerForm("contact")
+            Dim c As System.Windows.Forms.Control = df.AddControl(GetType(AutoData3))
+            Dim verbs = df.DesignerHost.GetDesigner(c).Verbs
+            verbs.Cast(Of System.ComponentModel.Design.DesignerVerb)().Single(Function(v) v.Text = "Quelle bearbeiten ...").Invoke()
+            Assert.Equal("Return ""x""", DirectCast(c, AutoData3).Source)
+            df.Close()
         End Using
     End Sub
 

@@ -8,6 +8,7 @@ Friend Class TestHost
     Implements IDisposable
 
     Public ReadOnly App As Act.UI.ActApplication
+    Public ReadOnly Plugin As New DalraRel.SybeVel6.Plugin.SybeVelManager
     Public ReadOnly Control As AutoData3
     Private ReadOnly m_sDatabase As String
 
@@ -22,17 +23,24 @@ Friend Class TestHost
         End If
     End Sub
 
+    ' Exceptions that the forms' event handlers threw (the message loop hands them here); none may occur.
+    Public ReadOnly Exceptions As New List(Of Exception)
+
+    Private Sub OnThreadException(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Exceptions.Add(e.Exception)
+    End Sub
+
     Public Sub New()
+        AddHandler Application.ThreadException, AddressOf OnThreadException
         m_sDatabase = IO.Path.GetTempFileName()
         IO.File.Copy(Act.Framework.ActFramework.SampleDatabasePath, m_sDatabase, True)
         App = New Act.UI.ActApplication
-        App.LoadPlugin(New DalraRel.SybeVel6.Plugin.SybeVelManager)
+        App.LoadPlugin(Plugin)
         App.LogOn(m_sDatabase, "Chris Huffman", "")
         App.ChangeCurrentView("ContactDetailView")
         App.Show()
         Control = New AutoData3 With {.Name = "adTest"}
-        DirectCast(App.CurrentView, System.Windows.Forms.Control).Controls.Add(Control)
-        Control.CreateControl()
+        DirectCast(App.CurrentView, Act.UI.EntityDetailViewBase).AddLayoutControl(Control)
     End Sub
 
     Public Function Contact(ByVal i As Integer) As Act.Framework.Contacts.Contact
@@ -73,11 +81,13 @@ Friend Class TestHost
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        RemoveHandler Application.ThreadException, AddressOf OnThreadException
         App.Dispose()
         Try
             IO.File.Delete(m_sDatabase)
         Catch
         End Try
+        Assert.Empty(Exceptions)
     End Sub
 End Class
 
@@ -122,7 +132,7 @@ Friend Class DialogCloser
 
     Private Sub m_Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Timer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If f.Modal AndAlso f.Visible Then
+            If f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated Then
                 m_Timer.Stop()
                 Dim sb As New Text.StringBuilder
                 Collect(f, sb)
