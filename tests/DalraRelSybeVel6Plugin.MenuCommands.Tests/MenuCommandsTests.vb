@@ -201,7 +201,7 @@ Public Class MenuCommandsTests
             SearchAround(h, "Anna Becker", Nothing, "10")
             Assert.Equal(New String() {"FormUmkreisSuche"}, Shown(h))
             Assert.Equal(New String() {"Anna Becker", "Jonas Weber"}, Names(h.App.ApplicationState.CurrentContactList))
-            Assert.Contains("2", h.App.StatusBar.Panels(1).Text)
+            Assert.Equal(String.Format(UmkreisSuche.ResUmkreisSuche.MsgFoundContactsInTheAreaOfZIPCode, 2, 10, "10115"), h.App.StatusBar.Panels(1).Text)
         End Using
     End Sub
 
