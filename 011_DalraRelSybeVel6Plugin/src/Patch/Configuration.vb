@@ -75,7 +75,7 @@ Public Class Configuration
         Dim lstCultures() As System.Globalization.CultureInfo
         Dim currCulture As System.Globalization.CultureInfo
         Dim i As Integer
-        lstCultures = System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.FrameworkCultures)
+        lstCultures = System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.NeutralCultures Or System.Globalization.CultureTypes.SpecificCultures)
 
         oCombobox.SuspendLayout()
         oCombobox.Items.Clear()
