@@ -158,7 +158,8 @@ Public Class MenuCommandsTests
 
     ''' <summary>
     ''' A field that already holds a value is only overwritten after a Yes; after No value and
-    ''' counter stay. The settings dialog's reset makes the counter start at 1 again.
+    ''' counter stay. The settings dialog's reset makes the counter start at 1 again. A number too
+    ''' long for the field is refused.
     ''' </summary>
     <Fact>
     Public Sub AutoNum_FieldWithValueAsked_ResetInSettingsStartsAgain()
@@ -187,6 +188,12 @@ Public Class MenuCommandsTests
                 oDialog.cmdNextNumberReset.PerformClick()
             End Using
             Assert.Equal("K-00001/26", Number(h, oItem, "Maria Huber"))
+
+            ' A number longer than the field (User 1 holds 64 characters) is not written.
+            oItem.NumLength = 70
+            Assert.Equal("", Number(h, oItem, "Anna Becker"))
+            Assert.Equal(New String() {String.Format(AutoNum.ResAutoNum.msgValueTooLong, "K-" & New String("0"c, 69) & "2/26", 64)}, Shown(h))
+            Assert.Equal(2, oItem.NextNumber)
         End Using
     End Sub
 
