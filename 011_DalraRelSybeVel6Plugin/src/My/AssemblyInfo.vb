@@ -15,3 +15,4 @@ Imports System.Runtime.InteropServices
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.Tests")>
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.MenuCommands.Tests")>
 <Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.BrowserTab.Tests")>
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("DalraRelSybeVel6Plugin.ActPlus.Tests")>
