@@ -387,35 +387,40 @@ Public Class MenuCommandsTests
     End Sub
 
     ''' <summary>
-    ''' The search mode chosen in the dialog narrows the current lookup or adds to it instead of
-    ''' replacing it.
+    ''' The phrase mode and search mode chosen in the dialog: all words must each be found in one of
+    ''' the fields; the search narrows the current lookup or adds to it instead of replacing it.
     ''' </summary>
     <Fact>
-    Public Sub SchnellSuche_NarrowsAndAddsToCurrentLookup()
+    Public Sub SchnellSuche_AllWords_NarrowsAndAddsToCurrentLookup()
         Using h As New TestHost()
             h.LogOn()
             Dim oItem As MenuItemSchnellSuche = CType(AddItem(h, MenuItemManager.enmMenuFunction.SchnellSuche), MenuItemSchnellSuche)
             oItem.FieldArray = New String() {"TBL_CONTACT.FULLNAME", "TBL_CONTACT.BUSINESS_CITY"}
             Dim sText As String = Nothing
+            Dim bAllWords As Boolean
             Dim eMode As LookupManager.ACTSuchModus
             h.OnDialog = Function(f)
                              Dim frm As SchnellSuche.SchnellSucheForm = TryCast(f, SchnellSuche.SchnellSucheForm)
                              If frm Is Nothing Then Return True
                              frm.cbSuche.Text = sText
+                             frm.optPhraseModusAllWords.Checked = bAllWords
+                             frm.optPhraseModusExactPhrase.Checked = Not bAllWords
                              frm.optSuchModusErsetzen.Checked = (eMode = LookupManager.ACTSuchModus.Ersetzen)
                              frm.optSuchModusEingrenzen.Checked = (eMode = LookupManager.ACTSuchModus.Eingrenzen)
                              frm.optSuchModusHinzufügen.Checked = (eMode = LookupManager.ACTSuchModus.Hinzufügen)
                              frm.DialogResult = DialogResult.OK
                              Return True
                          End Function
-            For Each oStep As Tuple(Of String, LookupManager.ACTSuchModus, String()) In {
-                    Tuple.Create("Berlin", LookupManager.ACTSuchModus.Ersetzen, New String() {"Anna Becker", "Jonas Weber"}),
-                    Tuple.Create("Weber", LookupManager.ACTSuchModus.Eingrenzen, New String() {"Jonas Weber"}),
-                    Tuple.Create("Wien", LookupManager.ACTSuchModus.Hinzufügen, New String() {"Jonas Weber", "Maria Huber"})}
+            For Each oStep As Tuple(Of String, Boolean, LookupManager.ACTSuchModus, String()) In {
+                    Tuple.Create("Berlin Becker", True, LookupManager.ACTSuchModus.Ersetzen, New String() {"Anna Becker"}),
+                    Tuple.Create("Berlin", False, LookupManager.ACTSuchModus.Ersetzen, New String() {"Anna Becker", "Jonas Weber"}),
+                    Tuple.Create("Weber", False, LookupManager.ACTSuchModus.Eingrenzen, New String() {"Jonas Weber"}),
+                    Tuple.Create("Wien", False, LookupManager.ACTSuchModus.Hinzufügen, New String() {"Jonas Weber", "Maria Huber"})}
                 sText = oStep.Item1
-                eMode = oStep.Item2
+                bAllWords = oStep.Item2
+                eMode = oStep.Item3
                 Click(h, "ms-ui://DalraRel/SybeVel/SchnellSuche/", oItem)
-                Assert.Equal(oStep.Item3, Names(h.App.ApplicationState.CurrentContactList))
+                Assert.Equal(oStep.Item4, Names(h.App.ApplicationState.CurrentContactList))
             Next
         End Using
     End Sub
