@@ -87,7 +87,8 @@ Partial Public Class SyntaxHighlighter
         Dim oScroll As Point = RTBScrollPos(rtb)
         lockRTB(rtb)
         Try
-            rtb.Rtf = sRtf
+            ' ParseRtf writes "?" as the control symbol \?, which Mono's RTF reader drops.
+            rtb.Rtf = sRtf.Replace("\?", "?")
             rtb.Select(Math.Min(lSelStart, rtb.TextLength), lSelLength)
             RTBScrollPos(rtb) = oScroll
         Finally

@@ -147,12 +147,11 @@ Namespace Global.System.Windows.Forms
             End If
         End Sub
 
-        ''' <summary>A print preview of what is shown (address and text).</summary>
+        ''' <summary>The print preview: a window with what is shown (address and text); no printer is needed.</summary>
         Public Sub ShowPrintPreviewDialog()
-            Using oDoc As New Drawing.Printing.PrintDocument, oDialog As New PrintPreviewDialog
-                AddHandler oDoc.PrintPage, Sub(s, pe) pe.Graphics.DrawString(DisplayText, Font, Drawing.Brushes.Black, pe.MarginBounds)
-                oDialog.Document = oDoc
-                oDialog.ShowDialog(FindForm())
+            Using oPreview As New Form With {.Text = "Print preview", .ClientSize = New Drawing.Size(600, 400), .ShowInTaskbar = False}
+                oPreview.Controls.Add(New TextBox With {.Multiline = True, .ReadOnly = True, .Dock = DockStyle.Fill, .Text = DisplayText.Replace(vbLf, vbCrLf)})
+                oPreview.ShowDialog(FindForm())
             End Using
         End Sub
 

@@ -143,4 +143,168 @@ Public Class BrowserTabTests
             Assert.True(WaitFor(Function() Shown(oMap) = "http://127.0.0.1/map?city=Berlin&name=Weber"), Shown(oMap))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TemplateTakesEnvironmentVariablesAndEncodesValuesOnlyWhenAsked()
+        Environment.SetEnvironmentVariable("BTAB_HOST", "127.0.0.1")
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "Encoded", "http://%BTAB_HOST%/c?" & vbNewLine & "firm={!ACT.Contact.Company}", fill:=Sub(d) d.chkUTF8.Checked = True)
+            AddTab(h, "Plain", "http://%BTAB_HOST%/c?firm={!ACT.Contact.Company}")
+            Assert.Equal("http://127.0.0.1/c?firm=Becker+B%c3%bcro+GmbH", Open(h, "Encoded").URL)
+            Assert.Equal("http://127.0.0.1/c?firm=Becker Büro GmbH", Open(h, "Plain").URL)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnknownRegionOrFieldIsShownAsAnErrorInTheTab()
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "Region", "http://127.0.0.1/?x={!ACT.Kunde.City}")
+            AddTab(h, "Field", "http://127.0.0.1/?x={!ACT.Contact.Shoe Size}")
+            Dim oRegion As BrowserTabPage = Open(h, "Region")
+            Assert.Contains("unknown data domain Kunde", oRegion.webBrowser1.Document.Text)
+            Assert.Equal("about:blank", Shown(oRegion))
+            Assert.Contains("unknown field Shoe Size", Open(h, "Field").webBrowser1.Document.Text)
+        End Using
+    End Sub
+
+    ''' <summary>Dialog values: stored for all users (global), needing the role.</summary>
+    Private Shared Function ForAll(ByVal eRole As RoleManager.enmRoles) As Action(Of ConfigBrowserTab)
+        Return Sub(d)
+                   d.chkGlobalPref.Checked = True
+                   d.cbNeededRole.SelectedIndex = eRole
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub OnlyTabsTheUsersRoleAllowsAndEnabledTabsAppear()
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "Admins", "http://127.0.0.1/a", fill:=ForAll(RoleManager.enmRoles.Administrator))
+            AddTab(h, "All", "http://127.0.0.1/b", fill:=ForAll(RoleManager.enmRoles.Browse))
+            AddTab(h, "Off", "http://127.0.0.1/c", fill:=ForAll(RoleManager.enmRoles.Browse))
+            Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+                oConfig.refreshList()
+                oConfig.setEnabled(oConfig.lvItems.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Off").Tag, False)
+            End Using
+            Assert.Equal({"Admins", "All"}, Pages(h).Select(Function(p) p.Text))
+
+            ' An administrator makes the user a Standard user.
+            h.Quit()
+            IO.File.WriteAllText(h.Database, IO.File.ReadAllText(h.Database).Replace("name=""Chris Huffman"" role=""Administrator""", "name=""Chris Huffman"" role=""Standard"""))
+            h.Start()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            Assert.Equal({"All"}, Pages(h).Select(Function(p) p.Text))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RecordChangesInQuickSuccessionGiveOneRefresh()
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "Map", Template)
+            Dim oPage As BrowserTabPage = Open(h, "Map")
+            Dim lBefore As Integer = oPage.webBrowser1.Navigations.Count
+            For Each sName As String In {"Chris Huffman", "Allison Mikola", "Jonas Weber"}
+                h.App.UIContactManager.ShowContact(Contact(h, sName))
+                Pump(200)
+            Next
+            Assert.Equal(lBefore, oPage.webBrowser1.Navigations.Count)
+            Assert.True(WaitFor(Function() Shown(oPage) = "http://127.0.0.1/map?city=Berlin&name=Weber"), Shown(oPage))
+            Pump(1000)
+            Assert.Equal(lBefore + 1, oPage.webBrowser1.Navigations.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoadedLayoutGetsTheTabsAgainWithTheCurrentRecord()
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "Map", Template)
+            Dim oOld As BrowserTabPage = Open(h, "Map")
+            h.App.UIContactManager.ShowContact(Contact(h, "Jonas Weber"))
+            h.App.ApplicationState.LoadLayout(New Act.UI.LayoutDesigner.LayoutFileInfo("Contact", Act.UI.LayoutDesigner.LayoutType.ContactDetailView))
+            Dim oNew As BrowserTabPage = Open(h, "Map")
+            Assert.NotSame(oOld, oNew)
+            Assert.Equal("http://127.0.0.1/map?city=Berlin&name=Weber", Shown(oNew))
+            Assert.True(h.App.ApplicationState.ChangeLayout(New Act.UI.LayoutDesigner.LayoutFileInfo("Contact", Act.UI.LayoutDesigner.LayoutType.ContactDetailView)))
+            Assert.Same(oNew, Pages(h).Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ToolbarGoesBackAndForwardReloadsStopsPrintsAndTogglesTheFullView()
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "Map", Template)
+            Dim oPage As BrowserTabPage = Open(h, "Map")
+            h.App.UIContactManager.ShowContact(Contact(h, "Chris Huffman"))
+            Assert.True(WaitFor(Function() Shown(oPage) = "http://127.0.0.1/map?city=Scottsdale&name=Huffman"), Shown(oPage))
+            oPage.buttonBack.PerformClick()
+            Assert.Equal("http://127.0.0.1/map?city=Berlin&name=Becker", Shown(oPage))
+            Assert.True(oPage.buttonForward.Enabled)
+            oPage.buttonForward.PerformClick()
+            Assert.Equal("http://127.0.0.1/map?city=Scottsdale&name=Huffman", Shown(oPage))
+
+            Dim oChris As Act.Framework.Contacts.Contact = Contact(h, "Chris Huffman")
+            oChris("TBL_CONTACT.BUSINESS_CITY") = "Phoenix"
+            oChris.Update()
+            oPage.buttonReload.PerformClick()
+            Assert.Equal("http://127.0.0.1/map?city=Phoenix&name=Huffman", Shown(oPage))
+
+            oPage.buttonStop.Enabled = True
+            oPage.buttonStop.PerformClick()
+            Assert.Equal(1, oPage.webBrowser1.StopCount)
+            Assert.False(oPage.buttonStop.Enabled)
+
+            h.Dialogs.Clear()
+            oPage.buttonPrintPreview.PerformClick()
+            Assert.Contains("Print preview: Form", h.Dialogs)
+
+            Dim oSplitter As Act.UI.Widgets.ThemedSplitter = CType(Reflect.GetObject(h.App.CurrentView, "split"), Act.UI.Widgets.ThemedSplitter)
+            Assert.False(oSplitter.AtTop)
+            oPage.buttonFullview.PerformClick()
+            Assert.True(oSplitter.AtTop)
+            oPage.buttonFullview.PerformClick()
+            Assert.False(oSplitter.AtTop)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PageScriptObjectShowsARecordInTheHost()
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "Map", Template)
+            Dim oPage As BrowserTabPage = Open(h, "Map")
+            Dim oExternal As Object = oPage.webBrowser1.Document.Window.External
+            Assert.Equal("DalraRel.ACTRemote.IECom.ACTApp", oExternal.GetType().FullName)
+            oExternal.DoCommand1("showcontact", "{" & Contact(h, "Jonas Weber").ID.ToString() & "}")
+            Assert.False(CBool(oExternal.HasAnError), CStr(oExternal.ErrorMessage))
+            Assert.Equal("Jonas Weber", h.App.ApplicationState.CurrentContact.FullName)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KundenInfoTabStartsTheKundenInfoBrowserProgram()
+        Using h As New TestHost()
+            Start(h)
+            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+            AddTab(h, "KI", "kundeninfo://contact/{!ACT.Contact.Last Name}")
+            Dim oPage As BrowserTabPage = Open(h, "KI")
+            Assert.Null(oPage.webBrowser1)
+            h.Dialogs.Clear()
+            oPage.buttonShowKIBrowser.PerformClick()
+            Pump(300)
+            Assert.Contains(h.Dialogs, Function(s) s.Contains("KI4Browser.exe"))
+        End Using
+    End Sub
 End Class
