@@ -211,6 +211,23 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub PropertyEditors_AskRegionThenEditSourceAndTargetFields()
+        Using h As New TestHost, d As New DialogCloser(Sub(f)
+                                                           If TypeOf f Is RegionSelectionForm Then DirectCast(f, RegionSelectionForm).optContact.Checked = True
+                                                           If TypeOf f Is SourceSelectionForm Then DirectCast(f, SourceSelectionForm).txtCode.Text = "Return 1" & vbCrLf
+                                                           If TypeOf f Is TargetFieldSelectionForm Then DirectCast(f, TargetFieldSelectionForm).ListSelected.Items.Add("User 1")
+                                                           f.DialogResult = DialogResult.OK
+                                                       End Sub)
+            Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(h.Control)
+            Dim oSource = DirectCast(props("Source").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
+            Assert.Equal("Return 1", oSource.EditValue(Nothing, New EditorService, "old"))
+            Dim oTargets = DirectCast(props("TargetFields").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
+            Assert.Equal("User 2;User 1", oTargets.EditValue(Nothing, New EditorService, "User 2"))
+            Assert.Equal(4, d.Texts.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Properties_AreLocalizedAndContainerPropertiesHidden()
         Using c As New AutoData3
             Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(c)

@@ -150,3 +150,24 @@ Friend Class DialogCloser
         m_Timer.Dispose()
     End Sub
 End Class
+
+''' <summary>
+''' The property grid's editor service, as the layout designer hands it to a UITypeEditor.
+''' </summary>
+Friend Class EditorService
+    Implements IServiceProvider, System.Windows.Forms.Design.IWindowsFormsEditorService
+
+    Public Function GetService(ByVal serviceType As Type) As Object Implements IServiceProvider.GetService
+        Return If(serviceType Is GetType(System.Windows.Forms.Design.IWindowsFormsEditorService), Me, Nothing)
+    End Function
+
+    Public Function ShowDialog(ByVal dialog As Form) As DialogResult Implements System.Windows.Forms.Design.IWindowsFormsEditorService.ShowDialog
+        Return dialog.ShowDialog()
+    End Function
+
+    Public Sub DropDownControl(ByVal control As System.Windows.Forms.Control) Implements System.Windows.Forms.Design.IWindowsFormsEditorService.DropDownControl
+    End Sub
+
+    Public Sub CloseDropDown() Implements System.Windows.Forms.Design.IWindowsFormsEditorService.CloseDropDown
+    End Sub
+End Class
