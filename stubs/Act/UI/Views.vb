@@ -307,6 +307,9 @@ Namespace Act.UI.Widgets
     Public Class ThemedSplitter
         Inherits System.Windows.Forms.Splitter
         Private _oldHeight As Integer
+        Public Sub New()
+            MinExtra = 0
+        End Sub
         Public ReadOnly Property AtTop As Boolean
             Get
                 Return Parent IsNot Nothing AndAlso SplitPosition >= Parent.ClientSize.Height - Height - 1
