@@ -67,6 +67,18 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub Output_ToPhoneFieldRepairsRawNumberAndShowsMessage()
+        Using h As New TestHost, d As New DialogCloser
+            Dim oPhone = h.App.ActFramework.PhoneManager.GetPhoneNumberFieldDescriptor("Phone")
+            oPhone.SetValue(h.App.ApplicationState.CurrentContact, New Act.Framework.Phones.PhoneNumber With {.FormattedNumber = "1", .RawNumber = "1"})
+            h.Control.MsgText = "Neu: {0}"
+            h.Control.displayOutput("+49 (30) 12345", ActGlobal.ActRegion.Contact, "Phone", True, False, True)
+            Assert.Equal("493012345", oPhone.GetValue(h.App.ApplicationState.CurrentContact).RawNumber)
+            Assert.Contains("Neu: +49 (30) 12345", d.Texts.Single())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScriptWithCompileError_StopsWithoutWriting()
         Using h As New TestHost, d As New DialogCloser
             h.Control.Source = "Return undefinedName("
