@@ -223,6 +223,29 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub LayoutDesigner_SaveAndLoadAutoDataVerbsCarryTheProperties()
+        Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
+        Using h As New TestHost, d As New DialogCloser(Sub(f)
+                                                           f.Controls.OfType(Of ComboBox)().First(Function(x) x.GetType() Is GetType(ComboBox) AndAlso Not x.Text.Contains("*.")).Text = sFile
+                                                           Dim b = If(DialogCloser.FindButton(f, "Save"), DialogCloser.FindButton(f, "Open"))
+                                                           b.PerformClick()
+                                                       End Sub)
+            Dim df As New Act.UI.Designer.Layout.DesignerForm("contact")
+            Dim c1 = DirectCast(df.AddControl(GetType(AutoData3)), AutoData3)
+            c1.Source = "Return 1"
+            c1.TargetFields = "User 1"
+            Dim c2 = DirectCast(df.AddControl(GetType(AutoData3)), AutoData3)
+            Dim Verb = Function(c As AutoData3, sText As String) df.DesignerHost.GetDesigner(c).Verbs.Cast(Of System.ComponentModel.Design.DesignerVerb)().Single(Function(v) v.Text = sText)
+            Verb(c1, "AutoData speichern ...").Invoke()
+            Verb(c2, "AutoData laden ...").Invoke()
+            Assert.Equal("Return 1", c2.Source)
+            Assert.Equal("User 1", c2.TargetFields)
+            Assert.Equal(2, d.Texts.Count)
+        End Using
+        IO.File.Delete(sFile)
+    End Sub
+
+    <Fact>
     Public Sub PropertyEditors_AskRegionThenEditSourceAndTargetFields()
         Using h As New TestHost, d As New DialogCloser(Sub(f)
                                                            If TypeOf f Is RegionSelectionForm Then DirectCast(f, RegionSelectionForm).optContact.Checked = True
