@@ -210,14 +210,15 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub AutoData3Form_AddsKeyedEntryAndRejectsTooLong()
+    Public Sub AutoData3Form_AddsAndRemovesKeyedEntriesAndRejectsTooLong()
         Using h As New TestHost, d As New DialogCloser
-            h.AddPicklist("Branches", "DE=Berlin")
+            h.AddPicklist("Branches", "DE=Berlin", "DE=Hamburg")
             Dim f As New AutoData3Form With {.m_ACTApp = h.App, .m_res = New clRes("locStrings"), .sSuchWort = "DE", .sPickList = "Branches"}
             f.addTolist("Köln")
             f.addTolist(New String("x"c, 62))
+            f.removeFromList(f.lvListe.Items.Add("berlin"))
             Dim items = h.App.ActFramework.PickLists.GetPickList("Branches").Items.Select(Function(i) i.Value.ToString()).ToArray()
-            Assert.Equal({"DE=Berlin", "DE=Köln"}, items)
+            Assert.Equal({"DE=Hamburg", "DE=Köln"}, items)
             Assert.Single(d.Texts)
         End Using
     End Sub
