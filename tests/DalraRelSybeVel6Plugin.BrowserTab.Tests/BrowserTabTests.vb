@@ -307,4 +307,25 @@ Public Class BrowserTabTests
             Assert.Contains(h.Dialogs, Function(s) s.Contains("KI4Browser.exe"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TileViewOfAFolderReportsThatTheRendererShowsNoFileList()
+        Dim oTrace As New IO.StringWriter
+        Dim oListener As New Diagnostics.TextWriterTraceListener(oTrace)
+        Diagnostics.Trace.Listeners.Add(oListener)
+        Try
+            Using h As New TestHost()
+                Start(h)
+                h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+                AddTab(h, "Files", "file:///tmp/")
+                Dim oPage As BrowserTabPage = Open(h, "Files")
+                Assert.Contains("Unable to find handle of class 'SysListView32'", oTrace.ToString())
+                oPage.buttonTileView.PerformClick()
+                Assert.True(oPage.buttonTileView.Checked)
+                Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(oTrace.ToString(), "SybeVel - BrowserTab").Count)
+            End Using
+        Finally
+            Diagnostics.Trace.Listeners.Remove(oListener)
+        End Try
+    End Sub
 End Class
