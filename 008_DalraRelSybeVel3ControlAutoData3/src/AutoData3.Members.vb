@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ' The part of the one AutoData3 that only the v3 piece (AutoData3.ctl.vb, out of the build) held:
 ' toolbox image, designer fields, fields, enums, constants and the constructor. AutoData3.2.vb (v6) holds the rest.
 <ToolboxBitmap(GetType(AutoData3))> Partial Public Class AutoData3
@@ -46,7 +44,7 @@ Imports System.ComponentModel
     Friend m_ACTOpt As WrapperACTOpt
     Friend m_Res As clRes
 
-    Private globalizedProps As PropertyDescriptorCollection = Nothing
+    Private globalizedProps As System.ComponentModel.PropertyDescriptorCollection = Nothing
 
     Private m_sSource As String
     Private m_sSourceComment As String
