@@ -308,6 +308,8 @@ Public Class SingletonController
         Try
             Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(String.Format(sRemotingSubkey, Application.ProductName))
             key.SetValue(sRemotingValue, sURL)
+            ' Closing writes the value through (Mono's registry is a file that another start reads).
+            key.Close()
         Catch ex As Exception
             MsgBox(String.Format("Es konnte nicht der Wert '{0}' in der Registry unter 'HKCU\{1}\{2}' gesetzt werden.", sURL, String.Format(sRemotingSubkey, Application.ProductName), sRemotingValue) & ControlChars.NewLine & ex.Message, MsgBoxStyle.Information)
         End Try

@@ -17,6 +17,8 @@ Public Module Driver
             Case "match" : CallerFromTheSearchCache(Args(2))
             Case "dial" : DialAndHangUp(Args(2))
             Case "lookup" : LookUpTheCaller(Args(2))
+            Case "first" : FirstInstance(Args(2), Args(3))
+            Case "second" : ModuleMain.Main(New String() {"ce", Args(2)})
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -144,6 +146,24 @@ Public Module Driver
                       Return True
                   End Function)
         ModuleMain.Main(New String() {"ce", Number})
+    End Sub
+
+    ''' <summary>Runs until the call that a second start handed over is in the list; ReadyFile tells the window is up.</summary>
+    Private Sub FirstInstance(ByVal ReadyFile As String, ByVal Number As String)
+        Dim iTicksSeen As Integer = 0
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      If Not IO.File.Exists(ReadyFile) Then IO.File.WriteAllText(ReadyFile, "ready")
+                      If Not oForm.lvCallHistory.Items.Cast(Of ListViewItem)().Any(Function(i) i.Text = Number) Then Return False
+                      ' The window is closed as a user would, after the call's popup has gone (3 s).
+                      iTicksSeen += 1
+                      If iTicksSeen < 20 Then Return False
+                      Note("HandedOver", Number)
+                      oForm.Close()
+                      Return True
+                  End Function)
+        ModuleMain.Main(New String() {})
     End Sub
 
     Private Sub ChangePreferences(ByVal ConfigFile As String)

@@ -27,6 +27,21 @@ Friend Module Program
         Return RunJobWithHostData(ConfigHome, Nothing, Args)
     End Function
 
+    ''' <summary>Starts a job without waiting for it; its results are read with ReadJob.</summary>
+    Public Function StartJob(ByVal ConfigHome As String, ByVal ResultFile As String, ByVal ParamArray Args() As String) As Process
+        Dim sExe As String = New Uri(GetType(Program).Assembly.CodeBase).LocalPath
+        Dim oStart As New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" {3}", sExe, Args(0), ResultFile, String.Join(" ", Args.Skip(1).Select(Function(a) """" & a & """"))))
+        oStart.UseShellExecute = False
+        oStart.WorkingDirectory = IO.Path.GetDirectoryName(sExe)
+        oStart.EnvironmentVariables("XDG_CONFIG_HOME") = ConfigHome
+        oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        Return Process.Start(oStart)
+    End Function
+
+    Public Function ReadJob(ByVal ResultFile As String) As Dictionary(Of String, String)
+        Return IO.File.ReadAllLines(ResultFile).Select(Function(l) l.Split({"="c}, 2)).ToDictionary(Function(p) p(0), Function(p) p(1))
+    End Function
+
     ''' <summary>SqlServerDir: the folder of the host's SQL databases (stubs/Data's SqlClient).</summary>
     Public Function RunJobWithHostData(ByVal ConfigHome As String, ByVal SqlServerDir As String, ByVal ParamArray Args() As String) As Dictionary(Of String, String)
         Dim sResult As String = IO.Path.GetTempFileName()

@@ -32,6 +32,29 @@ Public Class ProgramTests
         Assert.False(oHistory.CallExists(New Guid(oSeen("CallID"))))
     End Sub
 
+    ''' <summary>A second start hands its command to the running TipTap and ends.</summary>
+    <Fact>
+    Public Sub ASecondStartHandsItsCommandToTheFirstAndEnds()
+        Dim sHome As String = NewConfigHome()
+        WriteConfig(sHome)
+        Dim sReady As String = IO.Path.Combine(sHome, "ready")
+        Dim sResult As String = IO.Path.Combine(sHome, "first.txt")
+        Using oFirst As Process = StartJob(sHome, sResult, "first", sReady, "0401234567")
+            Try
+                For i As Integer = 1 To 300
+                    If IO.File.Exists(sReady) OrElse oFirst.HasExited Then Exit For
+                    Threading.Thread.Sleep(200)
+                Next
+                Assert.True(IO.File.Exists(sReady), "The first TipTap did not show its window.")
+                RunJob(sHome, "second", "0401234567")
+                Assert.True(oFirst.WaitForExit(60000), "The first TipTap did not get the call.")
+            Finally
+                If Not oFirst.HasExited Then oFirst.Kill()
+            End Try
+        End Using
+        Assert.Equal("0401234567", ReadJob(sResult)("HandedOver"))
+    End Sub
+
     ''' <summary>"dn" places the call on the line; answered by the far end and dropped, it ends completed (with its end date).</summary>
     <Fact>
     Public Sub DnDialsTheNumberAndTheDroppedCallKeepsItsDuration()
