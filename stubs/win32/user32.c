@@ -1,5 +1,5 @@
 /* Stand-in for the user32 window functions the files declare (TipTap's popup, main window and
- * single-instance hand-over, 011's editor and file explorer), acting on this machine's X11 windows: the window handles of Mono's
+ * single-instance hand-over, 011's editor, file explorer and click bot), acting on this machine's X11 windows: the window handles of Mono's
  * Windows Forms are X11 window ids. Called functions only. Built by the build with gcc into
  * libuser32.so, which Mono loads for "user32"/"user32.dll". */
 #include <stddef.h>
@@ -39,6 +39,8 @@ extern void *XSetErrorHandler(void *);
 extern int XQueryTree(Display *, Window, Window *, Window *, Window **, unsigned int *);
 typedef struct { char *res_name; char *res_class; } XClassHint;
 extern int XGetClassHint(Display *, Window, XClassHint *);
+extern int XGetTransientForHint(Display *, Window, Window *);
+extern Window XDefaultRootWindow(Display *);
 
 static Display *dpy;
 static int x_error;
@@ -191,3 +193,102 @@ unsigned int RealGetWindowClassW(void *hwnd, unsigned short *buf, unsigned int c
   buf[n] = 0;
   return n;
 }
+
+void *GetDesktopWindow(void) {
+  if (!display()) return NULL;
+  return (void *)XDefaultRootWindow(dpy);
+}
+
+/* 5 GW_CHILD: the topmost child; 2 GW_HWNDNEXT: the sibling below; 3 GW_HWNDPREV: the one above;
+ * 4 GW_OWNER: WM_TRANSIENT_FOR. X lists children bottom to top. 0 when there is none. */
+void *GetWindow(void *hwnd, int cmd) {
+  Window w = (Window)hwnd, root, parent, *children = NULL, found = 0, owner = 0; unsigned int n = 0, i;
+  if (!valid(w)) return NULL;
+  if (cmd == 4) return XGetTransientForHint(dpy, w, &owner) ? (void *)owner : NULL;
+  if (cmd == 5) {
+    if (XQueryTree(dpy, w, &root, &parent, &children, &n) && n > 0) found = children[n - 1];
+  } else if (cmd == 2 || cmd == 3) {
+    if (XQueryTree(dpy, w, &root, &parent, &children, &n)) { if (children) XFree(children); children = NULL; }
+    if (parent && XQueryTree(dpy, parent, &root, &parent, &children, &n))
+      for (i = 0; i < n; i++)
+        if (children[i] == w) { if (cmd == 2 && i > 0) found = children[i - 1]; if (cmd == 3 && i + 1 < n) found = children[i + 1]; break; }
+  }
+  if (children) XFree(children);
+  return (void *)found;
+}
+
+/* The window's title: _NET_WM_NAME (UTF-8), else WM_NAME; NULL when it has none. Free with XFree. */
+static char *window_title(Window w) {
+  Atom type; int format; unsigned long n, after; unsigned char *data = NULL;
+  if (XGetWindowProperty(dpy, w, XInternAtom(dpy, "_NET_WM_NAME", 0), 0, 1024, 0, 0, &type, &format, &n, &after, &data) == 0 && data && n > 0)
+    return (char *)data;
+  if (data) XFree(data);
+  data = NULL;
+  if (XGetWindowProperty(dpy, w, XInternAtom(dpy, "WM_NAME", 0), 0, 1024, 0, 0, &type, &format, &n, &after, &data) == 0 && data && n > 0)
+    return (char *)data;
+  if (data) XFree(data);
+  return NULL;
+}
+
+int GetWindowTextLength(void *hwnd) {
+  char *t; int n = 0;
+  if (!valid((Window)hwnd)) return 0;
+  t = window_title((Window)hwnd);
+  if (t) { while (t[n]) n++; XFree(t); }
+  return n;
+}
+int GetWindowTextLengthA(void *hwnd) { return GetWindowTextLength(hwnd); }
+int GetWindowTextLengthW(void *hwnd) { return GetWindowTextLength(hwnd); }
+
+int GetWindowText(void *hwnd, char *buf, int cch) {
+  char *t; int n = 0;
+  if (!buf || cch <= 0) return 0;
+  buf[0] = 0;
+  if (!valid((Window)hwnd)) return 0;
+  t = window_title((Window)hwnd);
+  if (t) { while (t[n] && n < cch - 1) { buf[n] = t[n]; n++; } buf[n] = 0; XFree(t); }
+  return n;
+}
+int GetWindowTextA(void *hwnd, char *buf, int cch) { return GetWindowText(hwnd, buf, cch); }
+
+/* UTF-8 to UTF-16 (characters of the first plane) for the W forms. */
+static int widen(const char *in, unsigned short *out, int cch) {
+  int n = 0; const unsigned char *p = (const unsigned char *)in;
+  while (*p && n < cch - 1) {
+    unsigned int c = *p++;
+    if (c >= 0xE0 && p[0] && p[1]) { c = ((c & 0x0F) << 12) | ((p[0] & 0x3F) << 6) | (p[1] & 0x3F); p += 2; }
+    else if (c >= 0xC0 && p[0]) { c = ((c & 0x1F) << 6) | (p[0] & 0x3F); p += 1; }
+    out[n++] = (unsigned short)c;
+  }
+  out[n] = 0;
+  return n;
+}
+
+int GetWindowTextW(void *hwnd, unsigned short *buf, int cch) {
+  char tmp[1024]; int n;
+  if (!buf || cch <= 0) return 0;
+  n = GetWindowText(hwnd, tmp, sizeof tmp);
+  return n ? widen(tmp, buf, cch) : (buf[0] = 0);
+}
+
+int GetClassName(void *hwnd, char *buf, int cch) { return cch > 0 ? (int)window_class(hwnd, buf, (unsigned int)cch) : 0; }
+int GetClassNameA(void *hwnd, char *buf, int cch) { return GetClassName(hwnd, buf, cch); }
+int GetClassNameW(void *hwnd, unsigned short *buf, int cch) {
+  char tmp[256]; int n;
+  if (!buf || cch <= 0) return 0;
+  n = GetClassName(hwnd, tmp, sizeof tmp);
+  return n ? widen(tmp, buf, cch) : (buf[0] = 0);
+}
+
+/* GWL_STYLE (-16): WS_VISIBLE while the window is viewable; other indexes 0. */
+void *GetWindowLong(void *hwnd, int index) {
+  XWindowAttributes a;
+  if (index != -16 || !valid((Window)hwnd)) return NULL;
+  XGetWindowAttributes(dpy, (Window)hwnd, &a);
+  return (void *)(long)(a.map_state == 2 ? 0x10000000 : 0);
+}
+void *GetWindowLongA(void *hwnd, int index) { return GetWindowLong(hwnd, index); }
+void *GetWindowLongW(void *hwnd, int index) { return GetWindowLong(hwnd, index); }
+void *GetWindowLongPtr(void *hwnd, int index) { return GetWindowLong(hwnd, index); }
+void *GetWindowLongPtrA(void *hwnd, int index) { return GetWindowLong(hwnd, index); }
+void *GetWindowLongPtrW(void *hwnd, int index) { return GetWindowLong(hwnd, index); }
