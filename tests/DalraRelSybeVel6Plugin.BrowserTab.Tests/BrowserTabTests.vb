@@ -328,4 +328,20 @@ Public Class BrowserTabTests
             Diagnostics.Trace.Listeners.Remove(oListener)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TemplateEditorMarksUnknownFieldsInRed()
+        Using h As New TestHost()
+            Start(h)
+            Dim oColours As New List(Of Drawing.Color)
+            AddTab(h, "Map", "http://127.0.0.1/?a={!ACT.Contact.City}&b={!ACT.Contact.Shoe Size}&c={!ACT.Group.City}",
+                   fill:=Sub(d)
+                             For Each sField As String In {"{!ACT.Contact.City}", "{!ACT.Contact.Shoe Size}", "{!ACT.Group.City}", "http"}
+                                 d.txtURL.Select(d.txtURL.Text.IndexOf(sField) + 2, 3)
+                                 oColours.Add(d.txtURL.SelectionColor)
+                             Next
+                         End Sub)
+            Assert.Equal({Drawing.Color.Black.ToArgb(), Drawing.Color.Red.ToArgb(), Drawing.Color.Red.ToArgb(), Drawing.Color.Black.ToArgb()}, oColours.Select(Function(c) c.ToArgb()))
+        End Using
+    End Sub
 End Class
