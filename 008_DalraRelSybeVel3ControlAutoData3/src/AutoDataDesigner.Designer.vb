@@ -162,4 +162,14 @@ Public Class AutoDataDesigner
 
     Private _verbs As DesignerVerbCollection
 
+    ''' <summary>
+    ''' AutoData3 hides Dock from the property grid. Mono's ControlDesigner reads Dock to draw the grab
+    ''' handles and fails when it is missing, so the rules of an undocked control are given here.
+    ''' </summary>
+    Public Overrides ReadOnly Property SelectionRules() As System.Windows.Forms.Design.SelectionRules
+        Get
+            Return System.Windows.Forms.Design.SelectionRules.Visible Or System.Windows.Forms.Design.SelectionRules.Moveable Or System.Windows.Forms.Design.SelectionRules.AllSizeable
+        End Get
+    End Property
+
 End Class

@@ -58,7 +58,9 @@ Public Class AutoData3Tests
                                                            sf.DialogResult = DialogResult.OK
                                                        End Sub)
             Dim df As New Act.UI.Designer.Layout.DesignerForm("contact")
+            df.Show()
             Dim c As System.Windows.Forms.Control = df.AddControl(GetType(AutoData3))
+            Application.DoEvents()
             Dim verbs = df.DesignerHost.GetDesigner(c).Verbs
             verbs.Cast(Of System.ComponentModel.Design.DesignerVerb)().Single(Function(v) v.Text = "Quelle bearbeiten ...").Invoke()
             Assert.Equal("Return ""x""", DirectCast(c, AutoData3).Source)
