@@ -301,10 +301,24 @@ Public Class BrowserTabTests
             AddTab(h, "KI", "kundeninfo://contact/{!ACT.Contact.Last Name}")
             Dim oPage As BrowserTabPage = Open(h, "KI")
             Assert.Null(oPage.webBrowser1)
+            Assert.Equal({": ConfigBrowserTab"}, h.Dialogs)
             h.Dialogs.Clear()
             oPage.buttonShowKIBrowser.PerformClick()
             Pump(300)
-            Assert.Contains(h.Dialogs, Function(s) s.Contains("KI4Browser.exe"))
+            Assert.Equal({"DalraRel SybeVel: Error unable to find file " & IO.Path.Combine("DalraRel", "KI4Browser.exe") & vbLf & "(Quelle: BrowserTabPage.TryRunKIBrowserCommand)"}, h.Dialogs.Select(Function(s) s.Replace(vbCrLf, vbLf)))
+
+            ' A running KundenInfo browser of this user is found (a program file of that name).
+            Assert.False(oPage.IsKIBrowserRunning())
+            Dim sProgram As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"), "KI4Browser.exe")
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sProgram))
+            IO.File.Copy("/bin/sleep", sProgram)
+            Using oRunning As Process = Process.Start(New ProcessStartInfo("/bin/sh", "-c 'chmod +x """ & sProgram & """ && exec """ & sProgram & """ 20'") With {.UseShellExecute = False})
+                Try
+                    Assert.True(WaitFor(Function() oPage.IsKIBrowserRunning()))
+                Finally
+                    oRunning.Kill()
+                End Try
+            End Using
         End Using
     End Sub
 
