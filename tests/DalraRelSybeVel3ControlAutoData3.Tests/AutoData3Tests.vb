@@ -249,11 +249,12 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub PropertyEditors_AskRegionThenEditSourceAndTargetFields()
+    Public Sub PropertyEditors_EditSourceTargetFieldsAndPositionMode()
         Using h As New TestHost, d As New DialogCloser(Sub(f)
                                                            If TypeOf f Is RegionSelectionForm Then DirectCast(f, RegionSelectionForm).optContact.Checked = True
                                                            If TypeOf f Is SourceSelectionForm Then DirectCast(f, SourceSelectionForm).txtCode.Text = "Return 1" & vbCrLf
                                                            If TypeOf f Is TargetFieldSelectionForm Then DirectCast(f, TargetFieldSelectionForm).ListSelected.Items.Add("User 1")
+                                                           If TypeOf f Is PositionModeForm Then DirectCast(f, PositionModeForm).opt7.Checked = True
                                                            f.DialogResult = DialogResult.OK
                                                        End Sub)
             Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(h.Control)
@@ -261,7 +262,9 @@ Public Class AutoData3Tests
             Assert.Equal("Return 1", oSource.EditValue(Nothing, New EditorService, "old"))
             Dim oTargets = DirectCast(props("TargetFields").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
             Assert.Equal("User 2;User 1", oTargets.EditValue(Nothing, New EditorService, "User 2"))
-            Assert.Equal(4, d.Texts.Count)
+            Dim oPosition = DirectCast(props("PositionMode").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
+            Assert.Equal(7, CInt(oPosition.EditValue(Nothing, New EditorService, 1)))
+            Assert.Equal(5, d.Texts.Count)
         End Using
     End Sub
 
