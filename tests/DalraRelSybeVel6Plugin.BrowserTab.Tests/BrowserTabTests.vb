@@ -358,4 +358,23 @@ Public Class BrowserTabTests
             Assert.Equal({Drawing.Color.Black.ToArgb(), Drawing.Color.Red.ToArgb(), Drawing.Color.Red.ToArgb(), Drawing.Color.Black.ToArgb()}, oColours.Select(Function(c) c.ToArgb()))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OpportunityTabShowsItsRecordAndFullViewFoldsTheFieldsAway()
+        Using h As New TestHost()
+            Start(h)
+            Dim oOpportunity As Act.Framework.Opportunities.Opportunity = h.App.ActFramework.Opportunities.GetOpportunities(Nothing).Cast(Of Act.Framework.Opportunities.Opportunity).First(Function(o) CStr(o("TBL_OPPORTUNITY.NAME")) = "Software licences")
+            h.App.UIOpportunityManager.ShowOpportunity(oOpportunity)
+            AddTab(h, "Deal", "http://127.0.0.1/deal?name={!ACT.Opportunity.Opportunity Name}&stage={!ACT.Opportunity.Stage}", ActGlobal.ActRegion.Opportunity)
+            Dim oPage As BrowserTabPage = Open(h, "Deal")
+            Assert.Equal("http://127.0.0.1/deal?name=Software licences&stage=" & CStr(oOpportunity("TBL_OPPORTUNITY.STAGE")), Shown(oPage))
+
+            Dim oSplit As SplitContainer = CType(Reflect.GetObject(h.App.CurrentView, "splitter"), SplitContainer)
+            Dim lDistance As Integer = oSplit.SplitterDistance
+            oPage.buttonFullview.PerformClick()
+            Assert.Equal(oSplit.Panel1MinSize, oSplit.SplitterDistance)
+            oPage.buttonFullview.PerformClick()
+            Assert.Equal(lDistance, oSplit.SplitterDistance)
+        End Using
+    End Sub
 End Class
