@@ -1,6 +1,8 @@
 ' Stand-in for the TAPIEx telephony control (a device, not rebuilt): two simulated lines whose calls
-' are driven by the program's own calls (MakeCall, Answer, Hold, Drop, ...) and by RingIn (an
-' incoming call on a line). State changes raise the control's events on the caller's thread.
+' are driven by the program's own calls (MakeCall, Answer, Hold, Drop, ...) and by the exchange:
+' a file NAME.ring in the folder TAPIEX_RING_DIR (default: tapiex-ring in the temp folder) rings an
+' incoming call from the number it holds on the first open line, a file NAME.hangup lets the far
+' ends of that line's calls hang up. State changes raise the control's events on the program's thread.
 Public Class TAPIExCtl
     Friend Const LINEERR_INVALCALLSTATE As Integer = &H8000001E
     Friend Const LINEERR_OPERATIONUNAVAIL As Integer = &H80000048
@@ -53,9 +55,44 @@ Public Class TAPIExCtl
             m_Lines.Add(New TAPILine(Me, "TAPIEx Simulated Line 1"))
             m_Lines.Add(New TAPILine(Me, "TAPIEx Simulated Line 2"))
             m_Initialized = True
+            m_oExchange = New System.Windows.Forms.Timer With {.Interval = 300}
+            AddHandler m_oExchange.Tick, AddressOf Exchange_Tick
+            m_oExchange.Start()
         End If
         Return True
     End Function
+
+    Private m_oExchange As System.Windows.Forms.Timer
+
+    ''' <summary>The folder where the exchange drops incoming calls (NAME.ring) and hang-ups (NAME.hangup).</summary>
+    Public Shared ReadOnly Property RingFolder As String
+        Get
+            Dim sDir As String = Environment.GetEnvironmentVariable("TAPIEX_RING_DIR")
+            Return If(String.IsNullOrEmpty(sDir), IO.Path.Combine(IO.Path.GetTempPath(), "tapiex-ring"), sDir)
+        End Get
+    End Property
+
+    Private Sub Exchange_Tick(ByVal sender As Object, ByVal e As EventArgs)
+        If Not IO.Directory.Exists(RingFolder) Then Exit Sub
+        Dim oLine As TAPILine = Nothing
+        For Each oCandidate As TAPILine In m_Lines
+            If oCandidate.IsOpen Then oLine = oCandidate : Exit For
+        Next
+        If oLine Is Nothing Then Exit Sub
+        For Each sFile As String In IO.Directory.GetFiles(RingFolder)
+            Dim sNumber As String = IO.File.ReadAllText(sFile).Trim()
+            Select Case IO.Path.GetExtension(sFile).ToLowerInvariant()
+                Case ".ring"
+                    IO.File.Delete(sFile)
+                    oLine.RingIn(sNumber)
+                Case ".hangup"
+                    IO.File.Delete(sFile)
+                    For Each oCall As TAPICall In New List(Of TAPICall)(oLine.Calls)
+                        oCall.RemoteHangUp()
+                    Next
+            End Select
+        Next
+    End Sub
 
     Public Sub CloseAll()
         For Each oLine As TAPILine In m_Lines

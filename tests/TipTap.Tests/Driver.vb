@@ -19,6 +19,7 @@ Public Module Driver
             Case "lookup" : LookUpTheCaller(Args(2))
             Case "first" : FirstInstance(Args(2), Args(3))
             Case "second" : ModuleMain.Main(New String() {"ce", Args(2)})
+            Case "ring" : RingAnswerAndHangUp(Args(2))
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -162,6 +163,50 @@ Public Module Driver
                       Note("HandedOver", Number)
                       oForm.Close()
                       Return True
+                  End Function)
+        ModuleMain.Main(New String() {})
+    End Sub
+
+    ''' <summary>The exchange rings a call in on the line; it is answered (F9's command) and the caller hangs up.</summary>
+    Private Sub RingAnswerAndHangUp(ByVal Number As String)
+        Dim sRing As String = TAPIEx.TAPIExCtl.RingFolder
+        Dim iTicksEnded As Integer = 0
+        Dim bAnswered As Boolean = False
+        Dim bRang As Boolean = False
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      IO.Directory.CreateDirectory(sRing)
+                      Dim oItem = oForm.lvCallHistory.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = Number)
+                      If oItem Is Nothing Then
+                          If Not bRang Then
+                              IO.File.WriteAllText(IO.Path.Combine(sRing, "call.ring"), Number)
+                              bRang = True
+                          End If
+                          Return False
+                      End If
+                      Dim oCall As CallHistoryItem = g_CallHistory.GetItem(DirectCast(oItem.Tag, Guid))
+                      Select Case oCall.CallState
+                          Case CallHistoryItemStates.NewIncoming
+                              If Not bAnswered Then
+                                  oItem.Selected = True
+                                  oForm.DoCommandAnswerOrDropCall()
+                                  bAnswered = True
+                              End If
+                          Case CallHistoryItemStates.Connected
+                              If Not IO.File.Exists(IO.Path.Combine(sRing, "call.hangup")) Then IO.File.WriteAllText(IO.Path.Combine(sRing, "call.hangup"), "")
+                          Case Else
+                              ' Closed after the popup has gone (3 s).
+                              iTicksEnded += 1
+                              If iTicksEnded < 20 Then Return False
+                              Note("State", oCall.CallState)
+                              Note("Direction", oCall.CallDirection)
+                              Note("Area", oCall.CallArea)
+                              Note("Ended", oCall.CallEndDate <> g_dZeroDate)
+                              oForm.Close()
+                              Return True
+                      End Select
+                      Return False
                   End Function)
         ModuleMain.Main(New String() {})
     End Sub

@@ -52,6 +52,7 @@ Friend Module Program
         oStart.WorkingDirectory = IO.Path.GetDirectoryName(sExe)
         oStart.EnvironmentVariables("XDG_CONFIG_HOME") = ConfigHome
         oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        oStart.EnvironmentVariables("TAPIEX_RING_DIR") = IO.Path.Combine(ConfigHome, "exchange")
         If SqlServerDir IsNot Nothing Then oStart.EnvironmentVariables("DATASTANDIN_SQLSERVER_DIR") = SqlServerDir
         Using oProcess As Process = Process.Start(oStart)
             If Not oProcess.WaitForExit(90000) Then

@@ -55,6 +55,18 @@ Public Class ProgramTests
         Assert.Equal("0401234567", ReadJob(sResult)("HandedOver"))
     End Sub
 
+    ''' <summary>A call rung in on the line is answered and ends as received when the caller hangs up.</summary>
+    <Fact>
+    Public Sub AnIncomingCallIsAnsweredAndEndsAsReceivedWhenTheCallerHangsUp()
+        Dim sHome As String = NewConfigHome()
+        WriteConfig(sHome)
+        Dim oSeen = RunJob(sHome, "ring", "0301112233")
+        Assert.Equal(CallHistoryItemStates.Call_Received.ToString, oSeen("State"))
+        Assert.Equal(CallHistoryItemDirection.Incoming.ToString, oSeen("Direction"))
+        Assert.Equal("Berlin", oSeen("Area"))
+        Assert.Equal("True", oSeen("Ended"))
+    End Sub
+
     ''' <summary>"dn" places the call on the line; answered by the far end and dropped, it ends completed (with its end date).</summary>
     <Fact>
     Public Sub DnDialsTheNumberAndTheDroppedCallKeepsItsDuration()
