@@ -279,7 +279,7 @@ Public Class BrowserTabTests
     End Sub
 
     <Fact>
-    Public Sub PageScriptObjectShowsARecordInTheHost()
+    Public Sub PageScriptObjectShowsARecordAndLooksUpAListInTheHost()
         Using h As New TestHost()
             Start(h)
             h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
@@ -290,6 +290,9 @@ Public Class BrowserTabTests
             oExternal.DoCommand1("showcontact", "{" & Contact(h, "Jonas Weber").ID.ToString() & "}")
             Assert.False(CBool(oExternal.HasAnError), CStr(oExternal.ErrorMessage))
             Assert.Equal("Jonas Weber", h.App.ApplicationState.CurrentContact.FullName)
+            oExternal.DoCommand2("lookupcontacts", "City", "Scottsdale")
+            Assert.False(CBool(oExternal.HasAnError), CStr(oExternal.ErrorMessage))
+            Assert.Equal({"Allison Mikola", "Chris Huffman"}, h.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).OrderBy(Function(n) n))
         End Using
     End Sub
 
