@@ -22,4 +22,26 @@ Public Class HistoryTests
         Assert.Equal(oLoaded.CallStartDate, oLoaded.CallEndDate)
     End Sub
 
+    ''' <summary>Removing calls older than 7 days keeps the newer ones, in the list and in the file.</summary>
+    <Fact>
+    Public Sub RemovingOldCallsKeepsTheNewerOnesAlsoAfterAReload()
+        Dim sFile As String = IO.Path.Combine(AppFolder(NewConfigHome()), "callhistory.mdb")
+        g_Configuration = New TipTap.Configuration.TipTapConfiguration
+        Dim oHistory As New CallHistoryManager(sFile, "TBL_TipTap_CallHistory")
+        Dim oIDs As New List(Of Guid)
+        For Each iDaysAgo As Integer In {0, 6, 8, 30}
+            Dim oCall As New CallHistoryItem With {.CallID = Guid.NewGuid, .CallNumber = "040" & iDaysAgo, .CallState = CallHistoryItemStates.Call_Completed,
+                .CallDirection = CallHistoryItemDirection.Outgoing, .CallStartDate = Now.AddDays(-iDaysAgo), .CallEndDate = Now.AddDays(-iDaysAgo).AddMinutes(1)}
+            oHistory.AddHistoryItem(oCall)
+            oIDs.Add(oCall.CallID)
+        Next
+        oHistory.RemoveOldHistoryItems(7)
+        Assert.False(oHistory.HasAnError, oHistory.ErrorMessage)
+        Assert.Equal(2, oHistory.Count)
+
+        Dim oNext As New CallHistoryManager(sFile, "TBL_TipTap_CallHistory")
+        oNext.Load()
+        Assert.Equal({True, True, False, False}, oIDs.Select(Function(id) oNext.CallExists(id)).ToArray())
+    End Sub
+
 End Class

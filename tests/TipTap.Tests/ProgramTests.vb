@@ -4,10 +4,15 @@ Imports TipTap.Configuration
 Public Class ProgramTests
 
     <Fact>
-    Public Sub StartShowsTheWindowWithBothListsAndSavesThePreferencesOnClose()
+    Public Sub StartTakesOverTheOldPreferencesShowsBothListsAndSavesThePreferencesOnClose()
         Dim sHome As String = NewConfigHome()
-        Dim sConfig As String = WriteConfig(sHome)
+        ' The preferences of TipTap 2 are taken over by the first start.
+        Dim sOldFolder As String = IO.Path.Combine(sHome, "DalraRel", "TipTap2")
+        IO.Directory.CreateDirectory(sOldFolder)
+        IO.File.Move(WriteConfig(sHome), IO.Path.Combine(sOldFolder, "config.xml"))
+        Dim sConfig As String = IO.Path.Combine(AppFolder(sHome), "config.xml")
         Dim oSeen = RunJob(sHome, "start")
+        Assert.True(IO.File.Exists(IO.Path.Combine(sOldFolder, "Old_config.xml")))
         ' An empty history shows its sample row; the search list has its columns; the line is open.
         Assert.Equal("1", oSeen("HistoryRows"))
         Assert.NotEqual("0", oSeen("SearchColumns"))
