@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The window shown while TipTap starts and reloads: product name, a progress bar and the current
-''' step. It stays on top and has no task bar entry.
+''' step. It has no task bar entry (and does not stay on top, so that messages of the start show).
 ''' </summary>
 Public Class FormSplashScreen
     Inherits System.Windows.Forms.Form
@@ -20,7 +20,6 @@ Public Class FormSplashScreen
         Me.FormBorderStyle = FormBorderStyle.FixedSingle
         Me.ControlBox = False
         Me.ShowInTaskbar = False
-        Me.TopMost = True
         Me.StartPosition = FormStartPosition.CenterScreen
         Me.ClientSize = New Size(400, 110)
         Me.Text = GlobalRes.ProductDisplayName
