@@ -62,6 +62,12 @@ Namespace Act.Framework
             Fw.Store.Save()
         End Sub
 
+        ''' <summary>Removes the item and writes the database.</summary>
+        Public Sub Delete()
+            Items.Remove(Me)
+            Fw.Store.Save()
+        End Sub
+
         Friend Function BaseXml(name As String) As XElement
             Return New XElement(name, New XAttribute("id", ID), New XAttribute("start", StartTime.ToString("s")), New XAttribute("regarding", Regarding),
                                 New XAttribute("owners", String.Join(";", Owners)), Details)

@@ -388,7 +388,7 @@ Namespace Act.UI
             Return f
         End Function
 
-        Private Sub ShowDialogOf(dialog As System.Windows.Forms.Form)
+        Friend Sub ShowDialogOf(dialog As System.Windows.Forms.Form)
             dialog.ShowDialog(Me)
         End Sub
 

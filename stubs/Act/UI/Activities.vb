@@ -34,7 +34,7 @@ Namespace Act.UI.ActivityViews
         Protected ReadOnly grid As New Act.Shared.Windows.Forms.ActFlexGrid
         Public Sub New(app As Act.UI.ActApplication)
             MyBase.New(app, "Activity")
-            grid.ContextMenu = New System.Windows.Forms.ContextMenu
+            grid.ContextMenu = Act.UI.EntityViewBase.ItemMenu(app, Function() SelectedActivities)
             For Each c In {"Date", "Type", "Regarding", "With"}
                 grid.Columns.Add(c, 160)
             Next
@@ -59,9 +59,10 @@ Namespace Act.UI.Calendar.Views
     ''' <summary>The calendar: the activities as a list (calUI) with its context menu.</summary>
     Public Class CalendarView
         Inherits Act.UI.EntityViewBase
-        Private ReadOnly calUI As New Act.UI.CalendarViews.CalendarViewUIElement
+        Private ReadOnly calUI As Act.UI.CalendarViews.CalendarViewUIElement
         Public Sub New(app As Act.UI.ActApplication)
             MyBase.New(app, "Activity")
+            calUI = New Act.UI.CalendarViews.CalendarViewUIElement(app)
             calUI.Dock = System.Windows.Forms.DockStyle.Fill
             Controls.Add(calUI)
         End Sub
@@ -78,9 +79,10 @@ Namespace Act.UI.CalendarViews
     ''' <summary>The calendar's drawing element: an activity list with the calendar's context menu.</summary>
     Public Class CalendarViewUIElement
         Inherits System.Windows.Forms.Control
-        Private ReadOnly CalContextMenu As New System.Windows.Forms.ContextMenu
+        Private ReadOnly CalContextMenu As System.Windows.Forms.ContextMenu
         Private ReadOnly list As New Act.UI.Widgets.ActivityListBox
-        Public Sub New()
+        Public Sub New(app As Act.UI.ActApplication)
+            CalContextMenu = Act.UI.EntityViewBase.ItemMenu(app, Function() Selected())
             list.Dock = System.Windows.Forms.DockStyle.Fill
             list.ContextMenu = CalContextMenu
             Controls.Add(list)

@@ -64,6 +64,34 @@ Namespace Act.UI
 
         ''' <summary>Shows the current data again.</summary>
         Public MustOverride Sub RefreshView()
+
+        ''' <summary>A context menu with the host's own entries (text, action; Nothing = an entry without a job here).</summary>
+        Friend Shared Function HostMenu(ParamArray entries As Object()) As System.Windows.Forms.ContextMenu
+            Dim menu As New System.Windows.Forms.ContextMenu
+            For i = 0 To entries.Length - 1 Step 2
+                Dim action = TryCast(entries(i + 1), Action)
+                Dim mi As New System.Windows.Forms.MenuItem(CStr(entries(i)))
+                If action IsNot Nothing Then AddHandler mi.Click, Sub() action()
+                menu.MenuItems.Add(mi)
+            Next
+            Return menu
+        End Function
+
+        ''' <summary>The entries of the tabs, the task list and the calendar.</summary>
+        Friend Shared Function ItemMenu(app As ActApplication, selected As Func(Of IEnumerable(Of Object))) As System.Windows.Forms.ContextMenu
+            Return HostMenu("Schedule...", Nothing,
+                            "Record History...", New Action(Sub() app.ShowDialogOf(New Act.UI.History.NuRecordHistoryDialog(app))),
+                            "Insert Note...", New Action(Sub() app.ShowDialogOf(New Act.UI.Notes.NuInsertNoteDialog(app))),
+                            "Edit...", Nothing,
+                            "Delete", New Action(Sub()
+                                                     For Each item In selected().OfType(Of Act.Framework.AttachedItem)().ToList()
+                                                         item.Delete()
+                                                     Next
+                                                     app.RefreshLoadedViews()
+                                                 End Sub),
+                            "Print...", Nothing,
+                            "Customize Columns...", Nothing)
+        End Function
     End Class
 
     ''' <summary>A list view: the region's current list in a grid; a double click opens the record.</summary>
@@ -73,7 +101,27 @@ Namespace Act.UI
 
         Protected Sub New(app As ActApplication, region As String)
             MyBase.New(app, region)
-            grid.ContextMenu = New System.Windows.Forms.ContextMenu
+            grid.ContextMenu = HostMenu("Lookup Selected", New Action(Sub() LookupRecords(SelectedRecords())),
+                                        "Lookup All", New Action(Sub() LookupRecords(Manager().Records)),
+                                        "Omit Selected", New Action(Sub()
+                                                                        Dim list = App.ApplicationState.CurrentListOf(Region)
+                                                                        Dim sel = SelectedRecords()
+                                                                        LookupRecords(If(list Is Nothing, New List(Of MutableEntity), list.Items).Where(Function(e) Not sel.Contains(e)).ToList())
+                                                                    End Sub),
+                                        "Sort...", New Action(Sub()
+                                                                  Dim first = Manager().Fields.FirstOrDefault()
+                                                                  Dim list = App.ApplicationState.CurrentListOf(Region)
+                                                                  If first Is Nothing OrElse list Is Nothing Then Return
+                                                                  App.ApplicationState.SetList(Region, Manager().ListOf(list.Items, {New Act.Shared.Collections.SortCriteria(first, System.ComponentModel.ListSortDirection.Ascending)}), Nothing)
+                                                              End Sub),
+                                        "Customize Columns...", Nothing,
+                                        "Print...", Nothing,
+                                        "Export to Excel...", Nothing,
+                                        "Select All", New Action(Sub()
+                                                                     For Each it As System.Windows.Forms.ListViewItem In grid.Items
+                                                                         it.Selected = True
+                                                                     Next
+                                                                 End Sub))
             Controls.Add(grid)
             AddHandler grid.DoubleClick, Sub() If grid.SelectedItems.Count > 0 Then App.ShowRecord(Region, DirectCast(grid.SelectedItems(0).Tag, MutableEntity))
             AddHandler grid.SelectedIndexChanged, Sub()
@@ -107,6 +155,11 @@ Namespace Act.UI
         Friend Function SelectedRecords() As List(Of MutableEntity)
             Return grid.SelectedItems.Cast(Of System.Windows.Forms.ListViewItem)().Select(Function(i) DirectCast(i.Tag, MutableEntity)).ToList()
         End Function
+
+        ''' <summary>Makes the records the region's current list.</summary>
+        Private Sub LookupRecords(records As IEnumerable(Of MutableEntity))
+            App.ApplicationState.SetList(Region, Manager().ListOf(records.ToList(), Nothing), Nothing)
+        End Sub
     End Class
 
     ''' <summary>A detail view: the current record's fields above (PanelDetail), a splitter, the tabs below
@@ -126,7 +179,13 @@ Namespace Act.UI
             PanelDetail.Dock = System.Windows.Forms.DockStyle.Fill
             PanelDetail.AutoScroll = True
             PanelDetail.ColumnCount = 4
-            PanelDetail.ContextMenu = New System.Windows.Forms.ContextMenu
+            PanelDetail.ContextMenu = HostMenu("Cut", New Action(Sub() EditFocused(Sub(tb) tb.Cut())),
+                                               "Copy", New Action(Sub() EditFocused(Sub(tb) tb.Copy())),
+                                               "Paste", New Action(Sub() EditFocused(Sub(tb) tb.Paste())),
+                                               "Record History...", New Action(Sub() App.ShowDialogOf(New Act.UI.History.NuRecordHistoryDialog(App))),
+                                               "Insert Note...", New Action(Sub() App.ShowDialogOf(New Act.UI.Notes.NuInsertNoteDialog(App))),
+                                               "Schedule...", Nothing,
+                                               "Print...", Nothing)
             tabPanel.Dock = System.Windows.Forms.DockStyle.Bottom
             tabPanel.Height = 220
             DetailSplitter.Dock = System.Windows.Forms.DockStyle.Bottom
@@ -207,6 +266,11 @@ Namespace Act.UI
         End Sub
         Private ReadOnly layoutPanel As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Top, .AutoSize = True}
 
+        Private Sub EditFocused(edit As Action(Of System.Windows.Forms.TextBox))
+            Dim tb = _editors.Values.FirstOrDefault(Function(t) t.Focused)
+            If tb IsNot Nothing Then edit(tb)
+        End Sub
+
         Friend Function FieldEditor(name As String) As System.Windows.Forms.TextBox
             Dim tb As System.Windows.Forms.TextBox = Nothing
             _editors.TryGetValue(name, tb)
@@ -244,7 +308,7 @@ Namespace Act.UI
             _app = app
             Me.striker = striker
             Dock = System.Windows.Forms.DockStyle.Fill
-            theGrid.ContextMenu = New System.Windows.Forms.ContextMenu
+            theGrid.ContextMenu = Act.UI.EntityViewBase.ItemMenu(app, Function() Selected())
             For Each c In columns
                 theGrid.Columns.Add(c, 160)
             Next
@@ -420,6 +484,11 @@ Namespace Act.UI.OpportunityView
         Public Sub New(app As Act.UI.ActApplication)
             MyBase.New(app, "Opportunity")
         End Sub
+        Public ReadOnly Property SelectedOpportunities As Act.Framework.Opportunities.Opportunity()
+            Get
+                Return SelectedRecords().Cast(Of Act.Framework.Opportunities.Opportunity)().ToArray()
+            End Get
+        End Property
     End Class
 End Namespace
 
