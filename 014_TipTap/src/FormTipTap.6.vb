@@ -224,21 +224,23 @@ Partial Public Class FormTipTap
 
     End Function
 
+    ' The shortcuts raise their tool bar's ItemClicked for the button, as a click does (Mono's
+    ' PerformClick raises only the button's own Click, which nothing handles here).
     Private Sub FormTipTap_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
 
         If e.KeyValue = Keys.F5 Then
-            Me.tsbDoReset.PerformClick()
+            Me.ToolStripCallHistory_ItemClicked(Me.ToolStripCallHistory, New ToolStripItemClickedEventArgs(Me.tsbDoReset))
             e.SuppressKeyPress = True
 
         End If
 
         If e.KeyValue = Keys.F6 Then
-            Me.tsbSCShowNumbersFromEntity.PerformClick()
+            Me.ToolStripOtherCalls_ItemClicked(Me.ToolStripOtherCalls, New ToolStripItemClickedEventArgs(Me.tsbSCShowNumbersFromEntity))
             e.SuppressKeyPress = True
         End If
 
         If e.KeyValue = Keys.F8 Then
-            Me.tsbDialClipboard.PerformClick()
+            Me.ToolStripCallHistory_ItemClicked(Me.ToolStripCallHistory, New ToolStripItemClickedEventArgs(Me.tsbDialClipboard))
             e.SuppressKeyPress = True
         End If
 
@@ -252,7 +254,7 @@ Partial Public Class FormTipTap
         End If
 
         If e.Control AndAlso e.KeyValue = Keys.F Then
-            Me.tsbSCSearchText.PerformClick()
+            Me.ToolStripOtherCalls_ItemClicked(Me.ToolStripOtherCalls, New ToolStripItemClickedEventArgs(Me.tsbSCSearchText))
         End If
 
         If e.Control And e.Shift AndAlso e.KeyValue = Keys.C Then
