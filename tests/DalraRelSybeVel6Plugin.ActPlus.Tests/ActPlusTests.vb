@@ -17,11 +17,103 @@ Public Class ActPlusTests
         Dim t As Type = o.GetType()
         While t IsNot Nothing
             Dim f As Reflection.FieldInfo = t.GetField(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+            ' (WithEvents members are properties over a field "_Name")
+            If f Is Nothing Then f = t.GetField("_" & sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             If f IsNot Nothing Then Return f.GetValue(o)
             t = t.BaseType
         End While
         Throw New MissingFieldException(o.GetType().Name, sName)
     End Function
+
+    ''' <summary>Answers the next dialogs (Yes/No questions) with the answer and returns their captions.</summary>
+    Private Shared Function Answer(ByVal h As TestHost, ByVal eAnswer As DialogResult) As List(Of String)
+        Dim lAsked As New List(Of String)
+        h.OnDialog = Function(f)
+                         f.DialogResult = eAnswer
+                         lAsked.Add(f.Text)
+                         Return True
+                     End Function
+        Return lAsked
+    End Function
+
+    Private Shared Function ContactIDs(ByVal oOpportunity As Act.Framework.Opportunities.Opportunity) As Guid()
+        Dim oList As Act.Framework.Contacts.ContactList = oOpportunity.GetContacts(Nothing)
+        If oList Is Nothing Then Return New Guid() {}
+        Return oList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.ID).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Opportunity list, one opportunity selected: "link to current contact" asks Yes/No; No leaves
+    ''' the opportunity as it is, Yes adds the current contact to it and the item is then disabled.
+    ''' </summary>
+    <Fact>
+    Public Sub OpportunityList_LinkToCurrentContact_AsksThenLinks()
+        Using h As New TestHost()
+            Dim oPlus As ActPlusClass = Start(h)
+            Dim oContact As Act.Framework.Contacts.Contact = h.App.ApplicationState.CurrentContact
+            Dim oOpportunity As Act.Framework.Opportunities.Opportunity = h.App.ActFramework.Opportunities.GetOpportunities(Nothing).Cast(Of Act.Framework.Opportunities.Opportunity).First(Function(o) Not ContactIDs(o).Contains(oContact.ID))
+            ShowList(h, "Opportunity", oOpportunity.Name)
+            Dim oItem As MenuItems.ActContextMenuItem = CType(Field(oPlus, "ctxOpportunityList_LinkToCurrentContact"), MenuItems.ActContextMenuItem)
+            Handler(oPlus, "OpportunityList_LinkToCurrentContact_Popup", oItem)
+            Assert.True(oItem.MenuItem.Enabled)
+            Assert.Equal(String.Format(ResACTPlus.LinkToCurrentContactWithInfo, oContact.FullName), oItem.MenuItem.Text)
+
+            Dim lAsked As List(Of String) = Answer(h, DialogResult.No)
+            Handler(oPlus, "OpportunityList_LinkToCurrentContact_Click", oItem)
+            Assert.Equal(New String() {ResACTPlus.TitleLinkToCurrentContact}, lAsked.ToArray())
+            Assert.DoesNotContain(oContact.ID, ContactIDs(oOpportunity))
+
+            Answer(h, DialogResult.Yes)
+            Handler(oPlus, "OpportunityList_LinkToCurrentContact_Click", oItem)
+            Assert.Contains(oContact.ID, ContactIDs(oOpportunity))
+            Handler(oPlus, "OpportunityList_LinkToCurrentContact_Popup", oItem)
+            Assert.False(oItem.MenuItem.Enabled)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The link items need the Standard role: a Restricted user gets the go-to items but no link
+    ''' items in the opportunity list's context menu; a Standard user gets them.
+    ''' </summary>
+    <Fact>
+    Public Sub LinkItems_NeedStandardRole()
+        Dim sDatabase As String = IO.Path.Combine(IO.Path.GetTempPath(), "SybeVel6Tests-" & Guid.NewGuid().ToString("N") & ".xml")
+        Dim oXml As XDocument = XDocument.Load(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleDatabase.xml"))
+        oXml.Root.Elements("User").Last().AddAfterSelf(New XElement("User", New XAttribute("id", Guid.NewGuid().ToString()), New XAttribute("name", "Rita Restricted"), New XAttribute("role", "Restricted"), New XAttribute("password", "")))
+        oXml.Save(sDatabase)
+        For Each sUser As String In {"Rita Restricted", "Allison Mikola"}
+            Using h As New TestHost(sDatabase)
+                h.App.LogOn(sDatabase, sUser, "")
+                h.App.Show()
+                h.ActivatePart("_ActPlus")
+                Dim lTexts As String() = ShowList(h, "Opportunity").ContextMenu.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray()
+                Assert.Contains(ResACTPlus.GotoContact, lTexts)
+                Assert.Equal(sUser = "Allison Mikola", lTexts.Contains(ResACTPlus.LinkToCurrentContact))
+            End Using
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Copy link of the current contact: the clipboard holds the text, HTML (clipboard format with
+    ''' its offsets) and RTF, each with the contact's name and its actremote: URL.
+    ''' </summary>
+    <Fact>
+    Public Sub ContactDetail_CopyLink_TextHtmlRtf()
+        Using h As New TestHost()
+            Dim oPlus As ActPlusClass = Start(h)
+            Dim oContact As Act.Framework.Contacts.Contact = h.App.ApplicationState.CurrentContact
+            Handler(oPlus, "ContactDetail_CopyContactLink_Click", CType(Field(oPlus, "ctxContactDetail_CopyContactLink"), MenuItems.ActContextMenuItem))
+            Dim sURL As String = "actremote:ShowContact/" & oContact.ID.ToString()
+            Dim oData As IDataObject = Clipboard.GetDataObject()
+            Assert.Equal(oContact.FullName & " <" & sURL & ">", CStr(oData.GetData(DataFormats.UnicodeText)))
+            Dim sHTML As String = CStr(oData.GetData(DataFormats.Html))
+            Dim lStart As Integer = CInt(Text.RegularExpressions.Regex.Match(sHTML, "StartFragment:(\d+)").Groups(1).Value)
+            Dim lEnd As Integer = CInt(Text.RegularExpressions.Regex.Match(sHTML, "EndFragment:(\d+)").Groups(1).Value)
+            Dim aBytes As Byte() = Text.Encoding.UTF8.GetBytes(sHTML)
+            Assert.Equal(String.Format("<a href=""{0}"" title=""{1}"">{2}</a>", sURL, ResACTPlus.msgPleaseClickHereToShowContact, oContact.FullName), Text.Encoding.UTF8.GetString(aBytes, lStart, lEnd - lStart))
+            Assert.Contains("HYPERLINK """ & sURL & """", CStr(oData.GetData(DataFormats.Rtf)))
+        End Using
+    End Sub
 
     ''' <summary>Calls one of ActPlusClass's own (private) handlers.</summary>
     Private Shared Sub Handler(ByVal oPlus As ActPlusClass, ByVal sName As String, ParamArray args() As Object)

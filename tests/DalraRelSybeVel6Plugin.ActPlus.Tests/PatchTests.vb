@@ -6,22 +6,21 @@ Imports DalraRel.SybeVel6.Plugin.ActPlus
 ' dialogs (linked-records button, control patch), the culture patch and the patch settings.
 Public Class PatchTests
 
-    Private Shared Sub Invoke(ByVal o As Object, ByVal sName As String, ParamArray args() As Object)
-        o.GetType().GetMethod(sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(o, args)
-    End Sub
-
     ''' <summary>
-    ''' Opens the host's dialog from its Contacts menu; while it is open, runs the click bot's
-    ''' requests for it (as the click bot does when it finds the window) and then hands the
-    ''' dialog to the check.
+    ''' Opens the host's dialog from its Contacts menu and waits (at most 10 s) until the running
+    ''' click bot has found it and the linked-records button is there, then hands the dialog to
+    ''' the check.
     ''' </summary>
-    Private Shared Sub WithDialog(ByVal h As TestHost, ByVal sMenu As String, ByVal sACTPlusPatch As String, ByVal sControlPatch As String, ByVal check As Action(Of Form))
+    Private Shared Sub WithDialog(ByVal h As TestHost, ByVal sMenu As String, ByVal check As Action(Of Form))
         Dim bChecked As Boolean = False
+        Dim dTimeout As Date = Date.Now.AddSeconds(10)
+        Assert.True(h.Manager.ACTPatcher.ClickBot.IsRunning)
         h.OnDialog = Function(f)
                          If Not TypeOf f Is Act.UI.AttachedItemDialog OrElse bChecked Then Return True
+                         If Not f.Controls(0).Controls.ContainsKey("ButtonShowLinkedEntities") AndAlso Date.Now < dTimeout Then Return False
                          bChecked = True
-                         Invoke(h.Manager.ACTPatcher, "m_oClickBot_WantToRunACTPlusPatch", f.Handle, sACTPlusPatch)
-                         Invoke(h.Manager.ACTPatcher, "m_oClickBot_WantToRunControlPatch", f.Handle, sControlPatch)
+                         Dim cb = h.Manager.ACTPatcher.ClickBot
+                         Assert.True(f.Controls(0).Controls.ContainsKey("ButtonShowLinkedEntities"), cb.IsRunning & " " & cb.ErrorMessage & " " & h.Manager.ACTPatcher.ErrorMessage & " " & String.Join("|", h.Dialogs) & " " & f.Handle.ToString() & " " & New Patch.ACTUI.WindowSearch(IntPtr.Zero, IntPtr.Zero, "", "Record History").GetHandle(False).ToString())
                          check(f)
                          Return True
                      End Function
@@ -57,7 +56,7 @@ Public Class PatchTests
             Start(h)
             Dim oContact As Act.Framework.Contacts.Contact = h.App.ApplicationState.CurrentContact
             Dim lTexts As New List(Of String)
-            WithDialog(h, "recordhistory", "HistoryFormShowEntities", "HistoryForm",
+            WithDialog(h, "recordhistory",
                        Sub(f)
                            Dim oTable As Control = f.Controls(0)
                            Dim oButton As Button = CType(oTable.Controls("ButtonShowLinkedEntities"), Button)
