@@ -20,6 +20,7 @@ Public Module Driver
             Case "first" : FirstInstance(Args(2), Args(3))
             Case "second" : ModuleMain.Main(New String() {"ce", Args(2)})
             Case "ring" : RingAnswerAndHangUp(Args(2))
+            Case "transfer" : HoldAndTransfer(Args(2), Args(3))
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -207,6 +208,43 @@ Public Module Driver
                               Return True
                       End Select
                       Return False
+                  End Function)
+        ModuleMain.Main(New String() {})
+    End Sub
+
+    ''' <summary>A call rung in is answered, held, taken back, and a number dialled while it is up transfers it.</summary>
+    Private Sub HoldAndTransfer(ByVal Number As String, ByVal Target As String)
+        Dim sRing As String = TAPIEx.TAPIExCtl.RingFolder
+        Dim oSteps As New List(Of String)
+        Dim iActions As Integer = 0
+        Dim iTicksEnded As Integer = 0
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      IO.Directory.CreateDirectory(sRing)
+                      Dim oItem = oForm.lvCallHistory.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = Number)
+                      If oItem Is Nothing Then
+                          If iActions = 0 Then IO.File.WriteAllText(IO.Path.Combine(sRing, "call.ring"), Number) : iActions = 1
+                          Return False
+                      End If
+                      oItem.Selected = True
+                      Dim oState As CallHistoryItemStates = g_CallHistory.GetItem(DirectCast(oItem.Tag, Guid)).CallState
+                      If oSteps.Count = 0 OrElse oSteps.Last <> oState.ToString Then oSteps.Add(oState.ToString)
+                      ' One action for each state reached: answer, hold, take back, dial a number (a transfer).
+                      If iActions = oSteps.Count Then
+                          Select Case oSteps.Count
+                              Case 1 : oForm.DoCommandAnswerOrDropCall()
+                              Case 2, 3 : oForm.DoCommandHoldOrUnHoldCall()
+                              Case 4 : oForm.DoCommand("dn", Target, "", False)
+                          End Select
+                          iActions += 1
+                      End If
+                      If oSteps.Count < 5 Then Return False
+                      iTicksEnded += 1
+                      If iTicksEnded < 20 Then Return False
+                      Note("Steps", String.Join(" ", oSteps))
+                      oForm.Close()
+                      Return True
                   End Function)
         ModuleMain.Main(New String() {})
     End Sub

@@ -72,6 +72,15 @@ Public Class ProgramTests
         Assert.Equal("True", oSeen("Ended"))
     End Sub
 
+    ''' <summary>A call is held and taken back; a number dialled while it is up transfers it, and it ends as received.</summary>
+    <Fact>
+    Public Sub AHeldCallIsTakenBackAndANumberDialledWhileItIsUpTransfersIt()
+        Dim sHome As String = NewConfigHome()
+        WriteConfig(sHome)
+        Dim oSeen = RunJob(sHome, "transfer", "0301112233", "0401234567")
+        Assert.Equal("NewIncoming Connected OnHold Connected Call_Received", oSeen("Steps"))
+    End Sub
+
     ''' <summary>"dn" places the call on the line; answered by the far end and dropped, it ends completed (with its end date).</summary>
     <Fact>
     Public Sub DnDialsTheNumberAndTheDroppedCallKeepsItsDuration()
