@@ -154,4 +154,23 @@ Public Class ActPlusTests
             Assert.True(h.Dialogs.Count = 0, String.Join("|", h.Dialogs))
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Group list: "search not selected" makes the groups of the current list that are not
+    ''' selected the current group list.
+    ''' </summary>
+    <Fact>
+    Public Sub GroupList_SearchNotSelected_GivesTheOthers()
+        Using h As New TestHost()
+            Dim oPlus As ActPlusClass = Start(h)
+            Dim all As String() = Names(h.App.ActFramework.Groups.GetGroups(Nothing))
+            Assert.True(all.Length >= 2)
+            ShowList(h, "Group", all(1))
+            ' (the status window closes itself when the search is done)
+            h.OnDialog = Function(f) Not TypeOf f Is StatusForm1
+            Handler(oPlus, "mnuSearchNotSelected_Clicked", Nothing, EventArgs.Empty)
+            Assert.Equal(all.Where(Function(n) n <> all(1)).ToArray(), Names(h.App.ApplicationState.CurrentGroupList))
+            Assert.True(h.Dialogs.Count = 0, String.Join("|", h.Dialogs))
+        End Using
+    End Sub
 End Class

@@ -73,4 +73,73 @@ Public Class PatchTests
             Assert.True(h.Dialogs.Count = 1, String.Join("|", h.Dialogs))
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Settings window, "Patches": the patch settings list the click bot's and the control
+    ''' patches; switching the click bot off and choosing cultures is saved to
+    ''' Patch.Configuration.xml on OK, and the click bot then stays stopped.
+    ''' </summary>
+    <Fact>
+    Public Sub PatchSettings_LoadEditSave()
+        Dim sPath As String = Configuration.GetPath()
+        If IO.File.Exists(sPath) Then IO.File.Delete(sPath)
+        Try
+            Using h As New TestHost()
+                Start(h)
+                Dim oPatcher As PatchManager = h.Manager.ACTPatcher
+                Dim lListed As New List(Of String)
+                h.OnDialog = Function(f)
+                                 Dim oForm As PatchConfigurationForm = TryCast(f, PatchConfigurationForm)
+                                 If oForm Is Nothing Then Return True
+                                 Assert.True(oForm.cbActivateClickBot.Checked)
+                                 lListed.AddRange(oForm.ListViewClickBot.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                                 lListed.AddRange(oForm.ListViewControlPatch.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                                 oForm.cbActivateClickBot.Checked = False
+                                 oForm.cbxCurrentCulture.SelectedItem = oForm.cbxCurrentCulture.Items.Cast(Of ACTUI.CultureItem).Single(Function(c) c.Culture.Name = "de-CH")
+                                 oForm.cbxCurrentUICulture.SelectedItem = oForm.cbxCurrentUICulture.Items.Cast(Of ACTUI.CultureItem).Single(Function(c) c.Culture.Name = "fr-FR")
+                                 oForm.OK_Button.PerformClick()
+                                 Return False
+                             End Function
+                ' (the Settings window's "Patches" button)
+                oPatcher.ShowConfiguration()
+                Assert.Equal(New String() {"HistoryFormShowEntities", "NoteFormShowEntities", "HistoryForm", "NoteForm"}, lListed.ToArray())
+                Assert.False(oPatcher.ClickBot.IsRunning)
+            End Using
+            Dim oSaved As Configuration = Configuration.Load(sPath)
+            Assert.False(oSaved.ClickBotIsActive)
+            Assert.True(oSaved.ControlPatchIsActive)
+            Assert.Equal("de-CH", oSaved.CurrentCulture)
+            Assert.Equal("fr-FR", oSaved.CurrentUICulture)
+        Finally
+            IO.File.Delete(sPath)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The culture patch sets the cultures the configuration names at logon (and none when it is
+    ''' switched off).
+    ''' </summary>
+    <Fact>
+    Public Sub CulturePatch_SetsTheNamedCultureAtLogon()
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim oUICulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
+        Try
+            Using h As New TestHost()
+                Dim oConfiguration As Configuration = h.Manager.ACTPatcher.Configuration
+                oConfiguration.CurrentCulture = "de-CH"
+                oConfiguration.CurrentUICulture = "fr-FR"
+                oConfiguration.CulturePatchIsActive = False
+                h.LogOn()
+                Assert.Equal(oCulture.Name, Threading.Thread.CurrentThread.CurrentCulture.Name)
+                h.App.LogOff()
+                oConfiguration.CulturePatchIsActive = True
+                h.LogOn()
+                Assert.Equal("de-CH", Threading.Thread.CurrentThread.CurrentCulture.Name)
+                Assert.Equal("fr-FR", Threading.Thread.CurrentThread.CurrentUICulture.Name)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+            Threading.Thread.CurrentThread.CurrentUICulture = oUICulture
+        End Try
+    End Sub
 End Class
