@@ -173,4 +173,25 @@ Public Class ActPlusTests
             Assert.True(h.Dialogs.Count = 0, String.Join("|", h.Dialogs))
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Opportunity list, one opportunity selected: "go to contact" shows the number of its contacts
+    ''' and makes them the current contact list.
+    ''' </summary>
+    <Fact>
+    Public Sub OpportunityList_GotoContact_ShowsItsContacts()
+        Using h As New TestHost()
+            Dim oPlus As ActPlusClass = Start(h)
+            Dim oOpportunity As Act.Framework.Opportunities.Opportunity = h.App.ActFramework.Opportunities.GetOpportunities(Nothing).Cast(Of Act.Framework.Opportunities.Opportunity).First(Function(o) ContactIDs(o).Length > 0)
+            Dim aIDs As Guid() = ContactIDs(oOpportunity)
+            ShowList(h, "Opportunity", oOpportunity.Name)
+            Dim oItem As MenuItems.ActContextMenuItem = CType(Field(oPlus, "ctxOpportunityList_GotoContact"), MenuItems.ActContextMenuItem)
+            Handler(oPlus, "OpportunityList_GotoContact_Popup", oItem)
+            Assert.True(oItem.MenuItem.Enabled)
+            Assert.Equal(String.Format(ResACTPlus.GotoContactWithNum, aIDs.Length), oItem.MenuItem.Text)
+            Handler(oPlus, "OpportunityList_GotoContact_Click", oItem)
+            Assert.Equal(aIDs.OrderBy(Function(g) g).ToArray(), h.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.ID).OrderBy(Function(g) g).ToArray())
+            Assert.True(h.Dialogs.Count = 0, String.Join("|", h.Dialogs))
+        End Using
+    End Sub
 End Class
