@@ -766,7 +766,7 @@ CleanUp:
         Exit Function
     End Function
 
-    'get the Act! document ID of the active document: the value of its Act! template document variable
+    'get the host's document ID of the active document: the value of its host template document variable
     Private Function TryGetDocID(ByVal oWordApp As Microsoft.Office.Interop.Word.Application, ByRef sDocID As String) As Boolean
         Dim bResult As Boolean = False
 

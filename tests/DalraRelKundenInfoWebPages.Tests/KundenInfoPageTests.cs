@@ -38,7 +38,7 @@ public class KundenInfoPageTests : IClassFixture<WebHostFixture>
         m_oHost.Fetch("Default.aspx?view=CompanyDetail");
         try
         {
-            Assert.Contains("does not fit to the current ACT! View", m_oHost.Fetch(Page + "?kiurl=kunden://contact"));
+            Assert.Contains("does not fit to the current ACT View", m_oHost.Fetch(Page + "?kiurl=kunden://contact"));
         }
         finally { m_oHost.Fetch("Default.aspx?view=ContactDetail"); }
     }

@@ -75,7 +75,7 @@ Public Class RibbonCommandsTests
         Using s As New WordSession()
             s.App.Documents.Add()
             s.Click(s.Ribbon.ButtonActCreateHistory)
-            Assert.Equal({"The document has no Act! document ID."}, s.Messages)
+            Assert.Equal({"The document has no ACT document ID."}, s.Messages)
         End Using
     End Sub
 
