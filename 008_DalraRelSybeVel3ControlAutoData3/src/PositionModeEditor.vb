@@ -31,31 +31,31 @@ Friend Class PositionModeEditor
         ' Each mode must map to the same button here as in the read-back below. A value that
         ' matches no case leaves every button unchecked.
         Select Case value
-            Case AutoData3.enmPositionMode.CenterParent
+            Case enmPositionMode.CenterParent
                 ctrl.optCenterParent.Checked = True
 
-            Case AutoData3.enmPositionMode.UntenNachRechts
+            Case enmPositionMode.UntenNachRechts
                 ctrl.opt1.Checked = True
 
-            Case AutoData3.enmPositionMode.UntenNachLinks
+            Case enmPositionMode.UntenNachLinks
                 ctrl.opt2.Checked = True
 
-            Case AutoData3.enmPositionMode.LinksNachUnten
+            Case enmPositionMode.LinksNachUnten
                 ctrl.opt3.Checked = True
 
-            Case AutoData3.enmPositionMode.LinksNachOben
+            Case enmPositionMode.LinksNachOben
                 ctrl.opt4.Checked = True
 
-            Case AutoData3.enmPositionMode.ObenNachLinks
+            Case enmPositionMode.ObenNachLinks
                 ctrl.opt5.Checked = True
 
-            Case AutoData3.enmPositionMode.ObenNachRechts
+            Case enmPositionMode.ObenNachRechts
                 ctrl.opt6.Checked = True
 
-            Case AutoData3.enmPositionMode.RechtssNachOben
+            Case enmPositionMode.RechtssNachOben
                 ctrl.opt7.Checked = True
 
-            Case AutoData3.enmPositionMode.RechtsNachUnten
+            Case enmPositionMode.RechtsNachUnten
                 ctrl.opt8.Checked = True
 
         End Select
@@ -70,40 +70,40 @@ Friend Class PositionModeEditor
 
             ' The buttons are tested in this order, so the first checked one decides the result.
             If ctrl.optCenterParent.Checked Then
-                Return AutoData3.enmPositionMode.CenterParent
+                Return enmPositionMode.CenterParent
             End If
 
             If ctrl.opt1.Checked Then
-                Return AutoData3.enmPositionMode.UntenNachRechts
+                Return enmPositionMode.UntenNachRechts
             End If
 
             If ctrl.opt2.Checked Then
-                Return AutoData3.enmPositionMode.UntenNachLinks
+                Return enmPositionMode.UntenNachLinks
             End If
 
 
             If ctrl.opt3.Checked Then
-                Return AutoData3.enmPositionMode.LinksNachUnten
+                Return enmPositionMode.LinksNachUnten
             End If
 
             If ctrl.opt4.Checked Then
-                Return AutoData3.enmPositionMode.LinksNachOben
+                Return enmPositionMode.LinksNachOben
             End If
 
             If ctrl.opt5.Checked Then
-                Return AutoData3.enmPositionMode.ObenNachLinks
+                Return enmPositionMode.ObenNachLinks
             End If
 
             If ctrl.opt6.Checked Then
-                Return AutoData3.enmPositionMode.ObenNachRechts
+                Return enmPositionMode.ObenNachRechts
             End If
 
             If ctrl.opt7.Checked Then
-                Return AutoData3.enmPositionMode.RechtssNachOben
+                Return enmPositionMode.RechtssNachOben
             End If
 
             If ctrl.opt8.Checked Then
-                Return AutoData3.enmPositionMode.RechtsNachUnten
+                Return enmPositionMode.RechtsNachUnten
             End If
 
         Else

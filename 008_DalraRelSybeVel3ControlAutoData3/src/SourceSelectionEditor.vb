@@ -26,11 +26,11 @@ Class SourceSelectionEditor
         If dRegion = Windows.Forms.DialogResult.OK Then
 
             If fRegionForm.optContact.Checked = True Then
-                theEditor.lFormularMode = AutoData3.enmRegion.Contact
+                theEditor.lFormularMode = enmRegion.Contact
             ElseIf fRegionForm.optGroup.Checked Then
-                theEditor.lFormularMode = AutoData3.enmRegion.Group
+                theEditor.lFormularMode = enmRegion.Group
             ElseIf fRegionForm.optCompany.Checked Then
-                theEditor.lFormularMode = AutoData3.enmRegion.Company
+                theEditor.lFormularMode = enmRegion.Company
             Else
                 ' If no region option is checked, the source dialog is never shown and the value
                 ' stays unchanged.

@@ -101,16 +101,16 @@ Partial Public Class SourceSelectionForm
     ''' Only field types that convertFieldValue can turn into text are offered. The first entry is
     ''' preselected.
     ''' </summary>
-    Public Sub fillComboBoxFields(ByVal ComboBox As ComboBox, ByVal View As AutoData3.enmRegion)
+    Public Sub fillComboBoxFields(ByVal ComboBox As ComboBox, ByVal View As enmRegion)
         Dim Field As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
         Dim Fields() As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
 
         Select Case View
-            Case AutoData3.enmRegion.Contact
+            Case enmRegion.Contact
                 Fields = m_ACTApp.ActFramework.Contacts.GetMutableEntityFieldDescriptors
-            Case AutoData3.enmRegion.Group
+            Case enmRegion.Group
                 Fields = m_ACTApp.ActFramework.Groups.GetMutableEntityFieldDescriptors
-            Case AutoData3.enmRegion.Company
+            Case enmRegion.Company
                 Fields = m_ACTApp.ActFramework.Companies.GetMutableEntityFieldDescriptors
         End Select
 
@@ -318,7 +318,7 @@ Partial Public Class SourceSelectionForm
     ''' source or when the engine reports an error; in the error case the message has already been
     ''' shown.
     ''' </summary>
-    Public Function calcSource(ByVal sSource As String, ByVal lFormularMode As AutoData3.enmRegion) As String
+    Public Function calcSource(ByVal sSource As String, ByVal lFormularMode As enmRegion) As String
         If sSource = "" Then Exit Function
 
         Dim sReturn As String = ""
@@ -356,7 +356,7 @@ Partial Public Class SourceSelectionForm
     ''' runs. Each pass searches again from index 0, so a substituted value that itself contains
     ''' "{!" is expanded on the next pass.
     ''' </summary>
-    Private Function finishCode(ByVal sCode As String, ByVal lFormularMode As AutoData3.enmRegion) As String
+    Private Function finishCode(ByVal sCode As String, ByVal lFormularMode As enmRegion) As String
         'Hier ersetzen wir die Platzhalter durch Text
         If sCode Is Nothing Then Exit Function
 
@@ -388,16 +388,16 @@ Partial Public Class SourceSelectionForm
         Return sNewCode
     End Function
 
-    Private Function getFieldValue(ByVal sField As String, ByVal lFormularMode As AutoData3.enmRegion, ByVal bCultureEnUS As Boolean) As String
+    Private Function getFieldValue(ByVal sField As String, ByVal lFormularMode As enmRegion, ByVal bCultureEnUS As Boolean) As String
         'Hier ersetzen wir die Platzhalter durch Text
         Dim Field As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
         Dim Fields() As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
         Select Case lFormularMode
-            Case AutoData3.enmRegion.Contact
+            Case enmRegion.Contact
                 Fields = m_ACTFramework.Contacts.GetContactFieldDescriptors
-            Case AutoData3.enmRegion.Group
+            Case enmRegion.Group
                 Fields = m_ACTFramework.Groups.GetGroupFieldDescriptors
-            Case AutoData3.enmRegion.Company
+            Case enmRegion.Company
                 Fields = m_ACTFramework.Companies.GetCompanyFieldDescriptors
         End Select
 
@@ -414,11 +414,11 @@ Partial Public Class SourceSelectionForm
 
         Dim oEntity As Act.Framework.MutableEntities.MutableEntity
         Select Case lFormularMode
-            Case AutoData3.enmRegion.Contact
+            Case enmRegion.Contact
                 oEntity = m_ACTApp.ApplicationState.CurrentContact
-            Case AutoData3.enmRegion.Group
+            Case enmRegion.Group
                 oEntity = m_ACTApp.ApplicationState.CurrentGroup
-            Case AutoData3.enmRegion.Company
+            Case enmRegion.Company
                 oEntity = m_ACTApp.ApplicationState.CurrentCompany
         End Select
 
@@ -494,18 +494,18 @@ Partial Public Class SourceSelectionForm
         Return sRet
     End Function
 
-    Public Function getField(ByRef m_ACTApp As Act.UI.ActApplication, ByVal lRegion As AutoData3.enmRegion, ByVal sField As String) As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
+    Public Function getField(ByRef m_ACTApp As Act.UI.ActApplication, ByVal lRegion As enmRegion, ByVal sField As String) As Act.Framework.MutableEntities.MutableEntityFieldDescriptor
 
         If Not m_ACTApp Is Nothing AndAlso sField <> "" Then
 
             Select Case lRegion
-                Case AutoData3.enmRegion.Contact
+                Case enmRegion.Contact
                     ' The shadowing ByRef parameter is used rather than the form's own field.
                     ' Nothing is returned when no application is given or the name is empty.
                     Return m_ACTApp.ActFramework.Contacts.GetContactFieldDescriptor(sField, True)
-                Case AutoData3.enmRegion.Group
+                Case enmRegion.Group
                     Return m_ACTApp.ActFramework.Groups.GetGroupFieldDescriptor(sField, True)
-                Case AutoData3.enmRegion.Company
+                Case enmRegion.Company
                     Return m_ACTApp.ActFramework.Companies.GetCompanyFieldDescriptor(sField, True)
             End Select
 

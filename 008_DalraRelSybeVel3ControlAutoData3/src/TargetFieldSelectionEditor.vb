@@ -29,12 +29,12 @@ Friend Class TargetFieldSelectionEditor
 
         If t1result = Windows.Forms.DialogResult.OK Then
             If t1.optContact.Checked Then
-                frmSelect.lFormularMode = AutoData3.enmRegion.Contact
+                frmSelect.lFormularMode = enmRegion.Contact
             ElseIf t1.optGroup.Checked Then
-                frmSelect.lFormularMode = AutoData3.enmRegion.Group
+                frmSelect.lFormularMode = enmRegion.Group
 
             ElseIf t1.optCompany.Checked Then
-                frmSelect.lFormularMode = AutoData3.enmRegion.Company
+                frmSelect.lFormularMode = enmRegion.Company
             Else
                 ' If no option is checked, the old value is kept.
                 Return value

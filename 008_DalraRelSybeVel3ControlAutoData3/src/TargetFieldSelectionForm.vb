@@ -9,7 +9,7 @@ Public Class TargetFieldSelectionForm
     Friend m_ACTApp As Act.UI.ActApplication
     Friend Value As String
     Friend sFieldListArray As String()
-    Friend lFormularMode As AutoData3.enmRegion
+    Friend lFormularMode As enmRegion
 
     Public Sub New()
         MyBase.New()
@@ -60,9 +60,9 @@ Public Class TargetFieldSelectionForm
         ' lFormularMode must be Contact, Group or Company. Otherwise the descriptor array stays
         ' Nothing for the loop below.
         Select Case lFormularMode
-            Case AutoData3.enmRegion.Contact : oEntityFieldDescriptors = m_ACTApp.ActFramework.Contacts.GetMutableEntityFieldDescriptors()
-            Case AutoData3.enmRegion.Group : oEntityFieldDescriptors = m_ACTApp.ActFramework.Groups.GetMutableEntityFieldDescriptors()
-            Case AutoData3.enmRegion.Company : oEntityFieldDescriptors = m_ACTApp.ActFramework.Companies.GetMutableEntityFieldDescriptors()
+            Case enmRegion.Contact : oEntityFieldDescriptors = m_ACTApp.ActFramework.Contacts.GetMutableEntityFieldDescriptors()
+            Case enmRegion.Group : oEntityFieldDescriptors = m_ACTApp.ActFramework.Groups.GetMutableEntityFieldDescriptors()
+            Case enmRegion.Company : oEntityFieldDescriptors = m_ACTApp.ActFramework.Companies.GetMutableEntityFieldDescriptors()
         End Select
 
         For Each desc As Act.Framework.MutableEntities.MutableEntityFieldDescriptor In oEntityFieldDescriptors
