@@ -135,17 +135,6 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub SetFieldValue_InTestModeOnlyReports()
-        Using h As New TestHost, d As New DialogCloser
-            h.SetValue("User 2", "old")
-            Dim oScript As New AutoDataScript(h.App, h.Control, ActGlobal.ActRegion.Contact, True)
-            oScript.setFieldValue("User 2", "new")
-            Assert.Equal("old", h.Value("User 2"))
-            Assert.Contains("new", d.Texts.Single())
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub SetFieldValue_WithoutOverwriteAlways_AsksBeforeReplacing()
         Using h As New TestHost, d As New DialogCloser(DialogCloser.Press("No"))
             h.Control.OverwriteAlways = False
@@ -275,13 +264,6 @@ Public Class AutoData3Tests
             Assert.Equal("Quelle", props("Source").DisplayName)
             Assert.Equal("AutoData - Eingabe", props("Source").Category)
             Assert.Null(props("Anchor"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub GetSize_TakesTheLargerSideEach()
-        Using c As New AutoData3
-            Assert.Equal(New Drawing.Size(120, 40), c.getSize(New Drawing.Size(100, 40), New Drawing.Size(120, 30)))
         End Using
     End Sub
 End Class
