@@ -19,8 +19,7 @@ Public Class PatchTests
                          If Not TypeOf f Is Act.UI.AttachedItemDialog OrElse bChecked Then Return True
                          If Not f.Controls(0).Controls.ContainsKey("ButtonShowLinkedEntities") AndAlso Date.Now < dTimeout Then Return False
                          bChecked = True
-                         Dim cb = h.Manager.ACTPatcher.ClickBot
-                         Assert.True(f.Controls(0).Controls.ContainsKey("ButtonShowLinkedEntities"), cb.IsRunning & " " & cb.ErrorMessage & " " & h.Manager.ACTPatcher.ErrorMessage & " " & String.Join("|", h.Dialogs) & " " & f.Handle.ToString() & " " & New Patch.ACTUI.WindowSearch(IntPtr.Zero, IntPtr.Zero, "", "Record History").GetHandle(False).ToString())
+                         Assert.True(f.Controls(0).Controls.ContainsKey("ButtonShowLinkedEntities"), h.Manager.ACTPatcher.ClickBot.ErrorMessage & String.Join("|", h.Dialogs))
                          check(f)
                          Return True
                      End Function
@@ -46,9 +45,10 @@ Public Class PatchTests
     End Function
 
     ''' <summary>
-    ''' The history dialog gets the linked-records button; its menu lists the current contact and
-    ''' the records linked to it, and its contact entry makes them the current contact list. The
-    ''' control patch gives the details box a scroll bar.
+    ''' The running click bot finds the host's history dialog when it opens: it gets the
+    ''' linked-records button, whose menu lists the current contact and the records linked to it
+    ''' (the contact entry makes them the current contact list), and the control patch gives its
+    ''' details box a scroll bar. The note dialog gets both too.
     ''' </summary>
     <Fact>
     Public Sub HistoryDialog_LinkedRecordsButton_GoesToTheContacts()
@@ -71,6 +71,9 @@ Public Class PatchTests
             Assert.Equal(lTexts.Count, lTexts.Distinct().Count())
             Assert.Equal(New Guid() {oContact.ID}, h.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.ID).ToArray())
             Assert.True(h.Dialogs.Count = 1, String.Join("|", h.Dialogs))
+
+            ' The note dialog gets them as well.
+            WithDialog(h, "insertnote", Sub(f) Assert.Equal(ScrollBars.Vertical, f.Controls(0).Controls.OfType(Of TextBox).Single(Function(t) t.Multiline).ScrollBars))
         End Using
     End Sub
 
