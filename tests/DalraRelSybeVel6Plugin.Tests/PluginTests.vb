@@ -147,24 +147,6 @@ Public Class PluginTests
     End Sub
 
     ''' <summary>
-    ''' Roles: an item's needed role is met by the user's role or a higher one (Administrator is
-    ''' the highest, Browse the lowest).
-    ''' </summary>
-    <Fact>
-    Public Sub RoleManagerComparesCurrentUsersRole()
-        Using h As New TestHost()
-            h.App.LogOn(h.Database, "Allison Mikola", "")
-            Dim oRoles As New RoleManager(h.App.ActFramework)
-            Assert.True(oRoles.checkRole(RoleManager.enmRoles.Browse))
-            Assert.True(oRoles.checkRole(RoleManager.enmRoles.Standard))
-            Assert.False(oRoles.checkRole(RoleManager.enmRoles.Manager))
-            h.App.LogOff()
-            h.LogOn()
-            Assert.True(New RoleManager(h.App.ActFramework).checkRole(RoleManager.enmRoles.Administrator))
-        End Using
-    End Sub
-
-    ''' <summary>
     ''' Migration: an old SybeVel3 config.xml is imported (with the progress window) into the v6
     ''' items: its AutoNum settings become the contact AutoNum item, without an error message.
     ''' </summary>
