@@ -73,6 +73,11 @@ Namespace Patch
         End Sub
 
         Private Sub m_oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_oTimer.Tick
+            ' Once the host's window is gone, there are no more host dialogs to watch for.
+            If m_oACTApp.IsDisposed Then
+                [Stop]()
+                Return
+            End If
             CheckWindows()
         End Sub
 
