@@ -85,7 +85,7 @@ Namespace Act.UI
             _uiOpportunities = New UIOpportunityManager(Me)
             _uiLookups = New UILookupManager(Me)
             _uiLayout = New UILayoutDesignerManager(Me)
-            Text = "Act! (host stand-in)"
+            Text = "CRM host (stand-in)"
             Size = New System.Drawing.Size(1000, 700)
             _viewArea.Dock = System.Windows.Forms.DockStyle.Fill
             _statusBar.ShowPanels = True
@@ -184,7 +184,7 @@ Namespace Act.UI
 
         Private Sub OnFrameworkLogon()
             RaiseEvent Open(Me, EventArgs.Empty)
-            Text = "Act! - " & _fw.DatabaseName
+            Text = "CRM host - " & _fw.DatabaseName
             _statusBar.Panels(0).Text = _fw.CurrentUser.Name
             _state.ResetLists()
             _uiContacts.ShowDetailView()
