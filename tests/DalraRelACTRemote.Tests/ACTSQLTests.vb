@@ -7,8 +7,8 @@ Public Class ACTSQLTests
         IO.Directory.CreateDirectory(sDir)
         IO.File.WriteAllText(IO.Path.Combine(sDir, "ActDemo.sql"),
             "CREATE TABLE TBL_CONTACT (CONTACTID GUID, FULLNAME NVARCHAR(64));" & vbLf &
-            "INSERT INTO TBL_CONTACT VALUES ('00000000-0000-0000-0000-000000000001', 'Chris Huffman');" & vbLf &
-            "INSERT INTO TBL_CONTACT VALUES ('00000000-0000-0000-0000-000000000002', 'Allison Mikola');" & vbLf)
+            "INSERT INTO TBL_CONTACT VALUES ('00000000-0000-0000-0000-000000000001', 'Jonas Weber');" & vbLf &
+            "INSERT INTO TBL_CONTACT VALUES ('00000000-0000-0000-0000-000000000002', 'Anna Becker');" & vbLf)
         Environment.SetEnvironmentVariable("DATASTANDIN_SQLSERVER_DIR", sDir)
         Dim oSQL As New DalraRel.ACTRemote.ACTSQL With {.Server = "localhost", .Database = "ActDemo"}
         oSQL.Connect()
@@ -27,7 +27,7 @@ Public Class ACTSQLTests
                 oNames.Add(oReader.GetString(0))
             End While
         End Using
-        Assert.Equal({"Allison Mikola", "Chris Huffman"}, oNames)
+        Assert.Equal({"Anna Becker", "Jonas Weber"}, oNames)
 
         oSQL.Disconnect()
         Assert.False(oSQL.IsConnected())
