@@ -145,4 +145,48 @@ Public Class PatchTests
             Threading.Thread.CurrentThread.CurrentUICulture = oUICulture
         End Try
     End Sub
+
+    ''' <summary>
+    ''' An AutoData patch the user added, stored in the database's templates folder, is listed in
+    ''' the patch settings; removing it asks Yes/No, deletes its file and empties the list.
+    ''' </summary>
+    <Fact>
+    Public Sub PatchSettings_AutoDataPatchListedAndRemoved()
+        Using h As New TestHost()
+            Start(h)
+            Dim oPatcher As PatchManager = h.Manager.ACTPatcher
+            Dim oPatch As New AutoDataPatchItem With {.Name = "Kundennummer", .AutoDataName = "Kundennummer", .ACTEvents = enmACTEvent.OnAfterLogOn, .Location = ACTUI.PatchLocation.FileDatabaseTemplates, .IsCustomized = True}
+            Assert.True(oPatch.TrySave(oPatcher.FolderDatabaseTemplates))
+            Dim sFile As String = IO.Path.Combine(oPatcher.FolderDatabaseTemplates, "Kundennummer.xml")
+            Assert.True(IO.File.Exists(sFile))
+            oPatcher.AutoDataPatcher.Reset()
+            Dim lListed As New List(Of String)
+            Dim lAsked As New List(Of String)
+            Dim iStep As Integer = 0
+            h.OnDialog = Function(f)
+                             Dim oForm As PatchConfigurationForm = TryCast(f, PatchConfigurationForm)
+                             If oForm Is Nothing Then
+                                 ' the question of the remove item
+                                 lAsked.Add(f.Text)
+                                 f.DialogResult = DialogResult.Yes
+                                 Return True
+                             End If
+                             iStep += 1
+                             If iStep = 1 Then
+                                 lListed.AddRange(oForm.ListViewAutoDataPatch.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                                 oForm.TabPatches.SelectedTab = oForm.TabPageAutoDataPatch
+                                 oForm.ListViewAutoDataPatch.Items(0).Selected = True
+                                 oForm.BeginInvoke(New Action(Sub() oForm.mnuPatchRemove.PerformClick()))
+                                 Return False
+                             End If
+                             If lAsked.Count = 0 AndAlso iStep < 50 Then Return False
+                             lListed.Add(oForm.ListViewAutoDataPatch.Items.Count.ToString())
+                             Return True
+                         End Function
+            oPatcher.ShowConfiguration()
+            Assert.Equal(New String() {"Kundennummer", "0"}, lListed.ToArray())
+            Assert.Single(lAsked)
+            Assert.False(IO.File.Exists(sFile))
+        End Using
+    End Sub
 End Class
