@@ -23,10 +23,15 @@ Namespace Patch
         End Function
 
         ''' <summary>
-        ''' Lists the patches, each item carrying its patch in Tag.
+        ''' Lists the patches (name, description), each item carrying its patch in Tag.
         ''' </summary>
         Public Shared Sub ShowInListView(ByVal oListView As ListView, ByVal lPatches As IEnumerable(Of PatchItemBase))
             oListView.BeginUpdate()
+            ' The lists are in details view: name and description columns.
+            If oListView.Columns.Count = 0 Then
+                oListView.Columns.Add("Name", 200)
+                oListView.Columns.Add("Beschreibung", 320)
+            End If
             oListView.Items.Clear()
             For Each oPatch As PatchItemBase In lPatches
                 Dim oItem As New ListViewItem(oPatch.Name)
