@@ -194,4 +194,29 @@ Public Class ActPlusTests
             Assert.True(h.Dialogs.Count = 0, String.Join("|", h.Dialogs))
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Contact detail view, History tab, one history selected: "go to contact" on the tab's context
+    ''' menu shows the number of the history's contacts and makes them the current contact list.
+    ''' </summary>
+    <Fact>
+    Public Sub ContactHistoryTab_GotoContact_ShowsTheHistorysContacts()
+        Using h As New TestHost()
+            Dim oPlus As ActPlusClass = Start(h)
+            Dim oTab As Object = CType(Field(h.App.CurrentView, "Tabs2"), IDictionary)("historyTab")
+            Dim oGrid As ListView = CType(Field(Field(oTab, "GridTabPage"), "theGrid"), ListView)
+            Assert.NotEmpty(oGrid.Items)
+            oGrid.Items(0).Selected = True
+            Dim oHistory As Act.Framework.History.History = CType(oGrid.Items(0).Tag, Act.Framework.History.History)
+            Dim aIDs As Guid() = oHistory.ContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.ID).ToArray()
+            Dim oItem As MenuItems.ActContextMenuItem = CType(Field(oPlus, "ctxContactHistory_GotoContact"), MenuItems.ActContextMenuItem)
+            Assert.Contains(oItem.MenuItem, oGrid.ContextMenu.MenuItems.Cast(Of MenuItem))
+            Handler(oPlus, "TabHistory_GotoContact_Popup", oItem)
+            Assert.Equal(String.Format(ResACTPlus.GotoContactWithNum, aIDs.Length), oItem.MenuItem.Text)
+            Assert.True(oItem.MenuItem.Enabled)
+            Handler(oPlus, "TabHistory_GotoContact_Click", oItem)
+            Assert.Equal(aIDs, h.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.ID).ToArray())
+            Assert.True(h.Dialogs.Count = 0, String.Join("|", h.Dialogs))
+        End Using
+    End Sub
 End Class
