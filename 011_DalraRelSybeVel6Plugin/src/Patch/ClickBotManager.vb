@@ -53,11 +53,13 @@ Namespace Patch
                 For Each oPatch As ClickBotItem In m_lPatches
                     Dim lHandle As IntPtr = New ACTUI.WindowSearch(IntPtr.Zero, IntPtr.Zero, oPatch.ClassName, oPatch.WindowText).GetHandle(False)
                     If lHandle = IntPtr.Zero Then Continue For
-                    ' The handle of the host's form with that window: where a form's frame is a
-                    ' window of its own around the form's (X11), the frame is what is found.
+                    ' The handle of the host's form with that window (windows of other programs
+                    ' are left alone): where a form's frame is a window of its own around the
+                    ' form's (X11), the frame is what is found.
                     Dim sText As String = oPatch.WindowText
                     Dim oForm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Handle = lHandle OrElse f.Text.StartsWith(sText, StringComparison.OrdinalIgnoreCase))
-                    If oForm IsNot Nothing Then lHandle = oForm.Handle
+                    If oForm Is Nothing Then Continue For
+                    lHandle = oForm.Handle
                     lFound.Add(lHandle)
                     If m_lPatched.Contains(lHandle) Then Continue For
                     m_lPatched.Add(lHandle)
