@@ -330,7 +330,7 @@ Namespace Patch
 
         ''' <summary>
         ''' Requests from the click watcher for an ACTPlus patch are ignored without an error until
-        ''' SetACTPlus has supplied a module and that module is enabled.
+        ''' SetACTPlus has supplied a module and that module is activated (enabled and licensed).
         ''' </summary>
         Private Sub m_oClickBot_WantToRunACTPlusPatch(ByVal lHandle As _
                 System.IntPtr, ByVal ACTPlusPatchName As String) Handles m_oClickBot.WantToRunACTPlusPatch
@@ -347,7 +347,7 @@ Namespace Patch
             If m_oACTPlus Is Nothing Then
                 'kein Error setzen
             Else
-                If Not m_oACTPlus.Enabled Then
+                If Not m_oACTPlus.Activated Then
                     'kein Error setzen
                 Else
                     'CulturePatch "ActPlus:OnClickBot_%new%" soll ein gesetztes Control haben
