@@ -21,6 +21,9 @@ Public Module Driver
             Case "second" : ModuleMain.Main(New String() {"ce", Args(2)})
             Case "ring" : RingAnswerAndHangUp(Args(2))
             Case "transfer" : HoldAndTransfer(Args(2), Args(3))
+            Case "cmd" : RunCommand(Args(2), Args(3))
+            Case "dtmf" : DialThenSendDigits(Args(2), Args(3))
+            Case "host" : WithTheHost(Args(2), Args(3))
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -247,6 +250,199 @@ Public Module Driver
                       Return True
                   End Function)
         ModuleMain.Main(New String() {})
+    End Sub
+
+    ''' <summary>Answers TipTap's dialogs as a user would: message boxes with Answer (their text is noted as
+    ''' Message), the history dialog with a regarding and OK.</summary>
+    Private Sub AnswerDialogs(ByVal Answer As DialogResult)
+        Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 300}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                        If Not oForm.Modal Then Continue For
+                                        Dim oText = oForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                        If oText IsNot Nothing Then
+                                            Note("Message", CStr(oText.GetValue(oForm)).Replace(vbCr, " ").Replace(vbLf, " "))
+                                            oForm.DialogResult = Answer
+                                        ElseIf TypeOf oForm Is FormCreateACTHistory Then
+                                            Dim oHistory As FormCreateACTHistory = DirectCast(oForm, FormCreateACTHistory)
+                                            Note("HistoryTypes", oHistory.cbxHistoryType.Items.Count)
+                                            oHistory.cbxRegarding.Text = "Rückruf vereinbart"
+                                            oForm.DialogResult = DialogResult.OK
+                                        End If
+                                    Next
+                                End Sub
+        oTimer.Start()
+    End Sub
+
+    Private Function CallItems() As IEnumerable(Of CallHistoryItem)
+        Return MainWindow().lvCallHistory.Items.Cast(Of ListViewItem)().Select(Function(i) g_CallHistory.GetItem(DirectCast(i.Tag, Guid))).Where(Function(c) c IsNot Nothing)
+    End Function
+
+    ''' <summary>An external command given to the running TipTap; notes the calls it placed and the messages it showed.</summary>
+    Private Sub RunCommand(ByVal Command As String, ByVal Value As String)
+        Dim iTicks As Integer = -1
+        AnswerDialogs(DialogResult.OK)
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      If iTicks < 0 Then
+                          iTicks = 0
+                          Note("CacheBefore", g_CallSearch.Count)
+                          oForm.DoCommand(Command, Value, "", False)
+                          Note("TapiError", g_Tapi.ErrorMessage.Replace(vbCr, " ").Replace(vbLf, " "))
+                      End If
+                      iTicks += 1
+                      If iTicks < 5 Then Return False
+                      Note("Calls", String.Join(" ", CallItems().Where(Function(c) c.CallDirection = CallHistoryItemDirection.Outgoing).Select(Function(c) c.CallNumber)))
+                      Note("CacheAfter", g_CallSearch.Count)
+                      oForm.Close()
+                      Return True
+                  End Function)
+        ModuleMain.Main(New String() {})
+    End Sub
+
+    ''' <summary>A number is dialled and, while the far end has not answered yet, a second number is dialled.</summary>
+    Private Sub DialThenSendDigits(ByVal Number As String, ByVal Digits As String)
+        Dim bSent As Boolean = False
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      Dim oItem = oForm.lvCallHistory.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = Number)
+                      If oItem Is Nothing Then Return False
+                      Dim oCall As CallHistoryItem = g_CallHistory.GetItem(DirectCast(oItem.Tag, Guid))
+                      If Not bSent Then
+                          oItem.Selected = True
+                          Note("StateWhileDialling", oCall.CallState)
+                          oForm.DoCommand("dn", Digits, "", False)
+                          bSent = True
+                          Dim oTapiCall = DirectCast(GetType(TapiManager).GetMethod("GetTapiCallFromCallID", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g_Tapi, {oCall.CallID}), TAPIEx.TAPICall)
+                          Note("SentDigits", oTapiCall.SentDigits)
+                          Note("Calls", oForm.lvCallHistory.Items.Count)
+                      End If
+                      oForm.Close()
+                      Return True
+                  End Function)
+        ModuleMain.Main(New String() {"dn", Number})
+    End Sub
+
+    ''' <summary>
+    ''' TipTap beside the host stand-in, logged on to a copy of its sample database, whose ACTApp is published
+    ''' over TCP remoting on 127.0.0.1 as 011's RemotingHost publishes it (behind 011's licence check). The
+    ''' preferences point TipTap at its URL and at the host's database as a data source.
+    ''' </summary>
+    Private Function StartHost() As Act.UI.ActApplication
+        Dim oHost As New Act.UI.ActApplication
+        oHost.LogOn(CopySampleDatabase("ActDemo"), "Chris Huffman", "")
+        Dim oChannel As New Runtime.Remoting.Channels.Tcp.TcpServerChannel(New Hashtable From {{"name", "host"}, {"port", 0}, {"rejectRemoteRequests", True}, {"machineName", "127.0.0.1"}}, New Runtime.Remoting.Channels.BinaryServerFormatterSinkProvider())
+        Runtime.Remoting.Channels.ChannelServices.RegisterChannel(oChannel, False)
+        Runtime.Remoting.RemotingServices.Marshal(New DalraRel.ACTRemote.Remote.ACTApp(oHost), "SybeVel.ACTRemote")
+        Dim sConfig As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "DalraRel", "TipTap", "config.xml")
+        Dim oConfig = TipTap.Configuration.TipTapConfiguration.Load(sConfig)
+        oConfig.ACTRemote.ConnectionStandard = False
+        oConfig.ACTRemote.URL = oChannel.GetChannelUri() & "/SybeVel.ACTRemote"
+        oConfig.FormPopup.PopUpClickShowInACT = True
+        oConfig.Tapi.DialTheCurrentActNumberByPressingEnter = True
+        Dim sServer As String = oHost.ActFramework.CurrentHost
+        oConfig.DataSourceList.Add(New TipTap.Configuration.Settings.DataSourceItem With {.Name = "ACT!, " & sServer & ", ActDemo", .Type = TipTap.Configuration.TipTapDataSourceType.ACT, .Connection = sServer, .DataQuery = "ActDemo"})
+        oConfig.Save(sConfig)
+        Return oHost
+    End Function
+
+    Private Function CopySampleDatabase(ByVal Name As String) As String
+        Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "tiptap-host-" & Guid.NewGuid.ToString("N") & ".xml")
+        IO.File.WriteAllText(sFile, IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleDatabase.xml")).Replace("name=""ActDemo""", "name=""" & Name & """"))
+        Return sFile
+    End Function
+
+    Private Function HostContact(ByVal oHost As Act.UI.ActApplication) As Guid
+        Return If(oHost.ApplicationState.CurrentContact Is Nothing, Guid.Empty, oHost.ApplicationState.CurrentContact.ID)
+    End Function
+
+    ''' <summary>
+    ''' Action with the host running: "show" a click on the popup of Number's call shows its record in the host;
+    ''' "otherdb" the same after the host opened another database (the question is answered No); "history"
+    ''' creates a contact history for the call; "dfnocac" dials the current host contact's Phone (Number
+    ''' is the contact's ID); "edited" shows the numbers of that contact after the host added one; "rsc"
+    ''' rebuilds the cache after that.
+    ''' </summary>
+    Private Sub WithTheHost(ByVal Action As String, ByVal Number As String)
+        Dim oHost As Act.UI.ActApplication = StartHost()
+        Dim iStep As Integer = 0
+        Dim iTicks As Integer = 0
+        AnswerDialogs(DialogResult.No)
+        WhenReady(Function()
+                      Dim oForm As FormTipTap = MainWindow()
+                      If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
+                      iTicks += 1
+                      Select Case Action
+                          Case "show", "otherdb", "history"
+                              Dim oCall = CallItems().FirstOrDefault(Function(c) c.CallNumber = Number)
+                              If oCall Is Nothing OrElse String.IsNullOrEmpty(oCall.RecordName) Then Return iTicks > 100
+                              Dim oPopup = Application.OpenForms.OfType(Of FormCallInfo)().FirstOrDefault(Function(f) f.Visible)
+                              If iStep = 0 Then
+                                  If oPopup Is Nothing AndAlso Action <> "history" Then Return False
+                                  Note("RecordName", oCall.RecordName)
+                                  If Action = "otherdb" Then
+                                      oHost.LogOff()
+                                      oHost.LogOn(CopySampleDatabase("Sales"), "Chris Huffman", "")
+                                  End If
+                                  If Action = "history" Then
+                                      oForm.lvCallHistory.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = Number).Selected = True
+                                      oForm.lvCallHistory.Focus()
+                                      oForm.ContextMenuStripListViews.Show(oForm.lvCallHistory, New Point(20, 20))
+                                      oForm.tsmCreateACTHistory.PerformClick()
+                                      oForm.ContextMenuStripListViews.Close()
+                                      Dim oHistory = oHost.ActFramework.Histories.GetHistories(New Guid(oCall.RecordID)).LastOrDefault()
+                                      If oHistory IsNot Nothing Then Note("HostHistory", oHistory.Regarding)
+                                      Note("RecordFlag", oCall.RecordFlag)
+                                  Else
+                                      GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oPopup.lbTitle, {EventArgs.Empty})
+                                  End If
+                                  iStep = 1
+                                  iTicks = 0
+                                  Return False
+                              End If
+                              If iTicks < 8 Then Return False
+                              Note("HostContact", HostContact(oHost))
+                              Note("RecordID", oCall.RecordID)
+                          Case "find"
+                              ' Ctrl+F opens the search box; the cache is searched from the fourth character on.
+                              GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm, {New KeyEventArgs(Keys.Control Or Keys.F)})
+                              oForm.txbSCSearchText.Text = Number.Substring(0, 3)
+                              Note("RowsAfter3", oForm.lvCallSearch.Items.Count)
+                              oForm.txbSCSearchText.Text = Number
+                              Note("RowsAfter4", String.Join("|", oForm.lvCallSearch.Items.Cast(Of ListViewItem)().Select(Function(i) g_CallSearch.GetItem(DirectCast(i.Tag, Guid)).RecordName)))
+                          Case "dfnocac", "edited", "rsc"
+                              If iStep = 0 Then
+                                  Note("CacheBefore", g_CallSearch.Count)
+                                  Dim oContact = oHost.ActFramework.Contacts.GetContactsByID(Nothing, {New Guid(Number)})(0)
+                                  If Action = "dfnocac" Then
+                                      oHost.ApplicationState.CurrentContact = oContact
+                                      oForm.DoCommand("dfnocac", "Phone", "", False)
+                                  Else
+                                      ' The host's user adds a number to the contact after the cache was built.
+                                      oContact("TBL_CONTACT.MOBILE_NUMBER") = "+49 (40) 555-7777"
+                                      oContact.Update()
+                                      If Action = "edited" Then oForm.DoCommand("snoac", Number, "", False)
+                                      If Action = "rsc" Then oForm.DoCommand("rsc", "", "", False)
+                                  End If
+                                  Note("SearchRows", String.Join(" ", oForm.lvCallSearch.Items.Cast(Of ListViewItem)().Select(Function(i) g_CallSearch.GetItem(DirectCast(i.Tag, Guid)).CallNumber)))
+                                  iStep = 1
+                                  iTicks = 0
+                                  Return False
+                              End If
+                              If iTicks < 5 Then Return False
+                              Note("Calls", String.Join(" ", CallItems().Where(Function(c) c.CallDirection = CallHistoryItemDirection.Outgoing).Select(Function(c) c.CallNumber)))
+                              Note("CacheAfter", g_CallSearch.Count)
+                      End Select
+                      oForm.Close()
+                      Return True
+                  End Function)
+        If Action = "show" OrElse Action = "otherdb" OrElse Action = "history" Then
+            ModuleMain.Main(New String() {"ce", Number})
+        Else
+            ModuleMain.Main(New String() {})
+        End If
     End Sub
 
     Private Sub ChangePreferences(ByVal ConfigFile As String)

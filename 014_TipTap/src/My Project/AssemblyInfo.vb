@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ' The Info form (FormInfo) shows these values; Company and Product also name the folder of the
 ' preferences and the call history (ApplicationData\Company\Product).
 <Assembly: AssemblyTitle("TipTap")>
-<Assembly: AssemblyDescription("Telephony for Act!: call monitoring, dialling and call history.")>
+<Assembly: AssemblyDescription("Telephony for ACT: call monitoring, dialling and call history.")>
 <Assembly: AssemblyCompany("DalraRel")>
 <Assembly: AssemblyProduct("TipTap")>
 <Assembly: AssemblyCopyright("Copyright © DalraRel")>
