@@ -1,13 +1,13 @@
 ' Host start of the CRM host stand-in (stubs/Act): loads the plug-in assemblies given on the command
 ' line, logs on to the sample database and shows the host window.
-'   mono ActHost.exe [--database file.xml] [--user "Chris Huffman"] plugin.dll ...
+'   mono ActHost.exe [--database file.xml] [--user "Clara Hummel"] plugin.dll ...
 ' Without --database the sample database is copied once to $HOME/.act-standin/ActDemo.xml and used there.
 
 Public Module HostMain
     <STAThread>
     Public Function Main(args As String()) As Integer
         Dim database As String = Nothing
-        Dim user = "Chris Huffman"
+        Dim user = "Clara Hummel"
         Dim plugins As New List(Of String)
         Dim i = 0
         Do While i < args.Length

@@ -20,7 +20,7 @@ namespace WebHost
         {
             var session = new ACTSessionManager();
             session.AppPath = HttpRuntime.AppDomainAppVirtualPath.TrimEnd('/') + "/";
-            if (!session.LogOn(Host.Setting("--user", "Chris Huffman"), Host.Setting("--password", ""), Host.Setting("--db", Path.Combine(HttpRuntime.BinDirectory, "SampleDatabase.xml"))))
+            if (!session.LogOn(Host.Setting("--user", "Clara Hummel"), Host.Setting("--password", ""), Host.Setting("--db", Path.Combine(HttpRuntime.BinDirectory, "SampleDatabase.xml"))))
                 throw new UnauthorizedAccessException("The web host could not log on to the database.");
             SessionStoreUtility.Add(Session.SessionID, session);
             Session["ACTSessionManager"] = session;

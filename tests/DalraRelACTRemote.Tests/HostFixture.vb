@@ -17,7 +17,7 @@ Public Class HostFixture
     Public Sub New()
         Dim sDatabase As String = IO.Path.Combine(IO.Path.GetTempPath(), "ACTRemoteTests-" & Guid.NewGuid().ToString("N") & ".xml")
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleDatabase.xml"), sDatabase)
-        Host.LogOn(sDatabase, "Chris Huffman", "")
+        Host.LogOn(sDatabase, "Clara Hummel", "")
         Remote = New DalraRel.ACTRemote.Remote.ACTApp(Host)
         Dim oProperties As New Hashtable From {{"name", "ACTRemoteTests"}, {"port", 0}, {"rejectRemoteRequests", True}, {"machineName", "127.0.0.1"}}
         m_oChannel = New TcpServerChannel(oProperties, New BinaryServerFormatterSinkProvider())

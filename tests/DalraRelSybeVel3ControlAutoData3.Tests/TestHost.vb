@@ -36,7 +36,7 @@ Friend Class TestHost
         IO.File.Copy(Act.Framework.ActFramework.SampleDatabasePath, m_sDatabase, True)
         App = New Act.UI.ActApplication
         App.LoadPlugin(Plugin)
-        App.LogOn(m_sDatabase, "Chris Huffman", "")
+        App.LogOn(m_sDatabase, "Clara Hummel", "")
         App.ChangeCurrentView("ContactDetailView")
         App.Show()
         Control = New AutoData3 With {.Name = "adTest"}

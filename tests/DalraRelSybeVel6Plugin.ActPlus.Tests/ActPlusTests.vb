@@ -81,14 +81,14 @@ Public Class ActPlusTests
         Dim oXml As XDocument = XDocument.Load(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SampleDatabase.xml"))
         oXml.Root.Elements("User").Last().AddAfterSelf(New XElement("User", New XAttribute("id", Guid.NewGuid().ToString()), New XAttribute("name", "Rita Restricted"), New XAttribute("role", "Restricted"), New XAttribute("password", "")))
         oXml.Save(sDatabase)
-        For Each sUser As String In {"Rita Restricted", "Allison Mikola"}
+        For Each sUser As String In {"Rita Restricted", "Alexandra Meyer"}
             Using h As New TestHost(sDatabase)
                 h.App.LogOn(sDatabase, sUser, "")
                 h.App.Show()
                 h.ActivatePart("_ActPlus")
                 Dim lTexts As String() = ShowList(h, "Opportunity").ContextMenu.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray()
                 Assert.Contains(ResACTPlus.GotoContact, lTexts)
-                Assert.Equal(sUser = "Allison Mikola", lTexts.Contains(ResACTPlus.LinkToCurrentContact))
+                Assert.Equal(sUser = "Alexandra Meyer", lTexts.Contains(ResACTPlus.LinkToCurrentContact))
             End Using
         Next
     End Sub

@@ -86,8 +86,8 @@ Public Class BrowserTabTests
             Assert.Equal("http://127.0.0.1/map?city=Berlin&name=Becker", Shown(oPage))
             Assert.Equal("http://127.0.0.1/map?city=Berlin&name=Becker", oPage.labelURL.Text.Replace("&&", "&"))
 
-            h.App.UIContactManager.ShowContact(Contact(h, "Chris Huffman"))
-            Assert.True(WaitFor(Function() Shown(oPage) = "http://127.0.0.1/map?city=Scottsdale&name=Huffman"), Shown(oPage))
+            h.App.UIContactManager.ShowContact(Contact(h, "Clara Hummel"))
+            Assert.True(WaitFor(Function() Shown(oPage) = "http://127.0.0.1/map?city=Tempe&name=Hummel"), Shown(oPage))
         End Using
     End Sub
 
@@ -195,7 +195,7 @@ Public Class BrowserTabTests
 
             ' An administrator makes the user a Standard user.
             h.Quit()
-            IO.File.WriteAllText(h.Database, IO.File.ReadAllText(h.Database).Replace("name=""Chris Huffman"" role=""Administrator""", "name=""Chris Huffman"" role=""Standard"""))
+            IO.File.WriteAllText(h.Database, IO.File.ReadAllText(h.Database).Replace("name=""Clara Hummel"" role=""Administrator""", "name=""Clara Hummel"" role=""Standard"""))
             h.Start()
             Start(h)
             h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
@@ -211,7 +211,7 @@ Public Class BrowserTabTests
             AddTab(h, "Map", Template)
             Dim oPage As BrowserTabPage = Open(h, "Map")
             Dim lBefore As Integer = oPage.webBrowser1.Navigations.Count
-            For Each sName As String In {"Chris Huffman", "Allison Mikola", "Jonas Weber"}
+            For Each sName As String In {"Clara Hummel", "Alexandra Meyer", "Jonas Weber"}
                 h.App.UIContactManager.ShowContact(Contact(h, sName))
                 Pump(200)
             Next
@@ -246,19 +246,19 @@ Public Class BrowserTabTests
             h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
             AddTab(h, "Map", Template)
             Dim oPage As BrowserTabPage = Open(h, "Map")
-            h.App.UIContactManager.ShowContact(Contact(h, "Chris Huffman"))
-            Assert.True(WaitFor(Function() Shown(oPage) = "http://127.0.0.1/map?city=Scottsdale&name=Huffman"), Shown(oPage))
+            h.App.UIContactManager.ShowContact(Contact(h, "Clara Hummel"))
+            Assert.True(WaitFor(Function() Shown(oPage) = "http://127.0.0.1/map?city=Tempe&name=Hummel"), Shown(oPage))
             oPage.buttonBack.PerformClick()
             Assert.Equal("http://127.0.0.1/map?city=Berlin&name=Becker", Shown(oPage))
             Assert.True(oPage.buttonForward.Enabled)
             oPage.buttonForward.PerformClick()
-            Assert.Equal("http://127.0.0.1/map?city=Scottsdale&name=Huffman", Shown(oPage))
+            Assert.Equal("http://127.0.0.1/map?city=Tempe&name=Hummel", Shown(oPage))
 
-            Dim oChris As Act.Framework.Contacts.Contact = Contact(h, "Chris Huffman")
+            Dim oChris As Act.Framework.Contacts.Contact = Contact(h, "Clara Hummel")
             oChris("TBL_CONTACT.BUSINESS_CITY") = "Phoenix"
             oChris.Update()
             oPage.buttonReload.PerformClick()
-            Assert.Equal("http://127.0.0.1/map?city=Phoenix&name=Huffman", Shown(oPage))
+            Assert.Equal("http://127.0.0.1/map?city=Phoenix&name=Hummel", Shown(oPage))
 
             oPage.buttonStop.Enabled = True
             oPage.buttonStop.PerformClick()
@@ -290,9 +290,9 @@ Public Class BrowserTabTests
             oExternal.DoCommand1("showcontact", "{" & Contact(h, "Jonas Weber").ID.ToString() & "}")
             Assert.False(CBool(oExternal.HasAnError), CStr(oExternal.ErrorMessage))
             Assert.Equal("Jonas Weber", h.App.ApplicationState.CurrentContact.FullName)
-            oExternal.DoCommand2("lookupcontacts", "City", "Scottsdale")
+            oExternal.DoCommand2("lookupcontacts", "City", "Tempe")
             Assert.False(CBool(oExternal.HasAnError), CStr(oExternal.ErrorMessage))
-            Assert.Equal({"Allison Mikola", "Chris Huffman"}, h.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).OrderBy(Function(n) n))
+            Assert.Equal({"Alexandra Meyer", "Clara Hummel"}, h.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.FullName).OrderBy(Function(n) n))
         End Using
     End Sub
 

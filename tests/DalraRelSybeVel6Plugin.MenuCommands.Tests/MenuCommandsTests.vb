@@ -214,7 +214,7 @@ Public Class MenuCommandsTests
 
     ''' <summary>
     ''' A radius typed above the dialog's maximum is searched with the maximum (1000 km): the
-    ''' contacts in Hamburg and Vienna (another country code) are found too, Scottsdale is not.
+    ''' contacts in Hamburg and Vienna (another country code) are found too, Tempe is not.
     ''' </summary>
     <Fact>
     Public Sub UmkreisSuche_RadiusAboveMaximum_SearchesMaximumAcrossCountries()

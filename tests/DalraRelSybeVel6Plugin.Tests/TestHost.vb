@@ -37,7 +37,7 @@ Public Class TestHost
     End Property
 
     Public Sub LogOn()
-        App.LogOn(Database, "Chris Huffman", "")
+        App.LogOn(Database, "Clara Hummel", "")
     End Sub
 
     ''' <summary>Logs off (the host writes its database back) and closes the window.</summary>

@@ -10,7 +10,7 @@ Public Class HostFixture
     Public Sub New()
         Dim sDatabase As String = IO.Path.Combine(Folder, "ActDemo.xml")
         IO.File.Copy(Act.Framework.ActFramework.SampleDatabasePath, sDatabase)
-        Host.LogOn(sDatabase, "Chris Huffman", "")
+        Host.LogOn(sDatabase, "Clara Hummel", "")
         Act.UI.Remoting.OfficeAddinService.Start()
     End Sub
 
