@@ -224,8 +224,9 @@ Partial Public Class FormTipTap
 
     End Function
 
-    ' The shortcuts raise their tool bar's ItemClicked for the button, as a click does (Mono's
-    ' PerformClick raises only the button's own Click, which nothing handles here).
+    ' F5, F6 and F8 raise their tool bar's ItemClicked for the button, as a click does (Mono's
+    ' PerformClick raises only the button's own Click, which nothing handles for them). With a
+    ' modifier the key is read from KeyCode: Mono's KeyValue holds the modifiers too.
     Private Sub FormTipTap_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
 
         If e.KeyValue = Keys.F5 Then
@@ -253,19 +254,19 @@ Partial Public Class FormTipTap
             e.SuppressKeyPress = True
         End If
 
-        If e.Control AndAlso e.KeyValue = Keys.F Then
-            Me.ToolStripOtherCalls_ItemClicked(Me.ToolStripOtherCalls, New ToolStripItemClickedEventArgs(Me.tsbSCSearchText))
+        If e.Control AndAlso e.KeyCode = Keys.F Then
+            Me.tsbSCSearchText.PerformClick()
         End If
 
-        If e.Control And e.Shift AndAlso e.KeyValue = Keys.C Then
+        If e.Control And e.Shift AndAlso e.KeyCode = Keys.C Then
             Me.DoCommandShowContextMenuCopy()
         End If
 
-        If e.Shift And e.KeyValue = Keys.F3 Then
+        If e.Shift And e.KeyCode = Keys.F3 Then
             Me.DoCommandRufIdentTest()
         End If
 
-        If e.Shift And e.KeyValue = Keys.F12 Then
+        If e.Shift And e.KeyCode = Keys.F12 Then
             Me.DoCommandSpeakCallItem(GetSelectedCallItem(GetCurrentListView()))
         End If
 
@@ -273,7 +274,7 @@ Partial Public Class FormTipTap
         ' none of them react.
         If e.Alt AndAlso (g_Configuration.SpeedDialList.Count >= 10) Then
 
-            Select Case e.KeyValue
+            Select Case e.KeyCode
 
                 Case Keys.D0
                     Me.DoCommandSpeedDial(g_Configuration.SpeedDialList(0))

@@ -292,7 +292,7 @@ Public Module Driver
                           Note("TapiError", g_Tapi.ErrorMessage.Replace(vbCr, " ").Replace(vbLf, " "))
                       End If
                       iTicks += 1
-                      If iTicks < 5 Then Return False
+                      If iTicks < 15 Then Return False
                       Note("Calls", String.Join(" ", CallItems().Where(Function(c) c.CallDirection = CallHistoryItemDirection.Outgoing).Select(Function(c) c.CallNumber)))
                       Note("CacheAfter", g_CallSearch.Count)
                       oForm.Close()
@@ -304,6 +304,7 @@ Public Module Driver
     ''' <summary>A number is dialled and, while the far end has not answered yet, a second number is dialled.</summary>
     Private Sub DialThenSendDigits(ByVal Number As String, ByVal Digits As String)
         Dim bSent As Boolean = False
+        Dim iTicks As Integer = 0
         WhenReady(Function()
                       Dim oForm As FormTipTap = MainWindow()
                       If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
@@ -317,8 +318,10 @@ Public Module Driver
                           bSent = True
                           Dim oTapiCall = DirectCast(GetType(TapiManager).GetMethod("GetTapiCallFromCallID", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g_Tapi, {oCall.CallID}), TAPIEx.TAPICall)
                           Note("SentDigits", oTapiCall.SentDigits)
-                          Note("Calls", oForm.lvCallHistory.Items.Count)
                       End If
+                      iTicks += 1
+                      If iTicks < 15 Then Return False
+                      Note("Calls", String.Join(" ", CallItems().Where(Function(c) c.CallDirection = CallHistoryItemDirection.Outgoing).Select(Function(c) c.CallNumber)))
                       oForm.Close()
                       Return True
                   End Function)
@@ -332,7 +335,7 @@ Public Module Driver
     ''' </summary>
     Private Function StartHost() As Act.UI.ActApplication
         Dim oHost As New Act.UI.ActApplication
-        oHost.LogOn(CopySampleDatabase("ActDemo"), "Chris Huffman", "")
+        oHost.LogOn(CopySampleDatabase("ActDemo"), "Clara Hummel", "")
         Dim oChannel As New Runtime.Remoting.Channels.Tcp.TcpServerChannel(New Hashtable From {{"name", "host"}, {"port", 0}, {"rejectRemoteRequests", True}, {"machineName", "127.0.0.1"}}, New Runtime.Remoting.Channels.BinaryServerFormatterSinkProvider())
         Runtime.Remoting.Channels.ChannelServices.RegisterChannel(oChannel, False)
         Runtime.Remoting.RemotingServices.Marshal(New DalraRel.ACTRemote.Remote.ACTApp(oHost), "SybeVel.ACTRemote")
@@ -384,7 +387,7 @@ Public Module Driver
                                   Note("RecordName", oCall.RecordName)
                                   If Action = "otherdb" Then
                                       oHost.LogOff()
-                                      oHost.LogOn(CopySampleDatabase("Sales"), "Chris Huffman", "")
+                                      oHost.LogOn(CopySampleDatabase("Sales"), "Clara Hummel", "")
                                   End If
                                   If Action = "history" Then
                                       oForm.lvCallHistory.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = Number).Selected = True
@@ -406,14 +409,19 @@ Public Module Driver
                               Note("HostContact", HostContact(oHost))
                               Note("RecordID", oCall.RecordID)
                           Case "find"
-                              ' Ctrl+F opens the search box; the cache is searched from the fourth character on.
-                              GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm, {New KeyEventArgs(Keys.Control Or Keys.F)})
+                              ' The cache is searched from the fourth character on; Ctrl+F opens the box again and
+                              ' searches its text once more.
                               oForm.txbSCSearchText.Text = Number.Substring(0, 3)
                               Note("RowsAfter3", oForm.lvCallSearch.Items.Count)
                               oForm.txbSCSearchText.Text = Number
                               Note("RowsAfter4", String.Join("|", oForm.lvCallSearch.Items.Cast(Of ListViewItem)().Select(Function(i) g_CallSearch.GetItem(DirectCast(i.Tag, Guid)).RecordName)))
+                              oForm.lvCallSearch.Items.Clear()
+                              GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm, {New KeyEventArgs(Keys.Control Or Keys.F)})
+                              Note("RowsAfterCtrlF", oForm.lvCallSearch.Items.Count)
                           Case "dfnocac", "edited", "rsc"
                               If iStep = 0 Then
+                                  ' The host keeps its edit dates to the second: the edit comes a while after the cache was built.
+                                  If Action <> "dfnocac" AndAlso iTicks < 10 Then Return False
                                   Note("CacheBefore", g_CallSearch.Count)
                                   Dim oContact = oHost.ActFramework.Contacts.GetContactsByID(Nothing, {New Guid(Number)})(0)
                                   If Action = "dfnocac" Then

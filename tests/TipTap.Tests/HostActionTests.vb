@@ -59,10 +59,11 @@ Public Class HostActionTests
     End Sub
 
     <Fact>
-    Public Sub TheTextSearchStartsFromTheFourthCharacter()
+    Public Sub TheTextSearchStartsFromTheFourthCharacterAndCtrlFRepeatsIt()
         Dim oSeen = RunWithHost("find", "Huber")
         Assert.Equal("0", oSeen("RowsAfter3"))
         Assert.Contains("Maria Huber", oSeen("RowsAfter4"))
+        Assert.Equal(oSeen("RowsAfter4").Split("|"c).Length.ToString, oSeen("RowsAfterCtrlF"))
     End Sub
 
 End Class
