@@ -27,13 +27,13 @@ Public Class SearchCacheTests
         IO.File.WriteAllText(IO.Path.Combine(sSqlDir, "ActDemo.sql"), cHostData)
         Dim oConfig As New TipTapConfiguration
         oConfig.Tapi.DeviceName = "TAPIEx Simulated Line 1"
-        oConfig.DataSourceList.Add(New Settings.DataSourceItem With {.Name = "ACT!, SRV, ActDemo", .Type = TipTapDataSourceType.ACT, .Connection = "SRV", .DataQuery = "ActDemo"})
+        oConfig.DataSourceList.Add(New Settings.DataSourceItem With {.Name = "ACT, SRV, ActDemo", .Type = TipTapDataSourceType.ACT, .Connection = "SRV", .DataQuery = "ActDemo"})
         oConfig.Save(IO.Path.Combine(AppFolder(sHome), "config.xml"))
 
         Dim oSeen = RunJobWithHostData(sHome, sSqlDir, "match", "0401234567")
         Assert.Equal("Anna Berger", oSeen("RecordName"))
         Assert.Equal(CallHistoryItemTypes.ACTContact.ToString, oSeen("RecordType"))
-        Assert.Equal("ACT!, SRV, ActDemo", oSeen("RecordSource"))
+        Assert.Equal("ACT, SRV, ActDemo", oSeen("RecordSource"))
         Assert.Equal("2", oSeen("SearchRows"))
 
         oSeen = RunJobWithHostData(sHome, sSqlDir, "match", "0407654321")
