@@ -1,14 +1,14 @@
 Partial Public Class ConfigMenuItemAutoData
 
     ''' <summary>
-    ''' Sets up the script editor: the AutoData wrapper code (a Sub, no return value) around the item's source, the
+    ''' Sets up the script editor: the AutoData wrapper code around the item's source, the
     ''' references and imports (lists separated by ";" or ","), and once the field lists of the
     ''' four regions.
     ''' </summary>
     Private Sub InitEditor(ByVal sSourceCode As String, ByVal sRefAssemblies As String, ByVal sImports As String)
         Dim aSeparators() As Char = ";,".ToCharArray()
         Me.Editor.SetVBCode(AutoData.ResAutoData.vbMainClassName, AutoData.ResAutoData.vbMainMethodName, AutoData.ResAutoData.vbPrefixCode, sSourceCode,
-                            AutoData.ResAutoData.vbSuffixCode, New Object() {m_oActApp}, Nothing, AutoData.ResAutoData.constFileExtensionVBAutoDataMenu)
+                            AutoData.ResAutoData.vbSuffixCode, New Object() {m_oActApp}, GetType(Object), AutoData.ResAutoData.constFileExtensionVBAutoDataMenu)
         For Each sRef As String In sRefAssemblies.Split(aSeparators, StringSplitOptions.RemoveEmptyEntries)
             Me.Editor.AddReference(sRef.Trim())
         Next
