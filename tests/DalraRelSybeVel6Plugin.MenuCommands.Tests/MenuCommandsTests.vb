@@ -425,4 +425,22 @@ Public Class MenuCommandsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The default item TipTapCallContact, imported from the plug-in's XML when the menu items are
+    ''' activated, compiles in the script wrapper and ends quietly for a contact without number.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoData_DefaultItemTipTapCallContactCompiles()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oItem As MenuItemAutoData = CType(h.ActivateMenuItems().GetMenuItems("TipTapCallContact").Single(), MenuItemAutoData)
+            Dim oContact As Act.Framework.Contacts.Contact = Contact(h, "Peter Schmidt")
+            oContact("TBL_CONTACT.BUSINESS_NUMBER") = ""
+            oContact.Update()
+            h.App.UIContactManager.ShowContact(oContact)
+            Click(h, "ms-ui://DalraRel/SybeVel/AutoData/", oItem)
+            Assert.Empty(Shown(h))
+        End Using
+    End Sub
+
 End Class
