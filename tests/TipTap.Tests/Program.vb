@@ -33,10 +33,18 @@ Friend Module Program
         Dim oStart As New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" {3}", sExe, Args(0), ResultFile, String.Join(" ", Args.Skip(1).Select(Function(a) """" & a & """"))))
         oStart.UseShellExecute = False
         oStart.WorkingDirectory = IO.Path.GetDirectoryName(sExe)
-        oStart.EnvironmentVariables("XDG_CONFIG_HOME") = ConfigHome
-        oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        SetSession(oStart, ConfigHome)
         Return Process.Start(oStart)
     End Function
+
+    ''' <summary>A test's jobs run as one user of their own: TipTap's single-instance lock (a file in the temp
+    ''' folder) is theirs, so a TipTap running elsewhere on this machine is not taken for the first instance.</summary>
+    Private Sub SetSession(ByVal oStart As ProcessStartInfo, ByVal ConfigHome As String)
+        IO.Directory.CreateDirectory(ConfigHome)
+        oStart.EnvironmentVariables("XDG_CONFIG_HOME") = ConfigHome
+        oStart.EnvironmentVariables("TMPDIR") = ConfigHome
+        oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+    End Sub
 
     Public Function ReadJob(ByVal ResultFile As String) As Dictionary(Of String, String)
         Return IO.File.ReadAllLines(ResultFile).Select(Function(l) l.Split({"="c}, 2)).ToDictionary(Function(p) p(0), Function(p) p(1))
@@ -50,8 +58,7 @@ Friend Module Program
         oStart.UseShellExecute = False
         oStart.RedirectStandardError = True
         oStart.WorkingDirectory = IO.Path.GetDirectoryName(sExe)
-        oStart.EnvironmentVariables("XDG_CONFIG_HOME") = ConfigHome
-        oStart.EnvironmentVariables("MONO_IOMAP") = "all"
+        SetSession(oStart, ConfigHome)
         oStart.EnvironmentVariables("TAPIEX_RING_DIR") = IO.Path.Combine(ConfigHome, "exchange")
         If SqlServerDir IsNot Nothing Then oStart.EnvironmentVariables("DATASTANDIN_SQLSERVER_DIR") = SqlServerDir
         Using oProcess As Process = Process.Start(oStart)
