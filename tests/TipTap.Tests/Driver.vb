@@ -440,7 +440,7 @@ Public Module Driver
                                   iTicks = 0
                                   Return False
                               End If
-                              If iTicks < 5 Then Return False
+                              If iTicks < 15 Then Return False
                               Note("Calls", String.Join(" ", CallItems().Where(Function(c) c.CallDirection = CallHistoryItemDirection.Outgoing).Select(Function(c) c.CallNumber)))
                               Note("CacheAfter", g_CallSearch.Count)
                       End Select

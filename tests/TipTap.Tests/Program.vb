@@ -57,14 +57,18 @@ Friend Module Program
         Dim oStart As New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" {3}", sExe, Args(0), sResult, String.Join(" ", Args.Skip(1).Select(Function(a) """" & a & """"))))
         oStart.UseShellExecute = False
         oStart.RedirectStandardError = True
+        oStart.RedirectStandardOutput = True
         oStart.WorkingDirectory = IO.Path.GetDirectoryName(sExe)
         SetSession(oStart, ConfigHome)
         oStart.EnvironmentVariables("TAPIEX_RING_DIR") = IO.Path.Combine(ConfigHome, "exchange")
         If SqlServerDir IsNot Nothing Then oStart.EnvironmentVariables("DATASTANDIN_SQLSERVER_DIR") = SqlServerDir
         Using oProcess As Process = Process.Start(oStart)
             If Not oProcess.WaitForExit(90000) Then
+                ' Mono writes the stacks of its threads on SIGQUIT: they tell where the job stood.
+                Process.Start("kill", "-QUIT " & oProcess.Id).WaitForExit()
+                Threading.Thread.Sleep(2000)
                 oProcess.Kill()
-                Throw New TimeoutException("The job " & Args(0) & " did not end.")
+                Throw New TimeoutException("The job " & Args(0) & " did not end." & vbLf & String.Join(vbLf, oProcess.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.Contains("TipTap") OrElse l.StartsWith(""""))))
             End If
             Assert.True(oProcess.ExitCode = 0, oProcess.StandardError.ReadToEnd())
         End Using
