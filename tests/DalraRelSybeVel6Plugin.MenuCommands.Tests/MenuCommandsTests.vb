@@ -354,6 +354,9 @@ Public Class MenuCommandsTests
             Dim oItem As MenuItemAutoData = CType(AddItem(h, MenuItemManager.enmMenuFunction.AutoData), MenuItemAutoData)
             oItem.SourceCode = "' noch leer"
             Dim sOpened As String = Nothing
+            Dim bCompiled As Boolean = True
+            Dim sErrorRow As String = Nothing ' the editor's line at the error's row
+            Dim sOutput As String = Nothing
             h.OnDialog = Function(f)
                              If TypeOf f Is Icons.FormIconSelection Then
                                  CType(f, Icons.FormIconSelection).ListViewIcons.Items("Communication_Phone").Selected = True
@@ -365,6 +368,14 @@ Public Class MenuCommandsTests
                              If sOpened IsNot Nothing Then Return False
                              sOpened = dlg.Editor.GetCustomCode()
                              dlg.BeginInvoke(Sub()
+                                                 ' A script typed with a mistake shows the error with its row;
+                                                 ' mended, it runs and prints its result.
+                                                 dlg.Editor.SetCustomCode("Return undeclaredName")
+                                                 bCompiled = dlg.Editor.DoCmdCompileScript()
+                                                 sErrorRow = dlg.Editor.SyntaxEditor.Text.Split({vbCrLf}, StringSplitOptions.None)(CInt(dlg.Editor.ListViewErrorList.Items(0).SubItems(3).Text) - 1)
+                                                 dlg.Editor.SetCustomCode("Return ""user: "" & ACTApp.ActFramework.CurrentUser.Name")
+                                                 dlg.Editor.DoCmdRunScript()
+                                                 sOutput = dlg.Editor.TextBoxOutput.Text
                                                  dlg.TabControl1.SelectedIndex = 0
                                                  dlg.cmdSelectIcon.PerformClick()
                                                  dlg.TabControl1.SelectedIndex = 1
@@ -377,6 +388,9 @@ Public Class MenuCommandsTests
                 GetType(ConfigForm).GetMethod("editItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oConfig, New Object() {oItem})
             End Using
             Assert.Equal("' noch leer", sOpened.Trim())
+            Assert.False(bCompiled)
+            Assert.Equal("Return undeclaredName", sErrorRow)
+            Assert.Equal("user: Clara Hummel", sOutput)
             Assert.Equal("Communication_Phone", oItem.IconName)
 
             h.App.UIContactManager.ShowContact(Contact(h, "Peter Schmidt"))
