@@ -194,4 +194,27 @@ Public Class PluginTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' ActRemote (behind the licence check): the host is published over TCP remoting on the
+    ''' loopback address and its URL is written where the clients (003, TipTap) look for it; a
+    ''' client from another thread reaches the host through it.
+    ''' </summary>
+    <Fact>
+    Public Sub ActRemotePublishesTheHostAndWritesItsUrl()
+        Using h As New TestHost()
+            h.LogOn()
+            h.ActivatePart("_ActRemote")
+            Dim sUrl As String = CStr(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\DalraRel\Remoting\SybeVel.ACTRemote").GetValue("RemotingURL"))
+            Assert.StartsWith("tcp://127.0.0.1:", sUrl)
+            Dim sUser As String = Nothing
+            Dim oClient As New Threading.Thread(Sub() sUser = CType(Activator.GetObject(GetType(DalraRel.ACTRemote.Remote.ACTApp), sUrl), DalraRel.ACTRemote.Remote.ACTApp).CurrentUser)
+            oClient.Start()
+            Dim dEnd As Date = Now.AddSeconds(20)
+            While oClient.IsAlive AndAlso Now < dEnd
+                Application.DoEvents()
+            End While
+            Assert.Equal("Clara Hummel", sUser)
+        End Using
+    End Sub
+
 End Class
