@@ -530,7 +530,8 @@ Public Class ACTApp
         sRegUrlValue = ResIECom.constACTRemoteRegistryValueRemoteHostURL
         oReg = Registry.CurrentUser.OpenSubKey(sRegKey)
         If Not oReg Is Nothing Then
-            Return CStr(oReg.GetValue(sRegUrlValue, String.Empty))
+            GetRemotingURL = CStr(oReg.GetValue(sRegUrlValue, String.Empty))
+            oReg.Close()
         Else
             Return String.Empty
         End If

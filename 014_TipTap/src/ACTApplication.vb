@@ -643,7 +643,8 @@ Public Class ACTApplication
         sKeyValue = cACTRemoteRegistryValueRemoteHostURL
         regkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(sKeyPath)
         If regkey Is Nothing Then Return String.Empty 'We can not change it, so I have to exit
-        Return CStr(regkey.GetValue(sKeyValue, String.Empty))
+        GetRemotingURL = CStr(regkey.GetValue(sKeyValue, String.Empty))
+        regkey.Close()
     End Function
 
     Private Function CreateRemotingObject() As Boolean

@@ -285,6 +285,7 @@ Namespace ActRemote
                 Try
                     subkey = Registry.CurrentUser.CreateSubKey(pluginKey)
                     subkey.SetValue(sRegValueRemotingURL, m_sRemotingURL)
+                    subkey.Close()
                 Catch ex As Exception
                     Me.ErrorManager.SetError(String.Format("Es konnte nicht der Wert '{0}' in der Registry unter 'HKCU\{1}\{2}' gesetzt werden.", m_sRemotingURL, pluginKey, sRegValueRemotingURL) & vbCrLf & vbCrLf & ex.Message)
                 End Try
