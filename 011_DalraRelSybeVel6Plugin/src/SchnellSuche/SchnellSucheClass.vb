@@ -15,7 +15,7 @@ Namespace SchnellSuche
 
         ''' <summary>
         ''' Shows the search dialog with the history and the last modes; on OK runs the lookup. The
-        ''' history (newest first, its length kept) and the modes chosen are handed back.
+        ''' history (newest first, up to 10 terms) and the modes chosen are handed back.
         ''' </summary>
         Public Sub runSchnellSuche(ByVal oActRegion As ActGlobal.ActRegion, ByVal sFieldArray() As String, ByRef searchHistory() As String,
                                    ByRef phraseModus As Lookup.LookupManager.PhraseModus, ByRef suchModus As Lookup.LookupManager.ACTSuchModus,
@@ -70,9 +70,9 @@ Namespace SchnellSuche
             End If
             Dim lHistory As New List(Of String) From {sText}
             For Each sEntry As String In searchHistory
-                If Not String.IsNullOrEmpty(sEntry) AndAlso String.Compare(sEntry, sText, True) <> 0 AndAlso lHistory.Count < searchHistory.Length Then lHistory.Add(sEntry)
+                If Not String.IsNullOrEmpty(sEntry) AndAlso String.Compare(sEntry, sText, True) <> 0 AndAlso lHistory.Count < 10 Then lHistory.Add(sEntry)
             Next
-            lHistory.CopyTo(searchHistory)
+            searchHistory = lHistory.ToArray()
 
             Dim oFields As New Fields.ActFieldArray(oActApp.ActFramework, oActRegion, sFieldArray)
             If oFields.Items.Length = 0 Then
