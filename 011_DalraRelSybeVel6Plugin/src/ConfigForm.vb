@@ -463,6 +463,7 @@ Public Class ConfigForm
     Friend Sub loadXml(ByVal sPath As String)
         Dim oPrefXML As New PrefManagerXML()
         Dim oRoot As XmlItem = oPrefXML.loadXML(sPath)
+        If oRoot.Children.Count = 0 Then Return ' (the file could not be read: loadXML has shown the error)
         Using oSelection As New ConfigItemLoadSelection()
             oSelection.Text = ResSybeVel.ItemLoadTitle
             oSelection.gbItemLoad.Text = ResSybeVel.ItemLoadGroupTitle
