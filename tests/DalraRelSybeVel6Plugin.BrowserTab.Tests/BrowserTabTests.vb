@@ -296,32 +296,38 @@ Public Class BrowserTabTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A kundeninfo: tab, with the host running in the host start's folder (which holds
+    ''' DalraRel/KI4Browser.exe, the stand-in): Show starts the KundenInfo browser with the address
+    ''' and the view; while it runs, a record change hands it a refresh.
+    ''' </summary>
     <Fact>
-    Public Sub KundenInfoTabStartsTheKundenInfoBrowserProgram()
+    Public Sub KundenInfoTabStartsTheKundenInfoBrowserAndRefreshesTheRunningOne()
+        Dim sFolder As String = Environment.CurrentDirectory
+        Dim sRoot As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.Directory.Exists(IO.Path.Combine(sRoot, "stubs", "ActHost"))
+            sRoot = IO.Path.GetDirectoryName(sRoot.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        Dim sLog As String = IO.Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("KI4BROWSER_STANDIN_LOG", sLog)
+        Environment.CurrentDirectory = IO.Path.Combine(sRoot, "stubs", "ActHost", "bin", "Debug")
+        Dim oPage As BrowserTabPage = Nothing
         Using h As New TestHost()
-            Start(h)
-            h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
-            AddTab(h, "KI", "kundeninfo://contact/{!ACT.Contact.Last Name}")
-            Dim oPage As BrowserTabPage = Open(h, "KI")
-            Assert.Null(oPage.webBrowser1)
-            Assert.Equal({": ConfigBrowserTab"}, h.Dialogs)
-            h.Dialogs.Clear()
-            oPage.buttonShowKIBrowser.PerformClick()
-            Pump(300)
-            Assert.Equal({"DalraRel SybeVel: Error unable to find file " & IO.Path.Combine("DalraRel", "KI4Browser.exe") & vbLf & "(Quelle: BrowserTabPage.TryRunKIBrowserCommand)"}, h.Dialogs.Select(Function(s) s.Replace(vbCrLf, vbLf)))
-
-            ' A running KundenInfo browser of this user is found (a program file of that name).
-            Assert.False(oPage.IsKIBrowserRunning())
-            Dim sProgram As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"), "KI4Browser.exe")
-            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sProgram))
-            IO.File.Copy("/bin/sleep", sProgram)
-            Using oRunning As Process = Process.Start(New ProcessStartInfo("/bin/sh", "-c 'chmod +x """ & sProgram & """ && exec """ & sProgram & """ 20'") With {.UseShellExecute = False})
-                Try
-                    Assert.True(WaitFor(Function() oPage.IsKIBrowserRunning()))
-                Finally
-                    oRunning.Kill()
-                End Try
-            End Using
+            Try
+                Start(h)
+                h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
+                AddTab(h, "KI", "kundeninfo:contact", fill:=Sub(d) d.optRefreshOnlyPage.Checked = True)
+                oPage = Open(h, "KI")
+                Assert.Null(oPage.webBrowser1)
+                oPage.buttonShowKIBrowser.PerformClick()
+                Assert.True(WaitFor(Function() oPage.IsKIBrowserRunning()), String.Join("|", h.Dialogs))
+                h.App.UIContactManager.ShowContact(Contact(h, "Jonas Weber"))
+                Assert.True(WaitFor(Function() IO.File.ReadAllLines(sLog).Length = 2))
+                Assert.Equal({"-b kundeninfo:contact contactdetailview", "-r kundeninfo:contact contactdetailview"}, IO.File.ReadAllLines(sLog))
+            Finally
+                If oPage IsNot Nothing AndAlso oPage.IsKIBrowserRunning() Then oPage.TryRunKIBrowserCommand("-q")
+                Environment.CurrentDirectory = sFolder
+            End Try
         End Using
     End Sub
 
