@@ -43,6 +43,15 @@ Public Class VBNetEngineTests
     End Sub
 
     <Fact>
+    Public Sub Compile_ReportsTheCharacterColumnOnATabIndentedLine()
+        Dim oEngine As New VBNetEngine
+        Dim sCode As String = "Public Class Script" & vbCrLf & vbTab & "Public Shared Function Main() As Integer" & vbCrLf &
+                              vbTab & vbTab & "Return 1 +* 2" & vbCrLf & vbTab & "End Function" & vbCrLf & "End Class"
+        Assert.False(oEngine.Compile(True, New List(Of String), "", True, New List(Of String), sCode, "Script", "Main", Nothing, False, True))
+        Assert.Contains("(row 3, column 13) BC30201", oEngine.GetCompilerErrors())
+    End Sub
+
+    <Fact>
     Public Sub Run_ReportsWhatTheScriptThrowsAndAMissingMethod()
         Dim oEngine As New VBNetEngine
         Dim sCode As String = "Public Class Script" & vbCrLf & "    Public Shared Function Main() As String" & vbCrLf &
