@@ -54,6 +54,10 @@ Public Module Driver
                       Note("HistoryRows", oForm.lvCallHistory.Items.Count)
                       Note("SearchColumns", oForm.lvCallSearch.Columns.Count)
                       Note("TapiActive", g_Tapi.IsActive)
+                      Note("TrayIcon", oForm.InfoNotifyIcon.Visible)
+                      ' The user sorts the history by its second column.
+                      GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm.lvCallHistory, {New ColumnClickEventArgs(1)})
+                      Note("SortedColumn", oForm.lvCallHistory.Columns(1).Text)
                       g_Configuration.FormTipTap.RemoveOldCalls = 7
                       oForm.Close()
                       Return True

@@ -4,7 +4,7 @@ Imports TipTap.Configuration
 Public Class ProgramTests
 
     <Fact>
-    Public Sub StartTakesOverTheOldPreferencesShowsBothListsAndSavesThePreferencesOnClose()
+    Public Sub StartTakesOverTheOldPreferencesShowsBothListsAndTheTrayIconAndSavesThePreferencesAndSortOnClose()
         Dim sHome As String = NewConfigHome()
         ' The preferences of TipTap 2 are taken over by the first start.
         Dim sOldFolder As String = IO.Path.Combine(sHome, "DalraRel", "TipTap2")
@@ -17,8 +17,13 @@ Public Class ProgramTests
         Assert.Equal("1", oSeen("HistoryRows"))
         Assert.NotEqual("0", oSeen("SearchColumns"))
         Assert.Equal("True", oSeen("TapiActive"))
+        Assert.Equal("True", oSeen("TrayIcon"))
         Assert.True(IO.File.Exists(IO.Path.Combine(AppFolder(sHome), "callhistory.mdb")))
-        Assert.Equal(7, TipTapConfiguration.Load(sConfig).FormTipTap.RemoveOldCalls)
+        Dim oSaved As TipTapConfiguration = TipTapConfiguration.Load(sConfig)
+        Assert.Equal(7, oSaved.FormTipTap.RemoveOldCalls)
+        ' The column the user sorted by is kept for the next start.
+        Assert.Equal(oSeen("SortedColumn"), oSaved.LVCallHistory.SortColumnName)
+        Assert.Equal(SortOrder.Ascending, oSaved.LVCallHistory.SortDirection)
     End Sub
 
     ''' <summary>The "ce" start command rings a call in; its note is kept and the call can be deleted.</summary>
