@@ -108,6 +108,9 @@ Public Module Driver
                       Note("RecordType", oCall.RecordType)
                       Note("RecordSource", oCall.RecordSource)
                       Note("SearchRows", oForm.lvCallSearch.Items.Count)
+                      For Each oInfo As Label In Application.OpenForms.OfType(Of FormCallInfo)().Select(Function(f) f.lbInfo)
+                          Note("PopupLinesFit", TextRenderer.MeasureText(oInfo.Text, oInfo.Font, New Size(oInfo.Width, 0), TextFormatFlags.WordBreak).Height <= oInfo.Height)
+                      Next
                       oForm.Close()
                       Return True
                   End Function)

@@ -35,6 +35,8 @@ Public Class SearchCacheTests
         Assert.Equal(CallHistoryItemTypes.ACTContact.ToString, oSeen("RecordType"))
         Assert.Equal("ACT, SRV, ActDemo", oSeen("RecordSource"))
         Assert.Equal("2", oSeen("SearchRows"))
+        ' The popup shows all the lines it builds for the caller (direction, number, name, place).
+        Assert.Equal("True", oSeen("PopupLinesFit"))
 
         oSeen = RunJobWithHostData(sHome, sSqlDir, "match", "0407654321")
         Assert.Equal("", oSeen("RecordName"))
