@@ -190,6 +190,8 @@ Inherits BaseErrorMessage
             End If
             lLoop = lLoop + 1
         Loop While Not lBytesRead = 0
+        ' Closing the response hands its connection back: a provider takes only two at a time.
+        oResponse.Close()
         m_sHTMLCode = oResultHTML.ToString
         ' Whitespace is collapsed before entities are decoded, so runs of &nbsp; stay as several
         ' spaces. Hidden spans are removed last and therefore see the decoded text.

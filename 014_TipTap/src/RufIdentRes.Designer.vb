@@ -47,7 +47,7 @@ Friend Class RufIdentRes
     End Property
     
     '''<summary>
-    '''  Sucht eine lokalisierte Zeichenfolge, die Error occured while calling url {0} of provider {1}. ähnelt.
+    '''  Sucht eine lokalisierte Zeichenfolge, die Error occured while calling the url of provider {0}. ähnelt.
     '''</summary>
     Friend Shared ReadOnly Property errErrorWhileCallingUrlFromProviderX() As String
         Get

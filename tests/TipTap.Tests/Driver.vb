@@ -143,6 +143,7 @@ Public Module Driver
 
     ''' <summary>The caller's number is looked up from the call's context menu ("Search number").</summary>
     Private Sub LookUpTheCaller(ByVal Number As String)
+        AnswerDialogs(DialogResult.OK)
         WhenReady(Function()
                       Dim oForm As FormTipTap = MainWindow()
                       If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False

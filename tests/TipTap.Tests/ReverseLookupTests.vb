@@ -11,6 +11,11 @@ Public Class ReverseLookupTests
                 oService.StandardOutput.ReadLine()
                 Dim oSeen = RunJob(sHome, "lookup", "0401234567")
                 Assert.Equal("Anna Berger, Alsterufer 12, 20354 Hamburg", oSeen("Description"))
+                ' A number the directory does not hold is asked for in several forms, each answered at once,
+                ' and ends quietly as not found.
+                oSeen = RunJob(sHome, "lookup", "0409876543")
+                Assert.False(oSeen.ContainsKey("Message"))
+                Assert.Equal("", oSeen("Description"))
             Finally
                 oService.Kill()
             End Try
