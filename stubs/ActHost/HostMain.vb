@@ -4,8 +4,12 @@
 ' Without --database the sample database is copied once to $HOME/.act-standin/ActDemo.xml and used there.
 
 Public Module HostMain
+    Private Declare Function prctl Lib "libc" (ByVal [option] As Integer, ByVal name As String, ByVal arg3 As IntPtr, ByVal arg4 As IntPtr, ByVal arg5 As IntPtr) As Integer
+
     <STAThread>
     Public Function Main(args As String()) As Integer
+        ' The process goes by one of the host's program names (PR_SET_NAME), as the clients look for it (TipTap's ACTApplication).
+        prctl(15, "act8.exe", IntPtr.Zero, IntPtr.Zero, IntPtr.Zero)
         Dim database As String = Nothing
         Dim user = "Clara Hummel"
         Dim plugins As New List(Of String)

@@ -1,9 +1,9 @@
 ' Stand-in for the WMI query of System.Management (Mono's System.Management is not implemented: every
-' query throws NotImplementedException). Answers "select ... from Win32_Process where Name="<file>""
-' from this machine's processes (/proc): a process whose program file (or, for a program run by mono,
-' whose assembly file) has that name; GetOwner gives the owner's user name (/etc/passwd) and the
-' machine name. Called members only. Linked as source where the files query WMI, so these types are
-' preferred over System.Management's.
+' query throws NotImplementedException). Answers "select ... from Win32_Process where Name="<file>"" (or
+' an `or` list of such conditions) from this machine's processes (/proc): a process whose program file
+' (or, for a program run by mono, whose assembly file) or process name (comm) has that name; GetOwner
+' gives the owner's user name (/etc/passwd) and the machine name. Called members only. Linked as source
+' where the files query WMI, so these types are preferred over System.Management's.
 Namespace Global.System.Management
 
     Public Class ConnectionOptions
@@ -29,8 +29,9 @@ Namespace Global.System.Management
         End Sub
 
         Public Function [Get]() As ManagementObjectCollection
-            Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(m_Query.QueryString, "^\s*select\s+.+\s+from\s+Win32_Process\s+where\s+Name\s*=\s*""([^""]*)""\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+            Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(m_Query.QueryString, "^\s*select\s+.+\s+from\s+Win32_Process\s+where\s+Name\s*=\s*""([^""]*)""(\s+or\s+Name\s*=\s*""([^""]*)"")*\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
             If Not m.Success Then Throw New NotSupportedException("Unsupported WMI query: " & m_Query.QueryString)
+            Dim oNames = m.Groups(1).Captures.Cast(Of Text.RegularExpressions.Capture).Concat(m.Groups(3).Captures.Cast(Of Text.RegularExpressions.Capture)).Select(Function(c) c.Value)
             Dim oFound As New Collections.Generic.List(Of ManagementObject)
             For Each sDir As String In IO.Directory.GetDirectories("/proc")
                 Dim lPid As Integer
@@ -39,9 +40,11 @@ Namespace Global.System.Management
                     Dim sArgs() As String = IO.File.ReadAllText(sDir & "/cmdline").Split(ChrW(0))
                     Dim sProgram As String = IO.Path.GetFileName(sArgs(0))
                     If sProgram.StartsWith("mono") AndAlso sArgs.Length > 1 Then sProgram = IO.Path.GetFileName(sArgs(1))
-                    If Not String.Equals(sProgram, m.Groups(1).Value, StringComparison.OrdinalIgnoreCase) Then Continue For
+                    Dim sComm As String = IO.File.ReadAllText(sDir & "/comm").Trim()
+                    Dim sName As String = oNames.FirstOrDefault(Function(n) String.Equals(sProgram, n, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(sComm, n, StringComparison.OrdinalIgnoreCase))
+                    If sName Is Nothing Then Continue For
                     Dim sUid As String = IO.File.ReadAllLines(sDir & "/status").First(Function(s) s.StartsWith("Uid:")).Split(New Char() {ChrW(9), " "c}, StringSplitOptions.RemoveEmptyEntries)(1)
-                    oFound.Add(New ManagementObject(lPid, sProgram, sUid))
+                    oFound.Add(New ManagementObject(lPid, sName, sUid))
                 Catch ex As IO.IOException
                     ' (the process has ended meanwhile)
                 End Try

@@ -338,8 +338,9 @@ Public Module Driver
 
     ''' <summary>
     ''' TipTap beside the host stand-in, logged on to a copy of its sample database, whose ACTApp is published
-    ''' over TCP remoting on 127.0.0.1 as 011's RemotingHost publishes it (behind 011's licence check). The
-    ''' preferences point TipTap at its URL and at the host's database as a data source.
+    ''' over TCP remoting on 127.0.0.1 as 011's RemotingHost publishes it (behind 011's licence check), with its
+    ''' URL under the current user's key for the standard connection; this process, the host's, goes by one of
+    ''' the host's program names, as the host stand-in does. The host's database is a data source.
     ''' </summary>
     Private Function StartHost() As Act.UI.ActApplication
         Dim oHost As New Act.UI.ActApplication
@@ -349,8 +350,10 @@ Public Module Driver
         Runtime.Remoting.RemotingServices.Marshal(New DalraRel.ACTRemote.Remote.ACTApp(oHost), "SybeVel.ACTRemote")
         Dim sConfig As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "DalraRel", "TipTap", "config.xml")
         Dim oConfig = TipTap.Configuration.TipTapConfiguration.Load(sConfig)
-        oConfig.ACTRemote.ConnectionStandard = False
-        oConfig.ACTRemote.URL = oChannel.GetChannelUri() & "/SybeVel.ACTRemote"
+        Using oKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\DalraRel\Remoting\SybeVel.ACTRemote")
+            oKey.SetValue("RemotingURL", oChannel.GetChannelUri() & "/SybeVel.ACTRemote")
+        End Using
+        prctl(15, "act8.exe", IntPtr.Zero, IntPtr.Zero, IntPtr.Zero)
         oConfig.FormPopup.PopUpClickShowInACT = True
         oConfig.Tapi.DialTheCurrentActNumberByPressingEnter = True
         Dim sServer As String = oHost.ActFramework.CurrentHost
@@ -359,6 +362,8 @@ Public Module Driver
         oConfig.Save(sConfig)
         Return oHost
     End Function
+
+    Private Declare Function prctl Lib "libc" (ByVal [option] As Integer, ByVal name As String, ByVal arg3 As IntPtr, ByVal arg4 As IntPtr, ByVal arg5 As IntPtr) As Integer
 
     Private Function CopySampleDatabase(ByVal Name As String) As String
         Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "tiptap-host-" & Guid.NewGuid.ToString("N") & ".xml")

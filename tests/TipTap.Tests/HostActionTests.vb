@@ -16,10 +16,12 @@ Public Class HostActionTests
     End Function
 
     <Fact>
-    Public Sub AClickOnTheCallersPopupShowsTheContactInTheHost()
+    Public Sub AClickOnTheCallersPopupShowsTheContactInTheHostOverTheStandardConnection()
         Dim oSeen = RunWithHost("show", "0305551234")
         Assert.Equal("Anna Becker", oSeen("RecordName"))
         Assert.Equal(cAnna, oSeen("HostContact"))
+        ' The running host is found among the processes, with no error box.
+        Assert.False(oSeen.ContainsKey("Message"))
     End Sub
 
     <Fact>

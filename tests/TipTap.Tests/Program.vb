@@ -38,11 +38,13 @@ Friend Module Program
     End Function
 
     ''' <summary>A test's jobs run as one user of their own: TipTap's single-instance lock (a file in the temp
-    ''' folder) is theirs, so a TipTap running elsewhere on this machine is not taken for the first instance.</summary>
+    ''' folder) and the registry are theirs, so a TipTap running elsewhere on this machine is not taken for the
+    ''' first instance.</summary>
     Private Sub SetSession(ByVal oStart As ProcessStartInfo, ByVal ConfigHome As String)
         IO.Directory.CreateDirectory(ConfigHome)
         oStart.EnvironmentVariables("XDG_CONFIG_HOME") = ConfigHome
         oStart.EnvironmentVariables("TMPDIR") = ConfigHome
+        oStart.EnvironmentVariables("MONO_REGISTRY_PATH") = IO.Path.Combine(ConfigHome, "registry")
         oStart.EnvironmentVariables("MONO_IOMAP") = "all"
     End Sub
 
