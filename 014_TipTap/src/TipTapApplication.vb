@@ -211,7 +211,20 @@ Public Class TipTapApplication
 
                     'execute the user interface
                     Try
-                        System.Windows.Forms.Application.Run(frmTipTap)
+                        ' Mono's DoEvents takes the loop's quit message when the form is closed while it runs
+                        ' (a command handed on by a second start closes the form, then DoCommand's status line
+                        ' calls DoEvents), and a quit posted to the closed form's window is dropped: when the
+                        ' loop goes idle with the form gone, the quit is posted again without the form.
+                        Dim oContext As New ApplicationContext(frmTipTap)
+                        Dim oEndWithoutForm As EventHandler = Sub(sender, e)
+                                                                  If oContext.MainForm IsNot Nothing AndAlso oContext.MainForm.IsDisposed Then
+                                                                      oContext.MainForm = Nothing
+                                                                      oContext.ExitThread()
+                                                                  End If
+                                                              End Sub
+                        AddHandler System.Windows.Forms.Application.Idle, oEndWithoutForm
+                        System.Windows.Forms.Application.Run(oContext)
+                        RemoveHandler System.Windows.Forms.Application.Idle, oEndWithoutForm
                     Catch ex As Exception
                         Me.SetError(ex, TipTapApplicationRes.ErrorWhileExecutingTipTap)
                         ' The exception detail is cleared, so only the restart message is shown.

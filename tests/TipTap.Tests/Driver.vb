@@ -18,7 +18,7 @@ Public Module Driver
             Case "dial" : DialAndHangUp(Args(2))
             Case "lookup" : LookUpTheCaller(Args(2))
             Case "first" : FirstInstance(Args(2), Args(3))
-            Case "second" : ModuleMain.Main(New String() {"ce", Args(2)})
+            Case "second" : ModuleMain.Main(Args.Skip(2).ToArray())
             Case "ring" : RingAnswerAndHangUp(Args(2))
             Case "transfer" : HoldAndTransfer(Args(2), Args(3))
             Case "cmd" : RunCommand(Args(2), Args(3))
@@ -161,13 +161,16 @@ Public Module Driver
         ModuleMain.Main(New String() {"ce", Number})
     End Sub
 
-    ''' <summary>Runs until the call that a second start handed over is in the list; ReadyFile tells the window is up.</summary>
+    ''' <summary>Runs until the call that a second start handed over is in the list; ReadyFile tells how many
+    ''' main windows have been up (a reset shows a new one). Its questions are answered No.</summary>
     Private Sub FirstInstance(ByVal ReadyFile As String, ByVal Number As String)
         Dim iTicksSeen As Integer = 0
+        Dim oWindows As New List(Of FormTipTap)
+        AnswerDialogs(DialogResult.No)
         WhenReady(Function()
                       Dim oForm As FormTipTap = MainWindow()
                       If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
-                      If Not IO.File.Exists(ReadyFile) Then IO.File.WriteAllText(ReadyFile, "ready")
+                      If Not oWindows.Contains(oForm) Then oWindows.Add(oForm) : IO.File.WriteAllText(ReadyFile, oWindows.Count.ToString)
                       If Not oForm.lvCallHistory.Items.Cast(Of ListViewItem)().Any(Function(i) i.Text = Number) Then Return False
                       ' The window is closed as a user would, after the call's popup has gone (3 s).
                       iTicksSeen += 1

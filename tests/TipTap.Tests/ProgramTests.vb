@@ -45,18 +45,31 @@ Public Class ProgramTests
     ''' <summary>A second start hands its command to the running TipTap and ends.</summary>
     <Fact>
     Public Sub ASecondStartHandsItsCommandToTheFirstAndEnds()
+        HandOnToTheFirst(New String() {"ce", "0401234567"})
+    End Sub
+
+    ''' <summary>rtt, handed on by a second start, resets the running TipTap (a new main window), which goes on taking commands.</summary>
+    <Fact>
+    Public Sub RttHandedOnResetsTheFirstWhichGoesOnTakingCommands()
+        HandOnToTheFirst(New String() {"rtt"}, New String() {"ce", "0401234567"})
+    End Sub
+
+    ''' <summary>Each command by a second start, once the first has shown one more main window; the last rings a call in.</summary>
+    Private Sub HandOnToTheFirst(ByVal ParamArray Commands()() As String)
         Dim sHome As String = NewConfigHome()
         WriteConfig(sHome)
         Dim sReady As String = IO.Path.Combine(sHome, "ready")
         Dim sResult As String = IO.Path.Combine(sHome, "first.txt")
         Using oFirst As Process = StartJob(sHome, sResult, "first", sReady, "0401234567")
             Try
-                For i As Integer = 1 To 300
-                    If IO.File.Exists(sReady) OrElse oFirst.HasExited Then Exit For
-                    Threading.Thread.Sleep(200)
+                For iWindow As Integer = 1 To Commands.Length
+                    For i As Integer = 1 To 300
+                        If (IO.File.Exists(sReady) AndAlso IO.File.ReadAllText(sReady) = iWindow.ToString) OrElse oFirst.HasExited Then Exit For
+                        Threading.Thread.Sleep(200)
+                    Next
+                    Assert.True(IO.File.Exists(sReady) AndAlso IO.File.ReadAllText(sReady) = iWindow.ToString, "The first TipTap did not show its window " & iWindow & ".")
+                    RunJob(sHome, {"second"}.Concat(Commands(iWindow - 1)).ToArray())
                 Next
-                Assert.True(IO.File.Exists(sReady), "The first TipTap did not show its window.")
-                RunJob(sHome, "second", "0401234567")
                 Assert.True(oFirst.WaitForExit(60000), "The first TipTap did not get the call.")
             Finally
                 If Not oFirst.HasExited Then oFirst.Kill()
