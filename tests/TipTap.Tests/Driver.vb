@@ -18,7 +18,7 @@ Public Module Driver
             Case "dial" : DialAndHangUp(Args(2))
             Case "lookup" : LookUpTheCaller(Args(2))
             Case "first" : FirstInstance(Args(2), Args(3))
-            Case "second" : ModuleMain.Main(New String() {"ce", Args(2)})
+            Case "second" : ModuleMain.Main(Args.Skip(2).ToArray())
             Case "ring" : RingAnswerAndHangUp(Args(2))
             Case "transfer" : HoldAndTransfer(Args(2), Args(3))
             Case "cmd" : RunCommand(Args(2), Args(3))
@@ -54,6 +54,10 @@ Public Module Driver
                       Note("HistoryRows", oForm.lvCallHistory.Items.Count)
                       Note("SearchColumns", oForm.lvCallSearch.Columns.Count)
                       Note("TapiActive", g_Tapi.IsActive)
+                      Note("TrayIcon", oForm.InfoNotifyIcon.Visible)
+                      ' The user sorts the history by its second column.
+                      GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oForm.lvCallHistory, {New ColumnClickEventArgs(1)})
+                      Note("SortedColumn", oForm.lvCallHistory.Columns(1).Text)
                       g_Configuration.FormTipTap.RemoveOldCalls = 7
                       oForm.Close()
                       Return True
@@ -104,6 +108,9 @@ Public Module Driver
                       Note("RecordType", oCall.RecordType)
                       Note("RecordSource", oCall.RecordSource)
                       Note("SearchRows", oForm.lvCallSearch.Items.Count)
+                      For Each oInfo As Label In Application.OpenForms.OfType(Of FormCallInfo)().Select(Function(f) f.lbInfo)
+                          Note("PopupLinesFit", TextRenderer.MeasureText(oInfo.Text, oInfo.Font, New Size(oInfo.Width, 0), TextFormatFlags.WordBreak).Height <= oInfo.Height)
+                      Next
                       oForm.Close()
                       Return True
                   End Function)
@@ -136,6 +143,7 @@ Public Module Driver
 
     ''' <summary>The caller's number is looked up from the call's context menu ("Search number").</summary>
     Private Sub LookUpTheCaller(ByVal Number As String)
+        AnswerDialogs(DialogResult.OK)
         WhenReady(Function()
                       Dim oForm As FormTipTap = MainWindow()
                       If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
@@ -153,13 +161,16 @@ Public Module Driver
         ModuleMain.Main(New String() {"ce", Number})
     End Sub
 
-    ''' <summary>Runs until the call that a second start handed over is in the list; ReadyFile tells the window is up.</summary>
+    ''' <summary>Runs until the call that a second start handed over is in the list; ReadyFile tells how many
+    ''' main windows have been up (a reset shows a new one). Its questions are answered No.</summary>
     Private Sub FirstInstance(ByVal ReadyFile As String, ByVal Number As String)
         Dim iTicksSeen As Integer = 0
+        Dim oWindows As New List(Of FormTipTap)
+        AnswerDialogs(DialogResult.No)
         WhenReady(Function()
                       Dim oForm As FormTipTap = MainWindow()
                       If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
-                      If Not IO.File.Exists(ReadyFile) Then IO.File.WriteAllText(ReadyFile, "ready")
+                      If Not oWindows.Contains(oForm) Then oWindows.Add(oForm) : IO.File.WriteAllText(ReadyFile, oWindows.Count.ToString)
                       If Not oForm.lvCallHistory.Items.Cast(Of ListViewItem)().Any(Function(i) i.Text = Number) Then Return False
                       ' The window is closed as a user would, after the call's popup has gone (3 s).
                       iTicksSeen += 1
@@ -330,8 +341,9 @@ Public Module Driver
 
     ''' <summary>
     ''' TipTap beside the host stand-in, logged on to a copy of its sample database, whose ACTApp is published
-    ''' over TCP remoting on 127.0.0.1 as 011's RemotingHost publishes it (behind 011's licence check). The
-    ''' preferences point TipTap at its URL and at the host's database as a data source.
+    ''' over TCP remoting on 127.0.0.1 as 011's RemotingHost publishes it (behind 011's licence check), with its
+    ''' URL under the current user's key for the standard connection; this process, the host's, goes by one of
+    ''' the host's program names, as the host stand-in does. The host's database is a data source.
     ''' </summary>
     Private Function StartHost() As Act.UI.ActApplication
         Dim oHost As New Act.UI.ActApplication
@@ -341,8 +353,10 @@ Public Module Driver
         Runtime.Remoting.RemotingServices.Marshal(New DalraRel.ACTRemote.Remote.ACTApp(oHost), "SybeVel.ACTRemote")
         Dim sConfig As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "DalraRel", "TipTap", "config.xml")
         Dim oConfig = TipTap.Configuration.TipTapConfiguration.Load(sConfig)
-        oConfig.ACTRemote.ConnectionStandard = False
-        oConfig.ACTRemote.URL = oChannel.GetChannelUri() & "/SybeVel.ACTRemote"
+        Using oKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\DalraRel\Remoting\SybeVel.ACTRemote")
+            oKey.SetValue("RemotingURL", oChannel.GetChannelUri() & "/SybeVel.ACTRemote")
+        End Using
+        prctl(15, "act8.exe", IntPtr.Zero, IntPtr.Zero, IntPtr.Zero)
         oConfig.FormPopup.PopUpClickShowInACT = True
         oConfig.Tapi.DialTheCurrentActNumberByPressingEnter = True
         Dim sServer As String = oHost.ActFramework.CurrentHost
@@ -351,6 +365,8 @@ Public Module Driver
         oConfig.Save(sConfig)
         Return oHost
     End Function
+
+    Private Declare Function prctl Lib "libc" (ByVal [option] As Integer, ByVal name As String, ByVal arg3 As IntPtr, ByVal arg4 As IntPtr, ByVal arg5 As IntPtr) As Integer
 
     Private Function CopySampleDatabase(ByVal Name As String) As String
         Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "tiptap-host-" & Guid.NewGuid.ToString("N") & ".xml")

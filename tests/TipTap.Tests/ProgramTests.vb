@@ -4,7 +4,7 @@ Imports TipTap.Configuration
 Public Class ProgramTests
 
     <Fact>
-    Public Sub StartTakesOverTheOldPreferencesShowsBothListsAndSavesThePreferencesOnClose()
+    Public Sub StartTakesOverTheOldPreferencesShowsBothListsAndTheTrayIconAndSavesThePreferencesAndSortOnClose()
         Dim sHome As String = NewConfigHome()
         ' The preferences of TipTap 2 are taken over by the first start.
         Dim sOldFolder As String = IO.Path.Combine(sHome, "DalraRel", "TipTap2")
@@ -17,8 +17,13 @@ Public Class ProgramTests
         Assert.Equal("1", oSeen("HistoryRows"))
         Assert.NotEqual("0", oSeen("SearchColumns"))
         Assert.Equal("True", oSeen("TapiActive"))
+        Assert.Equal("True", oSeen("TrayIcon"))
         Assert.True(IO.File.Exists(IO.Path.Combine(AppFolder(sHome), "callhistory.mdb")))
-        Assert.Equal(7, TipTapConfiguration.Load(sConfig).FormTipTap.RemoveOldCalls)
+        Dim oSaved As TipTapConfiguration = TipTapConfiguration.Load(sConfig)
+        Assert.Equal(7, oSaved.FormTipTap.RemoveOldCalls)
+        ' The column the user sorted by is kept for the next start.
+        Assert.Equal(oSeen("SortedColumn"), oSaved.LVCallHistory.SortColumnName)
+        Assert.Equal(SortOrder.Ascending, oSaved.LVCallHistory.SortDirection)
     End Sub
 
     ''' <summary>The "ce" start command rings a call in; its note is kept and the call can be deleted.</summary>
@@ -40,18 +45,31 @@ Public Class ProgramTests
     ''' <summary>A second start hands its command to the running TipTap and ends.</summary>
     <Fact>
     Public Sub ASecondStartHandsItsCommandToTheFirstAndEnds()
+        HandOnToTheFirst(New String() {"ce", "0401234567"})
+    End Sub
+
+    ''' <summary>rtt, handed on by a second start, resets the running TipTap (a new main window), which goes on taking commands.</summary>
+    <Fact>
+    Public Sub RttHandedOnResetsTheFirstWhichGoesOnTakingCommands()
+        HandOnToTheFirst(New String() {"rtt"}, New String() {"ce", "0401234567"})
+    End Sub
+
+    ''' <summary>Each command by a second start, once the first has shown one more main window; the last rings a call in.</summary>
+    Private Sub HandOnToTheFirst(ByVal ParamArray Commands()() As String)
         Dim sHome As String = NewConfigHome()
         WriteConfig(sHome)
         Dim sReady As String = IO.Path.Combine(sHome, "ready")
         Dim sResult As String = IO.Path.Combine(sHome, "first.txt")
         Using oFirst As Process = StartJob(sHome, sResult, "first", sReady, "0401234567")
             Try
-                For i As Integer = 1 To 300
-                    If IO.File.Exists(sReady) OrElse oFirst.HasExited Then Exit For
-                    Threading.Thread.Sleep(200)
+                For iWindow As Integer = 1 To Commands.Length
+                    For i As Integer = 1 To 300
+                        If (IO.File.Exists(sReady) AndAlso IO.File.ReadAllText(sReady) = iWindow.ToString) OrElse oFirst.HasExited Then Exit For
+                        Threading.Thread.Sleep(200)
+                    Next
+                    Assert.True(IO.File.Exists(sReady) AndAlso IO.File.ReadAllText(sReady) = iWindow.ToString, "The first TipTap did not show its window " & iWindow & ".")
+                    RunJob(sHome, {"second"}.Concat(Commands(iWindow - 1)).ToArray())
                 Next
-                Assert.True(IO.File.Exists(sReady), "The first TipTap did not show its window.")
-                RunJob(sHome, "second", "0401234567")
                 Assert.True(oFirst.WaitForExit(60000), "The first TipTap did not get the call.")
             Finally
                 If Not oFirst.HasExited Then oFirst.Kill()
