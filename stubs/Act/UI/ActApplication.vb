@@ -279,6 +279,12 @@ Namespace Act.UI
             End If
         End Sub
 
+        Friend Function LoadedView(name As String) As EntityViewBase
+            Dim v As EntityViewBase = Nothing
+            _views.TryGetValue(name, v)
+            Return v
+        End Function
+
         Private Function CreateView(name As String) As EntityViewBase
             Select Case name
                 Case "ContactDetailView" : Return New Act.UI.ContactViews.ContactDetailView(Me)

@@ -184,9 +184,11 @@ Namespace Act.UI
             End Set
         End Property
 
-        ''' <summary>Loads a detail-view layout: raises LayoutLoading/LayoutLoaded.</summary>
+        ''' <summary>Loads a detail-view layout: raises LayoutLoading, shows its saved controls on the view, raises LayoutLoaded.</summary>
         Public Sub LoadLayout(info As Act.UI.LayoutDesigner.LayoutFileInfo)
             RaiseEvent LayoutLoading(info)
+            Dim v = TryCast(_app.LoadedView(info.LayoutType.ToString()), EntityDetailViewBase)
+            If v IsNot Nothing Then v.LoadLayoutControls()
             RaiseEvent LayoutLoaded(info)
         End Sub
 

@@ -266,6 +266,16 @@ Namespace Act.UI
         End Sub
         Private ReadOnly layoutPanel As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Top, .AutoSize = True}
 
+        ''' <summary>Shows the controls of the region's saved layout in place of those shown.</summary>
+        Friend Sub LoadLayoutControls()
+            For Each old In layoutPanel.Controls.Cast(Of System.Windows.Forms.Control)().ToList()
+                old.Dispose()
+            Next
+            For Each c In New Act.UI.Designer.Layout.LayoutLoader(Region.ToLower()).Load(Function(t, name) DirectCast(Activator.CreateInstance(t), System.Windows.Forms.Control))
+                AddLayoutControl(c)
+            Next
+        End Sub
+
         Private Sub EditFocused(edit As Action(Of System.Windows.Forms.TextBox))
             Dim tb = _editors.Values.FirstOrDefault(Function(t) t.Focused)
             If tb IsNot Nothing Then edit(tb)
