@@ -1,6 +1,6 @@
 ' Stand-in for the CRM host's layout designer window (Act.UI.Designer.Layout): a design surface for a
-' detail layout on which custom controls are placed, a property grid for the selected control,
-' and Save, which keeps the layout beside the open database.
+' detail layout on which custom controls are placed, a property grid for the selected control, its
+' designer verbs on a right click, and Save, which keeps the layout beside the open database.
 
 Imports System.ComponentModel.Design
 
@@ -68,6 +68,19 @@ Namespace Act.UI.Designer.Layout
         End Sub
     End Class
 
+    ''' <summary>The designer's menu service: a right click on a placed control shows its designer's verbs.</summary>
+    Friend Class VerbMenuService
+        Inherits MenuCommandService
+        Private ReadOnly form As DesignerForm
+        Friend Sub New(form As DesignerForm)
+            MyBase.New(form.DesignerHost)
+            Me.form = form
+        End Sub
+        Public Overrides Sub ShowContextMenu(menuID As CommandID, x As Integer, y As Integer)
+            form.VerbMenu().Show(form, form.PointToClient(New System.Drawing.Point(x, y)))
+        End Sub
+    End Class
+
     Public Class DesignerForm
         Inherits System.Windows.Forms.Form
         Private ReadOnly loader As LayoutLoader
@@ -81,6 +94,7 @@ Namespace Act.UI.Designer.Layout
             Size = New System.Drawing.Size(900, 600)
             surface.BeginLoad(GetType(System.Windows.Forms.UserControl))
             host = DirectCast(surface.GetService(GetType(IDesignerHost)), IDesignerHost)
+            DirectCast(host, IServiceContainer).AddService(GetType(IMenuCommandService), New VerbMenuService(Me))
             Menu = New System.Windows.Forms.MainMenu({New System.Windows.Forms.MenuItem("&Layout", {New System.Windows.Forms.MenuItem("&Save", Sub() SaveLayout(), System.Windows.Forms.Shortcut.CtrlS), New System.Windows.Forms.MenuItem("&Close", Sub() Close())})})
             Dim view = DirectCast(surface.View, System.Windows.Forms.Control)
             view.Dock = System.Windows.Forms.DockStyle.Fill
@@ -108,6 +122,12 @@ Namespace Act.UI.Designer.Layout
             loader.Save(DirectCast(host.RootComponent, System.Windows.Forms.Control).Controls.Cast(Of System.Windows.Forms.Control)())
             ActApplication.Instance.ApplicationState.LoadLayout(loader.FileInfo)
         End Sub
+
+        ''' <summary>The selected control's designer verbs as a menu.</summary>
+        Friend Function VerbMenu() As System.Windows.Forms.ContextMenu
+            Dim d = host.GetDesigner(TryCast(DirectCast(surface.GetService(GetType(ISelectionService)), ISelectionService).PrimarySelection, System.ComponentModel.IComponent))
+            Return New System.Windows.Forms.ContextMenu(If(d Is Nothing OrElse d.Verbs Is Nothing, {}, d.Verbs.Cast(Of DesignerVerb)().Select(Function(v) New System.Windows.Forms.MenuItem(v.Text, Sub() v.Invoke())).ToArray()))
+        End Function
 
         Public ReadOnly Property DesignerHost As IDesignerHost
             Get
