@@ -215,6 +215,27 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub AutoData3Form_EditPanelShowsFieldAndButtonsWhichAddAndDelete()
+        Using h As New TestHost, d As New DialogCloser(DialogCloser.Press("Yes"))
+            h.AddPicklist("Branches", "DE=Berlin")
+            Dim Entries = Function() h.App.ActFramework.PickLists.GetPickList("Branches").Items.Select(Function(i) i.Value.ToString()).ToArray()
+            Using f As New AutoData3Form With {.m_ACTApp = h.App, .m_res = New clRes("locStrings"), .sSuchWort = "DE", .sPickList = "Branches"}
+                f.Show()
+                For Each c As System.Windows.Forms.Control In {f.txtEdit, f.cmdEditDel, f.cmdEditEdit, f.cmdEditAdd}
+                    Assert.True(f.PanelEdit.ClientRectangle.Contains(c.Bounds), c.Name & " " & c.Bounds.ToString())
+                Next
+                f.cmdEditAdd.PerformClick()
+                f.txtEdit.Text = "Köln"
+                f.cmdEditOK.PerformClick()
+                Assert.Equal({"DE=Berlin", "DE=Köln"}, Entries())
+                f.cmdEditDel.PerformClick()
+                Assert.Equal({"DE=Berlin"}, Entries())
+            End Using
+            Assert.Single(d.Texts)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LayoutDesigner_SaveAndLoadAutoDataVerbsCarryTheProperties()
         Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
         Using h As New TestHost, d As New DialogCloser(Sub(f)
