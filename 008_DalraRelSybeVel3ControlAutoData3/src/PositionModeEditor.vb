@@ -70,40 +70,40 @@ Friend Class PositionModeEditor
 
             ' The buttons are tested in this order, so the first checked one decides the result.
             If ctrl.optCenterParent.Checked Then
-                Return enmPositionMode.CenterParent
+                Return CInt(enmPositionMode.CenterParent)
             End If
 
             If ctrl.opt1.Checked Then
-                Return enmPositionMode.UntenNachRechts
+                Return CInt(enmPositionMode.UntenNachRechts)
             End If
 
             If ctrl.opt2.Checked Then
-                Return enmPositionMode.UntenNachLinks
+                Return CInt(enmPositionMode.UntenNachLinks)
             End If
 
 
             If ctrl.opt3.Checked Then
-                Return enmPositionMode.LinksNachUnten
+                Return CInt(enmPositionMode.LinksNachUnten)
             End If
 
             If ctrl.opt4.Checked Then
-                Return enmPositionMode.LinksNachOben
+                Return CInt(enmPositionMode.LinksNachOben)
             End If
 
             If ctrl.opt5.Checked Then
-                Return enmPositionMode.ObenNachLinks
+                Return CInt(enmPositionMode.ObenNachLinks)
             End If
 
             If ctrl.opt6.Checked Then
-                Return enmPositionMode.ObenNachRechts
+                Return CInt(enmPositionMode.ObenNachRechts)
             End If
 
             If ctrl.opt7.Checked Then
-                Return enmPositionMode.RechtssNachOben
+                Return CInt(enmPositionMode.RechtssNachOben)
             End If
 
             If ctrl.opt8.Checked Then
-                Return enmPositionMode.RechtsNachUnten
+                Return CInt(enmPositionMode.RechtsNachUnten)
             End If
 
         Else

@@ -273,7 +273,7 @@ Public Class AutoData3Tests
             Dim oTargets = DirectCast(props("TargetFields").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
             Assert.Equal("User 2;User 1", oTargets.EditValue(Nothing, New EditorService, "User 2"))
             Dim oPosition = DirectCast(props("PositionMode").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
-            Assert.Equal(7, CInt(oPosition.EditValue(Nothing, New EditorService, 1)))
+            Assert.Equal(Of Object)(7, oPosition.EditValue(Nothing, New EditorService, 1)) ' an Integer, as the property grid sets it
             Assert.Equal(5, d.Texts.Count)
         End Using
     End Sub
