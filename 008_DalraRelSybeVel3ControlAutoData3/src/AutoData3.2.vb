@@ -778,7 +778,7 @@ Imports Act.Framework.MutableEntities
                     oOutput = m_oAutoData.usePicklist(sSelectedPicklist, _
                                                         sSource, _
                                                         m_sSourceComment, _
-                                                        m_sTargetFields, _
+                                                        Split(m_sTargetFields, ";")(0), _
                                                         m_bExpandable, _
                                                         m_bMultiple)
                     If m_oAutoData.hasAnError Then

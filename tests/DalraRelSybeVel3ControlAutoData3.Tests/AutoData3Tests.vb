@@ -157,26 +157,31 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub Click_WithPicklist_ShowsEntriesOfScriptResultAndWritesChoice()
+    Public Sub Click_WithPicklist_PreselectsFirstTargetFieldAndWritesChoiceIntoEach()
         Using h As New TestHost
             h.AddPicklist("Branches", "DE=Berlin", "DE=Hamburg", "AT=Wien")
             h.Control.Source = "Return ""DE"""
             h.Control.Picklist = "Branches"
-            h.Control.TargetFields = "User 1"
+            h.Control.TargetFields = "User 1;User 2"
             h.Control.Expandable = False
+            h.SetValue("User 1", "Hamburg")
             Dim asShown As New List(Of String)
+            Dim sPreselected As String = Nothing
             Using d As New DialogCloser(Sub(f)
                                             Dim lv = DirectCast(f, AutoData3Form).lvListe
                                             asShown.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(x) x.Text))
-                                            lv.Items(1).Selected = True
+                                            sPreselected = lv.SelectedItems(0).Text
+                                            lv.Items(1).Selected = False
+                                            lv.Items(0).Selected = True
                                             f.DialogResult = DialogResult.OK
                                         End Sub)
-                Dim sSource As String = h.Control.calcSource(h.Control.Source, ActGlobal.ActRegion.Contact)
-                Dim sChoice As String = h.Control.m_oAutoData.usePicklist("Branches", sSource, "", "User 1", False, False)
-                h.Control.displayOutput(sChoice, ActGlobal.ActRegion.Contact, "User 1", True, False, False)
+                Assert.Equal("Berlin", h.Run())
+                Assert.Empty(d.Texts.Skip(1))
             End Using
             Assert.Equal({"Berlin", "Hamburg"}, asShown.ToArray())
-            Assert.Equal("Hamburg", h.Value("User 1"))
+            Assert.Equal("Hamburg", sPreselected)
+            Assert.Equal("Berlin", h.Value("User 1"))
+            Assert.Equal("Berlin", h.Value("User 2"))
         End Using
     End Sub
 

@@ -70,10 +70,14 @@ Friend Class TestHost
     End Sub
 
     ''' <summary>
-    ''' What a click does behind the licence check: the source, then the picklist, then the output.
+    ''' What a click does behind the licence check: the source, then the picklist (preselected from
+    ''' the first target field), then the output.
     ''' </summary>
     Public Function Run() As String
         Dim sResult As String = Control.calcSource(Control.Source, DalraRel.SybeVel6.Plugin.ActGlobal.ActRegion.Contact)
+        If sResult IsNot Nothing AndAlso Not String.IsNullOrEmpty(Control.Picklist) Then
+            sResult = Control.m_oAutoData.usePicklist(Control.Picklist, sResult, Control.SourceComment, Split(Control.TargetFields, ";")(0), Control.Expandable, Control.Multiple)
+        End If
         If sResult IsNot Nothing Then
             Control.displayOutput(sResult, DalraRel.SybeVel6.Plugin.ActGlobal.ActRegion.Contact, Control.TargetFields, Control.OverwriteAlways, False, False)
         End If
