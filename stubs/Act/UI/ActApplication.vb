@@ -187,8 +187,8 @@ Namespace Act.UI
             Text = "CRM host - " & _fw.DatabaseName
             _statusBar.Panels(0).Text = _fw.CurrentUser.Name
             _state.ResetLists()
-            _uiContacts.ShowDetailView()
             RaiseEvent AfterLogon(Me, EventArgs.Empty)
+            _uiContacts.ShowDetailView()
         End Sub
 
         Public Sub LogOff()
