@@ -264,6 +264,30 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub LayoutDesigner_SavedAutoDataIsOnDetailViewAfterNewLogonAndRegistered()
+        Using h As New TestHost, d As New DialogCloser
+            Dim df As New Act.UI.Designer.Layout.DesignerForm("contact")
+            Dim c = DirectCast(df.AddControl(GetType(AutoData3)), AutoData3)
+            c.TargetFields = "User 1;User 2"
+            c.PositionMode = 3
+            df.Menu.MenuItems(0).MenuItems(0).PerformClick() ' Layout > Save
+            df.Close()
+            Dim sDatabase As String = h.App.ActFramework.DatabaseFile
+            h.App.LogOff()
+            h.App.LogOn(sDatabase, "Clara Hummel", "")
+            Try
+                Dim oPlaced = DirectCast(h.App.CurrentView, System.Windows.Forms.Control).Controls.Find(c.Name, True).OfType(Of AutoData3)().Single()
+                Assert.Equal("User 1;User 2", oPlaced.TargetFields)
+                Assert.Equal(3, oPlaced.PositionMode)
+                h.Plugin.InvokeAutoData(c.Name)
+                Assert.Contains("Demoversion", d.Texts.Single())
+            Finally
+                IO.File.Delete(IO.Path.ChangeExtension(sDatabase, ".contact.cly"))
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PropertyEditors_EditSourceTargetFieldsAndPositionMode()
         Using h As New TestHost, d As New DialogCloser(Sub(f)
                                                            If TypeOf f Is RegionSelectionForm Then DirectCast(f, RegionSelectionForm).optContact.Checked = True
