@@ -220,23 +220,33 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub AutoData3Form_EditPanelShowsFieldAndButtonsWhichAddAndDelete()
-        Using h As New TestHost, d As New DialogCloser(DialogCloser.Press("Yes"))
+    Public Sub UsePicklist_ExpandableFormShowsEditFieldAndButtonsWhichAddAndDelete()
+        Using h As New TestHost
             h.AddPicklist("Branches", "DE=Berlin")
             Dim Entries = Function() h.App.ActFramework.PickLists.GetPickList("Branches").Items.Select(Function(i) i.Value.ToString()).ToArray()
-            Using f As New AutoData3Form With {.m_ACTApp = h.App, .m_res = New clRes("locStrings"), .sSuchWort = "DE", .sPickList = "Branches"}
-                f.Show()
-                For Each c As System.Windows.Forms.Control In {f.txtEdit, f.cmdEditDel, f.cmdEditEdit, f.cmdEditAdd}
-                    Assert.True(f.PanelEdit.ClientRectangle.Contains(c.Bounds), c.Name & " " & c.Bounds.ToString())
-                Next
-                f.cmdEditAdd.PerformClick()
-                f.txtEdit.Text = "Köln"
-                f.cmdEditOK.PerformClick()
-                Assert.Equal({"DE=Berlin", "DE=Köln"}, Entries())
-                f.cmdEditDel.PerformClick()
-                Assert.Equal({"DE=Berlin"}, Entries())
+            Dim asHidden As New List(Of String)
+            Dim asAdded As String() = Nothing
+            Using d As New DialogCloser(Sub(f)
+                                            Dim frm = DirectCast(f, AutoData3Form)
+                                            Dim rPanel As Drawing.Rectangle = frm.RectangleToClient(frm.PanelEdit.RectangleToScreen(frm.PanelEdit.ClientRectangle))
+                                            For Each c As System.Windows.Forms.Control In {frm.txtEdit, frm.cmdEditDel, frm.cmdEditEdit, frm.cmdEditAdd}
+                                                If Not rPanel.Contains(frm.RectangleToClient(c.RectangleToScreen(c.ClientRectangle))) OrElse
+                                                   frm.PanelEdit.Controls.Cast(Of System.Windows.Forms.Control).Any(Function(o) o IsNot c AndAlso o.Visible AndAlso o.Bounds.IntersectsWith(c.Bounds)) Then asHidden.Add(c.Name)
+                                            Next
+                                            frm.cmdEditAdd.PerformClick()
+                                            frm.txtEdit.Text = "Köln"
+                                            frm.cmdEditOK.PerformClick()
+                                            asAdded = Entries()
+                                            Using New DialogCloser(DialogCloser.Press("Yes"))
+                                                frm.cmdEditDel.PerformClick()
+                                            End Using
+                                            f.DialogResult = DialogResult.Cancel
+                                        End Sub)
+                h.Control.m_oAutoData.usePicklist("Branches", "DE", "", "", True, False)
             End Using
-            Assert.Single(d.Texts)
+            Assert.Empty(asHidden)
+            Assert.Equal({"DE=Berlin", "DE=Köln"}, asAdded)
+            Assert.Equal({"DE=Berlin"}, Entries())
         End Using
     End Sub
 

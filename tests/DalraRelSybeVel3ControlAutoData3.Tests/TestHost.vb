@@ -134,15 +134,20 @@ Friend Class DialogCloser
         Next
     End Sub
 
+    ' The dialogs being answered: another closer, made by an answer, answers the dialogs it opens.
+    Private Shared ReadOnly m_Answering As New List(Of Form)
+
     Private Sub m_Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Timer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated Then
+            If f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated AndAlso Not m_Answering.Contains(f) Then
                 m_Timer.Stop()
+                m_Answering.Add(f)
                 Dim sb As New Text.StringBuilder
                 Collect(f, sb)
                 Texts.Add(sb.ToString())
                 If m_Answer IsNot Nothing Then m_Answer(f)
                 If f.Visible Then f.Close()
+                m_Answering.Remove(f)
                 m_Timer.Start()
                 Exit For
             End If
