@@ -75,7 +75,11 @@ Namespace Act.UI.Remoting
         Private Shared Function OnHost(Of T)(f As Func(Of ActApplication, T)) As T
             Dim app = ActApplication.Instance
             If app Is Nothing OrElse Not app.ActFramework.IsLoggedOn Then Throw New InvalidOperationException("The host is not logged on to a database.")
-            If app.IsHandleCreated AndAlso app.InvokeRequired Then Return DirectCast(app.Invoke(f, app), T)
+            Try
+                If app.IsHandleCreated AndAlso app.InvokeRequired Then Return DirectCast(app.Invoke(f, app), T)
+            Catch ex As Reflection.TargetInvocationException
+                Throw ex.InnerException
+            End Try
             Return f(app)
         End Function
 
