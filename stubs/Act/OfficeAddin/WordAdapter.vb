@@ -9,15 +9,10 @@ Namespace Act.UI.Office.Plugins
             _word = wordApplication
         End Sub
 
-        ''' <summary>The contact fields: of the running host, else of the sample database.</summary>
+        ''' <summary>The contact fields of the running host, asked over its Office service on 127.0.0.1 (fails when no host runs).</summary>
         Private Shared Function ContactFields() As String()
-            Dim app = Act.UI.ActApplication.Instance
-            Dim fw = If(app IsNot Nothing AndAlso app.ActFramework.IsLoggedOn, app.ActFramework, Nothing)
-            If fw Is Nothing Then
-                Dim doc = Xml.Linq.XDocument.Load(Act.Framework.ActFramework.SampleDatabasePath)
-                Return doc.Root.Elements("Region").First(Function(r) r.Attribute("name").Value = "Contact").Elements("Field").Select(Function(f) f.Attribute("display").Value).ToArray()
-            End If
-            Return fw.Contacts.GetContactFieldDescriptors().Select(Function(f) f.DisplayName).ToArray()
+            Dim uri = "tcp://127.0.0.1:" & New Act.Shared.Utilities.TcpPortNumber("InternetServicesLibraryTab").Number & "/LibraryTab.soap"
+            Return DirectCast(Activator.GetObject(GetType(Act.UI.Remoting.Common.IOfficeAddin), uri), Act.UI.Remoting.Common.IOfficeAddin).GetContactFields()
         End Function
 
         ''' <summary>Shows the "add template fields" dialog modally; Insert puts «Field» into the active document.</summary>

@@ -41,11 +41,12 @@ Namespace Act.UI.Remoting.Common
     Public Interface IOfficeAddin
         Function GetSaveDirectory(ByVal isTemplate As Boolean) As String
         Sub CreateContactHistory(ByVal documentId As String)
+        Function GetContactFields() As String()
     End Interface
 End Namespace
 
 Namespace Act.UI.Remoting
-    ''' <summary>The host's Office service: template and document folders, letter histories.</summary>
+    ''' <summary>The host's Office service: template and document folders, letter histories, the contact fields.</summary>
     Public Class OfficeAddinService
         Inherits MarshalByRefObject
         Implements Act.UI.Remoting.Common.IOfficeAddin
@@ -103,5 +104,10 @@ Namespace Act.UI.Remoting
                        Return True
                    End Function)
         End Sub
+
+        ''' <summary>The display names of the open database's contact fields (for the Word adapter's field list).</summary>
+        Public Function GetContactFields() As String() Implements Act.UI.Remoting.Common.IOfficeAddin.GetContactFields
+            Return OnHost(Function(app) app.ActFramework.Contacts.GetContactFieldDescriptors().Select(Function(f) f.DisplayName).ToArray())
+        End Function
     End Class
 End Namespace
