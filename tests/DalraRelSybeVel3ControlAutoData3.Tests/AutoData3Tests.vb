@@ -157,26 +157,31 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub Click_WithPicklist_ShowsEntriesOfScriptResultAndWritesChoice()
+    Public Sub Click_WithPicklist_PreselectsFirstTargetFieldAndWritesChoiceIntoEach()
         Using h As New TestHost
             h.AddPicklist("Branches", "DE=Berlin", "DE=Hamburg", "AT=Wien")
             h.Control.Source = "Return ""DE"""
             h.Control.Picklist = "Branches"
-            h.Control.TargetFields = "User 1"
+            h.Control.TargetFields = "User 1;User 2"
             h.Control.Expandable = False
+            h.SetValue("User 1", "Hamburg")
             Dim asShown As New List(Of String)
+            Dim sPreselected As String = Nothing
             Using d As New DialogCloser(Sub(f)
                                             Dim lv = DirectCast(f, AutoData3Form).lvListe
                                             asShown.AddRange(lv.Items.Cast(Of ListViewItem).Select(Function(x) x.Text))
-                                            lv.Items(1).Selected = True
+                                            sPreselected = lv.SelectedItems(0).Text
+                                            lv.Items(1).Selected = False
+                                            lv.Items(0).Selected = True
                                             f.DialogResult = DialogResult.OK
                                         End Sub)
-                Dim sSource As String = h.Control.calcSource(h.Control.Source, ActGlobal.ActRegion.Contact)
-                Dim sChoice As String = h.Control.m_oAutoData.usePicklist("Branches", sSource, "", "User 1", False, False)
-                h.Control.displayOutput(sChoice, ActGlobal.ActRegion.Contact, "User 1", True, False, False)
+                Assert.Equal("Berlin", h.Run())
+                Assert.Empty(d.Texts.Skip(1))
             End Using
             Assert.Equal({"Berlin", "Hamburg"}, asShown.ToArray())
-            Assert.Equal("Hamburg", h.Value("User 1"))
+            Assert.Equal("Hamburg", sPreselected)
+            Assert.Equal("Berlin", h.Value("User 1"))
+            Assert.Equal("Berlin", h.Value("User 2"))
         End Using
     End Sub
 
@@ -215,6 +220,37 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub UsePicklist_ExpandableFormShowsEditFieldAndButtonsWhichAddAndDelete()
+        Using h As New TestHost
+            h.AddPicklist("Branches", "DE=Berlin")
+            Dim Entries = Function() h.App.ActFramework.PickLists.GetPickList("Branches").Items.Select(Function(i) i.Value.ToString()).ToArray()
+            Dim asHidden As New List(Of String)
+            Dim asAdded As String() = Nothing
+            Using d As New DialogCloser(Sub(f)
+                                            Dim frm = DirectCast(f, AutoData3Form)
+                                            Dim rPanel As Drawing.Rectangle = frm.RectangleToClient(frm.PanelEdit.RectangleToScreen(frm.PanelEdit.ClientRectangle))
+                                            For Each c As System.Windows.Forms.Control In {frm.txtEdit, frm.cmdEditDel, frm.cmdEditEdit, frm.cmdEditAdd}
+                                                If Not rPanel.Contains(frm.RectangleToClient(c.RectangleToScreen(c.ClientRectangle))) OrElse
+                                                   frm.PanelEdit.Controls.Cast(Of System.Windows.Forms.Control).Any(Function(o) o IsNot c AndAlso o.Visible AndAlso o.Bounds.IntersectsWith(c.Bounds)) Then asHidden.Add(c.Name)
+                                            Next
+                                            frm.cmdEditAdd.PerformClick()
+                                            frm.txtEdit.Text = "Köln"
+                                            frm.cmdEditOK.PerformClick()
+                                            asAdded = Entries()
+                                            Using New DialogCloser(DialogCloser.Press("Yes"))
+                                                frm.cmdEditDel.PerformClick()
+                                            End Using
+                                            f.DialogResult = DialogResult.Cancel
+                                        End Sub)
+                h.Control.m_oAutoData.usePicklist("Branches", "DE", "", "", True, False)
+            End Using
+            Assert.Empty(asHidden)
+            Assert.Equal({"DE=Berlin", "DE=Köln"}, asAdded)
+            Assert.Equal({"DE=Berlin"}, Entries())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LayoutDesigner_SaveAndLoadAutoDataVerbsCarryTheProperties()
         Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
         Using h As New TestHost, d As New DialogCloser(Sub(f)
@@ -238,6 +274,30 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub LayoutDesigner_SavedAutoDataIsOnDetailViewAfterNewLogonAndRegistered()
+        Using h As New TestHost, d As New DialogCloser
+            Dim df As New Act.UI.Designer.Layout.DesignerForm("contact")
+            Dim c = DirectCast(df.AddControl(GetType(AutoData3)), AutoData3)
+            c.TargetFields = "User 1;User 2"
+            c.PositionMode = 3
+            df.Menu.MenuItems(0).MenuItems(0).PerformClick() ' Layout > Save
+            df.Close()
+            Dim sDatabase As String = h.App.ActFramework.DatabaseFile
+            h.App.LogOff()
+            h.App.LogOn(sDatabase, "Clara Hummel", "")
+            Try
+                Dim oPlaced = DirectCast(h.App.CurrentView, System.Windows.Forms.Control).Controls.Find(c.Name, True).OfType(Of AutoData3)().Single()
+                Assert.Equal("User 1;User 2", oPlaced.TargetFields)
+                Assert.Equal(3, oPlaced.PositionMode)
+                h.Plugin.InvokeAutoData(c.Name)
+                Assert.Contains("Demoversion", d.Texts.Single())
+            Finally
+                IO.File.Delete(IO.Path.ChangeExtension(sDatabase, ".contact.cly"))
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PropertyEditors_EditSourceTargetFieldsAndPositionMode()
         Using h As New TestHost, d As New DialogCloser(Sub(f)
                                                            If TypeOf f Is RegionSelectionForm Then DirectCast(f, RegionSelectionForm).optContact.Checked = True
@@ -252,7 +312,7 @@ Public Class AutoData3Tests
             Dim oTargets = DirectCast(props("TargetFields").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
             Assert.Equal("User 2;User 1", oTargets.EditValue(Nothing, New EditorService, "User 2"))
             Dim oPosition = DirectCast(props("PositionMode").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
-            Assert.Equal(7, CInt(oPosition.EditValue(Nothing, New EditorService, 1)))
+            Assert.Equal(Of Object)(7, oPosition.EditValue(Nothing, New EditorService, 1)) ' an Integer, as the property grid sets it
             Assert.Equal(5, d.Texts.Count)
         End Using
     End Sub

@@ -70,10 +70,14 @@ Friend Class TestHost
     End Sub
 
     ''' <summary>
-    ''' What a click does behind the licence check: the source, then the picklist, then the output.
+    ''' What a click does behind the licence check: the source, then the picklist (preselected from
+    ''' the first target field), then the output.
     ''' </summary>
     Public Function Run() As String
         Dim sResult As String = Control.calcSource(Control.Source, DalraRel.SybeVel6.Plugin.ActGlobal.ActRegion.Contact)
+        If sResult IsNot Nothing AndAlso Not String.IsNullOrEmpty(Control.Picklist) Then
+            sResult = Control.m_oAutoData.usePicklist(Control.Picklist, sResult, Control.SourceComment, Split(Control.TargetFields, ";")(0), Control.Expandable, Control.Multiple)
+        End If
         If sResult IsNot Nothing Then
             Control.displayOutput(sResult, DalraRel.SybeVel6.Plugin.ActGlobal.ActRegion.Contact, Control.TargetFields, Control.OverwriteAlways, False, False)
         End If
@@ -130,15 +134,20 @@ Friend Class DialogCloser
         Next
     End Sub
 
+    ' The dialogs being answered: another closer, made by an answer, answers the dialogs it opens.
+    Private Shared ReadOnly m_Answering As New List(Of Form)
+
     Private Sub m_Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Timer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated Then
+            If f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated AndAlso Not m_Answering.Contains(f) Then
                 m_Timer.Stop()
+                m_Answering.Add(f)
                 Dim sb As New Text.StringBuilder
                 Collect(f, sb)
                 Texts.Add(sb.ToString())
                 If m_Answer IsNot Nothing Then m_Answer(f)
                 If f.Visible Then f.Close()
+                m_Answering.Remove(f)
                 m_Timer.Start()
                 Exit For
             End If

@@ -187,8 +187,8 @@ Namespace Act.UI
             Text = "CRM host - " & _fw.DatabaseName
             _statusBar.Panels(0).Text = _fw.CurrentUser.Name
             _state.ResetLists()
-            _uiContacts.ShowDetailView()
             RaiseEvent AfterLogon(Me, EventArgs.Empty)
+            _uiContacts.ShowDetailView()
         End Sub
 
         Public Sub LogOff()
@@ -278,6 +278,12 @@ Namespace Act.UI
                 End If
             End If
         End Sub
+
+        Friend Function LoadedView(name As String) As EntityViewBase
+            Dim v As EntityViewBase = Nothing
+            _views.TryGetValue(name, v)
+            Return v
+        End Function
 
         Private Function CreateView(name As String) As EntityViewBase
             Select Case name
