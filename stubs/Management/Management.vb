@@ -31,7 +31,7 @@ Namespace Global.System.Management
         Public Function [Get]() As ManagementObjectCollection
             Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(m_Query.QueryString, "^\s*select\s+.+\s+from\s+Win32_Process\s+where\s+Name\s*=\s*""([^""]*)""(\s+or\s+Name\s*=\s*""([^""]*)"")*\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase)
             If Not m.Success Then Throw New NotSupportedException("Unsupported WMI query: " & m_Query.QueryString)
-            Dim oNames = m.Groups(1).Captures.Cast(Of Text.RegularExpressions.Capture).Concat(m.Groups(3).Captures.Cast(Of Text.RegularExpressions.Capture)).Select(Function(c) c.Value)
+            Dim oNames = m.Groups(1).Captures.Cast(Of Text.RegularExpressions.Capture).Concat(m.Groups(3).Captures.Cast(Of Text.RegularExpressions.Capture)).Select(Function(c) c.Value).ToArray()
             Dim oFound As New Collections.Generic.List(Of ManagementObject)
             For Each sDir As String In IO.Directory.GetDirectories("/proc")
                 Dim lPid As Integer
