@@ -213,11 +213,12 @@ Public Class TipTapApplication
                     Try
                         ' Mono's DoEvents takes the loop's quit message when the form is closed while it runs
                         ' (a command handed on by a second start closes the form, then DoCommand's status line
-                        ' calls DoEvents), and a quit posted to the closed form's window is dropped: when the
-                        ' loop goes idle with the form gone, the quit is posted again without the form.
+                        ' calls DoEvents), and a quit posted to the closed form's window is dropped: each time the
+                        ' loop goes idle with the form gone, the quit is posted again without the form, since a
+                        ' DoEvents still running can take it too.
                         Dim oContext As New ApplicationContext(frmTipTap)
                         Dim oEndWithoutForm As EventHandler = Sub(sender, e)
-                                                                  If oContext.MainForm IsNot Nothing AndAlso oContext.MainForm.IsDisposed Then
+                                                                  If frmTipTap.IsDisposed Then
                                                                       oContext.MainForm = Nothing
                                                                       oContext.ExitThread()
                                                                   End If

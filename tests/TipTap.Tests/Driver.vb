@@ -17,7 +17,7 @@ Public Module Driver
             Case "match" : CallerFromTheSearchCache(Args(2))
             Case "dial" : DialAndHangUp(Args(2))
             Case "lookup" : LookUpTheCaller(Args(2))
-            Case "first" : FirstInstance(Args(2), Args(3))
+            Case "first" : FirstInstance(Args(2), Args(3), Args(4))
             Case "second" : ModuleMain.Main(Args.Skip(2).ToArray())
             Case "ring" : RingAnswerAndHangUp(Args(2))
             Case "transfer" : HoldAndTransfer(Args(2), Args(3))
@@ -162,15 +162,27 @@ Public Module Driver
     End Sub
 
     ''' <summary>Runs until the call that a second start handed over is in the list; ReadyFile tells how many
-    ''' main windows have been up (a reset shows a new one). Its questions are answered No.</summary>
-    Private Sub FirstInstance(ByVal ReadyFile As String, ByVal Number As String)
+    ''' main windows have been up (a reset shows a new one). Its questions are answered No. With a DuringACall
+    ''' command, the first window dials a number and a second start hands that command on while the dialled
+    ''' call's event is handled (before the call buffer's DoEvents).</summary>
+    Private Sub FirstInstance(ByVal ReadyFile As String, ByVal Number As String, ByVal DuringACall As String)
         Dim iTicksSeen As Integer = 0
         Dim oWindows As New List(Of FormTipTap)
         AnswerDialogs(DialogResult.No)
         WhenReady(Function()
                       Dim oForm As FormTipTap = MainWindow()
                       If oForm Is Nothing OrElse g_CallHistory Is Nothing Then Return False
-                      If Not oWindows.Contains(oForm) Then oWindows.Add(oForm) : IO.File.WriteAllText(ReadyFile, oWindows.Count.ToString)
+                      If Not oWindows.Contains(oForm) Then
+                          oWindows.Add(oForm) : IO.File.WriteAllText(ReadyFile, oWindows.Count.ToString)
+                          If oWindows.Count > 1 OrElse DuringACall = "" Then Return False
+                          AddHandler oForm.tspCallBuffer.TextChanged, Sub()
+                                                                          If oForm.tspCallBuffer.Text <> "0" OrElse DuringACall = "" Then Return
+                                                                          Dim sExe As String = New Uri(GetType(Program).Assembly.CodeBase).LocalPath
+                                                                          Process.Start("mono", String.Format("""{0}"" second ""{1}"" {2}", sExe, IO.Path.GetTempFileName(), DuringACall)).WaitForExit()
+                                                                          DuringACall = ""
+                                                                      End Sub
+                          oForm.DoCommand("dn", "0301112233", "", False)
+                      End If
                       If Not oForm.lvCallHistory.Items.Cast(Of ListViewItem)().Any(Function(i) i.Text = Number) Then Return False
                       ' The window is closed as a user would, after the call's popup has gone (3 s).
                       iTicksSeen += 1

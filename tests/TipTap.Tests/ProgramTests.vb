@@ -45,30 +45,33 @@ Public Class ProgramTests
     ''' <summary>A second start hands its command to the running TipTap and ends.</summary>
     <Fact>
     Public Sub ASecondStartHandsItsCommandToTheFirstAndEnds()
-        HandOnToTheFirst(New String() {"ce", "0401234567"})
+        HandOnToTheFirst("", New String() {"ce", "0401234567"})
     End Sub
 
-    ''' <summary>rtt, handed on by a second start, resets the running TipTap (a new main window), which goes on taking commands.</summary>
+    ''' <summary>rtt, handed on by a second start while a call's event is handled, resets the running TipTap (a new
+    ''' main window), which goes on taking commands.</summary>
     <Fact>
-    Public Sub RttHandedOnResetsTheFirstWhichGoesOnTakingCommands()
-        HandOnToTheFirst(New String() {"rtt"}, New String() {"ce", "0401234567"})
+    Public Sub RttHandedOnDuringACallEventResetsTheFirstWhichGoesOnTakingCommands()
+        HandOnToTheFirst("rtt", New String() {"ce", "0401234567"})
     End Sub
 
-    ''' <summary>Each command by a second start, once the first has shown one more main window; the last rings a call in.</summary>
-    Private Sub HandOnToTheFirst(ByVal ParamArray Commands()() As String)
+    ''' <summary>Each command by a second start, once the first has shown one more main window; the last rings a call
+    ''' in. DuringACall: a command that the first window has had handed on while a call's event is handled.</summary>
+    Private Sub HandOnToTheFirst(ByVal DuringACall As String, ByVal ParamArray Commands()() As String)
         Dim sHome As String = NewConfigHome()
         WriteConfig(sHome)
         Dim sReady As String = IO.Path.Combine(sHome, "ready")
         Dim sResult As String = IO.Path.Combine(sHome, "first.txt")
-        Using oFirst As Process = StartJob(sHome, sResult, "first", sReady, "0401234567")
+        Dim iFirstWindow As Integer = If(DuringACall = "", 1, 2)
+        Using oFirst As Process = StartJob(sHome, sResult, "first", sReady, "0401234567", DuringACall)
             Try
-                For iWindow As Integer = 1 To Commands.Length
+                For iWindow As Integer = iFirstWindow To iFirstWindow + Commands.Length - 1
                     For i As Integer = 1 To 300
                         If (IO.File.Exists(sReady) AndAlso IO.File.ReadAllText(sReady) = iWindow.ToString) OrElse oFirst.HasExited Then Exit For
                         Threading.Thread.Sleep(200)
                     Next
                     Assert.True(IO.File.Exists(sReady) AndAlso IO.File.ReadAllText(sReady) = iWindow.ToString, "The first TipTap did not show its window " & iWindow & ".")
-                    RunJob(sHome, {"second"}.Concat(Commands(iWindow - 1)).ToArray())
+                    RunJob(sHome, {"second"}.Concat(Commands(iWindow - iFirstWindow)).ToArray())
                 Next
                 Assert.True(oFirst.WaitForExit(60000), "The first TipTap did not get the call.")
             Finally
