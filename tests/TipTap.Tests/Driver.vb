@@ -177,8 +177,7 @@ Public Module Driver
                           If oWindows.Count > 1 OrElse DuringACall = "" Then Return False
                           AddHandler oForm.tspCallBuffer.TextChanged, Sub()
                                                                           If oForm.tspCallBuffer.Text <> "0" OrElse DuringACall = "" Then Return
-                                                                          Dim sExe As String = New Uri(GetType(Program).Assembly.CodeBase).LocalPath
-                                                                          Process.Start("mono", String.Format("""{0}"" second ""{1}"" {2}", sExe, IO.Path.GetTempFileName(), DuringACall)).WaitForExit()
+                                                                          RunJob(Environment.GetEnvironmentVariable("XDG_CONFIG_HOME"), "second", DuringACall)
                                                                           DuringACall = ""
                                                                       End Sub
                           oForm.DoCommand("dn", "0301112233", "", False)
