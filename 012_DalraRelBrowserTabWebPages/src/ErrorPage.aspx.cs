@@ -35,6 +35,8 @@ namespace DalraRel.BrowserTab.Web.Pages
             {
                 //Exception holen
                 Exception exc = Server.GetLastError();
+                if (exc == null)
+                    exc = new Exception(sDefaultError);
 
                 //protokoll
                 ExceptionUtility.LogException(exc, "Generic Error Page");

@@ -41,6 +41,9 @@ public class BrowserTabPageTests : IClassFixture<ContactTabHost>
         Assert.Contains(sMark + "<br />second", html);
         string sLog = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/WebHost/bin/Debug/site/App_Data/ErrorLog.txt");
         Assert.Contains(sMark, File.ReadAllText(sLog));
+
+        html = m_oHost.Fetch(Page + "ErrorPage.aspx");
+        Assert.Contains("A technical problem occurred.", html);
     }
 }
 
