@@ -438,7 +438,7 @@ Label_Exit:
         Dim aRegistyKeys As String()
         Dim iFile As Integer
         Dim iRegistyKey As Integer
-        Dim sRegistyRoot As String
+        Dim sDirectory As String
         Dim sRegistyCurrentUserOfficeAddIns As String
         Dim lRegistyRoot As RegistryKey
         Dim lRegistyCurrentUserOfficeAddIns As RegistryKey
@@ -462,14 +462,14 @@ Label_Exit:
 
         aFiles = {"{0}.dll", "{0}.dll.manifest", "{0}.vsto", "Microsoft.Office.Tools.Common.v4.0.Utilities.dll"}
 
-        sRegistyRoot = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
+        sDirectory = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
 
         ' Every missing file is recorded before the exit, so one run lists all of them.
         For iFile = 0 To aFiles.Length - 1 Step 1
             If aFiles(iFile).IndexOf("{0}") >= 0 Then
-                sFile = Path.Combine(sRegistyRoot, String.Format(aFiles(iFile), AddIn))
+                sFile = Path.Combine(sDirectory, String.Format(aFiles(iFile), AddIn))
             Else
-                sFile = Path.Combine(sRegistyRoot, aFiles(iFile))
+                sFile = Path.Combine(sDirectory, aFiles(iFile))
             End If
             If Not File.Exists(sFile) Then
                 SetError(String.Format("Missing file '{0}'.", sFile))
@@ -535,7 +535,7 @@ Label_Exit:
                 ' is written as it is.
                 If TypeOf (aRegistyValues(iRegistyKey)) Is String AndAlso aRegistyValues(iRegistyKey).ToString().IndexOf("{0}") >= 0 Then
                     If aRegistyValues(iRegistyKey).ToString().IndexOf("{1}") >= 0 Then
-                        aRegistyValues(iRegistyKey) = String.Format(aRegistyValues(iRegistyKey).ToString(), AddIn, sRegistyRoot.Replace("\", "/"))
+                        aRegistyValues(iRegistyKey) = String.Format(aRegistyValues(iRegistyKey).ToString(), AddIn, sDirectory.Replace("\", "/"))
                     Else
                         aRegistyValues(iRegistyKey) = String.Format(aRegistyValues(iRegistyKey).ToString(), AddIn)
                     End If
