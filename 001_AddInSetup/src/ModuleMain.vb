@@ -569,7 +569,7 @@ Label_Exit:
         Dim lRegistyRoot As RegistryKey = Nothing
         Dim lRegistyKey As RegistryKey = Nothing
         Dim sRegistyCurrentUserOfficeAddIns As String
-        Dim sApplication As String = String.Empty
+        Dim sOfficeAppMachineType As String = String.Empty
 
         If String.IsNullOrEmpty(AddIn) Then
             SetError("Missing add-in name")
@@ -581,10 +581,10 @@ Label_Exit:
             GoTo Label_Exit
         End If
 
-        If Not TryGetAppMachineType(OfficeApp, sApplication) Then
+        If Not TryGetAppMachineType(OfficeApp, sOfficeAppMachineType) Then
             SetError("Unable to uninstall add-in.")
         Else
-            Select Case sApplication
+            Select Case sOfficeAppMachineType
                 Case "32"
                     If ForAllUsers Then
                         lRegistyRoot = Registry.LocalMachine
@@ -598,7 +598,7 @@ Label_Exit:
                         lRegistyRoot = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64)
                     End If
                 Case Else
-                    SetError("Unknown Office machine type '{0}'.", sApplication)
+                    SetError("Unknown Office machine type '{0}'.", sOfficeAppMachineType)
                     GoTo Label_Exit
             End Select
             sRegistyCurrentUserOfficeAddIns = String.Format("Software\Microsoft\Office\{0}\Addins", sOfficeAppName)
