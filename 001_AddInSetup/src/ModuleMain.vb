@@ -363,7 +363,7 @@ Label_Exit:
         Dim bReturnValue As Boolean = False
         Dim sAppMachineType As String = String.Empty
         Dim sApp As String = String.Empty
-        Dim sOfficeAppCurrentVersion As Integer = 0
+        Dim iOfficeAppCurrentVersion As Integer = 0
 
 
         If Not TryGetApplicationNameFromOfficeApp(OfficeApp, sApp) Then
@@ -378,11 +378,11 @@ Label_Exit:
             Exit Function
         End If
 
-        If Not TryGetOfficeAppVersion(OfficeApp, sOfficeAppCurrentVersion) Then
+        If Not TryGetOfficeAppVersion(OfficeApp, iOfficeAppCurrentVersion) Then
             Exit Function
-        ElseIf sOfficeAppCurrentVersion < MinimumVersion Then
+        ElseIf iOfficeAppCurrentVersion < MinimumVersion Then
             SetError(String.Format("{0} version {1} ({0} {2}) is needed.", sApp, MinimumVersion, GetOfficeNameFromVersionNumber(MinimumVersion)) & vbNewLine &
-                String.Format("Version {1} ({0} {2}) is installed.", sApp, sOfficeAppCurrentVersion, GetOfficeNameFromVersionNumber(sOfficeAppCurrentVersion)))
+                String.Format("Version {1} ({0} {2}) is installed.", sApp, iOfficeAppCurrentVersion, GetOfficeNameFromVersionNumber(iOfficeAppCurrentVersion)))
             Exit Function
         End If
 
