@@ -702,8 +702,8 @@ Label_Exit:
 
         Version = 0
 
-        Const sClsId32 As String = "32"
-        Const sClsId64 As String = "64"
+        Const sMachineType32 As String = "32"
+        Const sMachineType64 As String = "64"
 
         sClassName = String.Empty
         sFile = String.Empty
@@ -712,14 +712,14 @@ Label_Exit:
         ' an install found in both views is reported from the 32-bit one.
         If Not TryGetApplicationClassNameFromOfficeApp(OfficeApp, sClassName) Then
             Exit Function
-        ElseIf Not TryGetFilePathFromClassName(sClassName, sClsId32, sFile) Then
+        ElseIf Not TryGetFilePathFromClassName(sClassName, sMachineType32, sFile) Then
             ' A "Warning!" message means the 32-bit registry entry exists but its file does not.
             ' It is printed now because the 64-bit attempt may succeed and ClearError would then
             ' hide it.
             If m_sErrorMessage.Contains("Warning") Then
                 Console.WriteLine(m_sErrorMessage)
             End If
-            If Not TryGetFilePathFromClassName(sClassName, sClsId64, sFile) Then
+            If Not TryGetFilePathFromClassName(sClassName, sMachineType64, sFile) Then
                 Exit Function
             End If
         End If
@@ -744,8 +744,8 @@ Label_Exit:
     ''' </summary>
     Private Function TryGetAppMachineType(OfficeApp As OfficeApplication, ByRef MachineType As String) As Boolean
 
-        Const sClsId32 As String = "32"
-        Const sClsId64 As String = "64"
+        Const sMachineType32 As String = "32"
+        Const sMachineType64 As String = "64"
 
         Dim sFile As String
         Dim sClassName As String
@@ -757,11 +757,11 @@ Label_Exit:
 
         If Not TryGetApplicationClassNameFromOfficeApp(OfficeApp, sClassName) Then
             Exit Function
-        ElseIf Not TryGetFilePathFromClassName(sClassName, sClsId32, sFile) Then
+        ElseIf Not TryGetFilePathFromClassName(sClassName, sMachineType32, sFile) Then
             If m_sErrorMessage.Contains("Warning") Then
                 Console.WriteLine(m_sErrorMessage)
             End If
-            If Not TryGetFilePathFromClassName(sClassName, sClsId64, sFile) Then
+            If Not TryGetFilePathFromClassName(sClassName, sMachineType64, sFile) Then
                 Exit Function
             End If
         End If
