@@ -12,8 +12,7 @@ Public Class BaseErrorMessage
 	
 	Public ReadOnly Property ErrorMessage() As String
 		Get
-               Dim strErrorMessage As String = m_sErrorMessage
-			Return strErrorMessage
+			Return m_sErrorMessage
 		End Get
 	End Property
 	
