@@ -218,7 +218,7 @@ Public Class ACTApp
             SetError(ResIECom.errNoGuidsInString)
         Else
             'Handles a guid string enclosed in "{" and "}". We remove them in this case
-            If Guids.Length = 38 AndAlso (Guids(0) = CChar("{") And Guids(37) = CChar("}")) Then
+            If Guids.Length = 38 AndAlso (Guids(0) = "{"c And Guids(37) = "}"c) Then
                 Guids = Guids.Substring(1, 36)
             End If
             'The length of the Guids string should be a multiplicate of 36. 
@@ -424,7 +424,7 @@ Public Class ACTApp
         If String.IsNullOrEmpty(sFieldName) Then
             SetError(ResIECom.errMissingFieldName)
         Else
-            For lFD = 0 To CInt(oFieldDescriptors.Length) - 1 Step 1
+            For lFD = 0 To oFieldDescriptors.Length - 1 Step 1
                 If String.Compare(oFieldDescriptors(lFD).DisplayName, sFieldName, True) = 0 Then
                     oFieldDescriptor = oFieldDescriptors(lFD)
                     Exit For
