@@ -109,8 +109,7 @@ Class Access64BitRegistry
         Dim subKeyPtr As New IntPtr(subKeyHandle)
         ' The wrapper is told it does not own the handle, so its release code will not close the
         ' subkey handle.
-        Dim returnKey As Microsoft.Win32.RegistryKey = PointerToRegistryKey(hKey:=subKeyPtr, writable:=writable, ownsHandle:=False)
-        Return returnKey
+        Return PointerToRegistryKey(hKey:=subKeyPtr, writable:=writable, ownsHandle:=False)
 
     End Function
 #End Region 'Construction
@@ -130,8 +129,7 @@ Class Access64BitRegistry
         Dim safeHandle As Runtime.InteropServices.SafeHandle = CType(registryKeyHKey.GetValue(registryKey), Runtime.InteropServices.SafeHandle)
         ' DangerousGetHandle adds no reference, so the parent key must stay open while the raw
         ' handle is used.
-        Dim hKey As IntPtr = safeHandle.DangerousGetHandle
-        Return hKey
+        Return safeHandle.DangerousGetHandle
 
     End Function
 
@@ -171,7 +169,7 @@ Class Access64BitRegistry
                 Return returnKey
             End If
         Else
-            returnKey = CType(registryKeyConstructor.Invoke(New Object() {CType(safeHandle, Object), writable}), Microsoft.Win32.RegistryKey)
+            returnKey = CType(registryKeyConstructor.Invoke(New Object() {safeHandle, writable}), Microsoft.Win32.RegistryKey)
         End If
 
         ' Returns Nothing when neither constructor form can be resolved.
