@@ -104,7 +104,7 @@ Public Class RegExpManager
         End Try
 
         If (m_oRegExp.IsMatch(m_sText)) Then
-            sFound = m_oMatches(0).Groups("Link").Captures(0).Value.ToString
+            sFound = m_oMatches(0).Groups("Link").Captures(0).Value
             ' Every occurrence of the first Link capture in the whole text is replaced. For
             ' example, with capture "a.htm" and Value "x", "a.htm b a.htm" becomes "x b x".
             sResult = Replace(m_sText, sFound, Value)
@@ -137,7 +137,7 @@ Public Class RegExpManager
         End Try
 
         If (m_oRegExp.IsMatch(m_sText)) Then
-            sFound = m_oMatches(0).Groups("Link").Captures(0).Value.ToString
+            sFound = m_oMatches(0).Groups("Link").Captures(0).Value
             ' Value is put in front of each occurrence of the first Link capture. For example,
             ' "pre/" and "a.htm" turn "a.htm" into "pre/a.htm".
             sResult = Replace(m_sText, sFound, Value & sFound)
@@ -209,7 +209,7 @@ Public Class RegExpManager
             End If
             Try
                 ' An unknown group name or capture number ends up here as an empty string.
-                Match = m_oMatches.Item(lIndex).Groups(GroupName).Captures.Item(CaptureNr).Value.ToString.Trim
+                Match = m_oMatches.Item(lIndex).Groups(GroupName).Captures.Item(CaptureNr).Value.Trim
             Catch ex As Exception
                 Match = String.Empty
             End Try
