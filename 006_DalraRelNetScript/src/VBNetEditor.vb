@@ -1352,7 +1352,7 @@ Public Class VBNetEditor
                                 ' every chunk of the literal.
                                 e.Rect.Width = m_oundRecordBounds.Width
 
-                                UnderlineIfExitInDictionaries(e.Painter, m_oundRecordBounds, m_sundText)
+                                UnderlineIfExistsInDictionaries(e.Painter, m_oundRecordBounds, m_sundText)
 
                                 m_sundText = String.Empty
                                 m_bundSeekingExit = False
@@ -1363,7 +1363,7 @@ Public Class VBNetEditor
                                 m_sundText = e.DrawInfo.Text.Substring(lStartTextIndex, lEndTextIndex - lStartTextIndex + 1)
                                 m_oundRecordBounds = e.Rect
 
-                                UnderlineIfExitInDictionaries(e.Painter, m_oundRecordBounds, m_sundText)
+                                UnderlineIfExistsInDictionaries(e.Painter, m_oundRecordBounds, m_sundText)
 
                                 m_sundText = String.Empty
                                 m_bundSeekingExit = False
@@ -1386,7 +1386,7 @@ Public Class VBNetEditor
                             m_sundText = e.DrawInfo.Text.Substring(lStartTextIndex, lEndTextIndex - lStartTextIndex + 1)
                             m_oundRecordBounds = e.Rect
 
-                            UnderlineIfExitInDictionaries(e.Painter, m_oundRecordBounds, m_sundText)
+                            UnderlineIfExistsInDictionaries(e.Painter, m_oundRecordBounds, m_sundText)
 
                             m_sundText = String.Empty
                             m_bundSeekingExit = False
@@ -1468,12 +1468,12 @@ Public Class VBNetEditor
 
     End Sub
 
-    Private Sub UnderlineIfExitInDictionaries(ByVal oPaint As IPainter, ByVal oRect As Rectangle, ByVal Value As String)
+    Private Sub UnderlineIfExistsInDictionaries(ByVal oPaint As IPainter, ByVal oRect As Rectangle, ByVal Value As String)
         Dim oColor As Color
         Dim sDictionaryName As String = String.Empty
         Dim sDescription As String = String.Empty
 
-        If ExitsInDictionaries(Value, sDictionaryName, sDescription, oColor) Then
+        If ExistsInDictionaries(Value, sDictionaryName, sDescription, oColor) Then
             DrawUnderLine(oPaint, oRect, oColor)
         End If
 
@@ -1633,7 +1633,7 @@ Public Class VBNetEditor
     ''' name, description and color. When called from CustomDraw, the value includes its
     ''' surrounding quotes.
     ''' </summary>
-    Private Function ExitsInDictionaries(ByVal Value As String, ByRef DictionaryName As String, ByRef Description As String, ByRef oDictionaryColor As Color) As Boolean
+    Private Function ExistsInDictionaries(ByVal Value As String, ByRef DictionaryName As String, ByRef Description As String, ByRef oDictionaryColor As Color) As Boolean
 
         Dim lIndex As Integer
 
