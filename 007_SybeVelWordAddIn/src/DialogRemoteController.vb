@@ -52,9 +52,9 @@ Public Class DialogRemoteController
     Public Sub SendKeyToDialog(ByVal key As ConsoleKey)
         Select Case key
             Case ConsoleKey.Enter
-                OnDialog(Sub() CType(m_oDialog.AcceptButton, IButtonControl)?.PerformClick())
+                OnDialog(Sub() m_oDialog.AcceptButton?.PerformClick())
             Case ConsoleKey.Escape
-                OnDialog(Sub() CType(m_oDialog.CancelButton, IButtonControl)?.PerformClick())
+                OnDialog(Sub() m_oDialog.CancelButton?.PerformClick())
         End Select
     End Sub
 
