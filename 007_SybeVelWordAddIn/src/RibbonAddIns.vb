@@ -420,7 +420,7 @@ CleanUp:
     'timer handler
     Private Sub OnTimer_Elapsed(ByVal sender As System.Object, ByVal args As System.EventArgs)
         Dim bIsAnotherTimerEventNeeded As Boolean = False
-        Dim bAddInDialogFound As Boolean = False
+        Dim bDefaultDialogFound As Boolean = False
         ' The delays are read from settings on every tick, so a changed setting applies to the
         ' next dialog without restarting.
         Dim iSettingsDelayBeforeSendFirstKeys As Integer = My.Settings.lDelayBeforeSendFirstKeys
@@ -431,7 +431,7 @@ CleanUp:
         ' Only the CleanUp block re-enables the timer.
         m_oTimer.Enabled = False
         bIsAnotherTimerEventNeeded = False
-        bAddInDialogFound = False
+        bDefaultDialogFound = False
         m_oError.LogMessage("Timer count={0}", m_lCount)
 
         'create the save as dialog controller if needed
@@ -448,10 +448,10 @@ CleanUp:
                 GoTo CleanUp
             Else
                 m_oError.LogMessage("Default 'Save As' dialog appeared.")
-                ' bAddInDialogFound is set only when the 'Speicher' match succeeds, not the 'Act!'
+                ' bDefaultDialogFound is set only when the 'Speicher' match succeeds, not the 'Act!'
                 ' one. Only in that case do the new-template branches below escape the dialog
                 ' first.
-                bAddInDialogFound = True
+                bDefaultDialogFound = True
             End If
         Else
             m_oError.LogMessage("Act! Word Add-In 'Save As' dialog appeared.")
@@ -472,7 +472,7 @@ CleanUp:
                 Select Case m_lButtonPressed
                     Case AddInButtons.ActSave
                         If m_bIsNewActTemplate = True Then
-                            If bAddInDialogFound = True Then
+                            If bDefaultDialogFound = True Then
                                 'either a user or a bug (hobbit) selected 'Save As', next dialog found will just be cancelled
                                 'send an escape and yet try again
                                 m_oError.LogMessage("Sending Escape to 'Save As' dialog and command button ID 748.")
@@ -525,7 +525,7 @@ CleanUp:
                         End If
                     Case AddInButtons.ActSaveAs
                         If m_bIsNewActTemplate = True Then
-                            If bAddInDialogFound = True Then
+                            If bDefaultDialogFound = True Then
                                 'either a user or a bug (hobbit) selected 'Save As', next dialog found will just be cancelled
                                 'send an escape and yet try again
                                 m_oError.LogMessage("Sending Escape to 'Save As' dialog and command button ID 748.")
