@@ -94,8 +94,6 @@ namespace DalraRel.BrowserTab.Web.Pages
 
         private bool TryGetTabSettingFromID(string id)
         {
-            bool bResult = false;
-
             int index;
             int iID;
 
@@ -233,7 +231,7 @@ namespace DalraRel.BrowserTab.Web.Pages
                     break;
             }
 
-            return bResult;
+            return false;
 
         }
 
