@@ -229,7 +229,7 @@ namespace DalraRel.KundenInfo.Web.Pages
       string theValue = String.Empty;
       object oValue = null;
 
-      string[] singleParams = sCommand.Split(Convert.ToChar(","));
+      string[] singleParams = sCommand.Split(',');
 
       switch (singleParams.Length)
       {
@@ -545,7 +545,7 @@ namespace DalraRel.KundenInfo.Web.Pages
               switch (theField.Split(new char[] { '_' })[0].ToLower())
               {
                 case "date":
-                  switch (theDefault.ToString().ToLower())
+                  switch (theDefault.ToLower())
                   {
                     case "today":
                       theValue = DateTime.Now.ToString("yyyy-MM-dd\\THH:mm:ss.000Z");
@@ -554,7 +554,7 @@ namespace DalraRel.KundenInfo.Web.Pages
                       theValue = DateTime.UtcNow.ToString("yyyy-MM-dd\\THH:mm:ss.000Z");
                       break;
                     default:
-                      theValue = theDefault.ToString();
+                      theValue = theDefault;
                       break;
                   }
                   break;
@@ -571,7 +571,7 @@ namespace DalraRel.KundenInfo.Web.Pages
                   break;
 
                 default:
-                  theValue = theDefault.ToString();
+                  theValue = theDefault;
                   break;
               }
             }
