@@ -158,7 +158,7 @@ Public Class AutoDataScript
     ''' <summary>
     ''' Maps a display name to the internal field name, and the first descriptor whose DisplayName
     ''' equals sField wins. Returns "" when none match, which makes getField return Nothing, so
-    ''' callers report resource text 16.
+    ''' callers report the FeldNichtGefunden text.
     ''' </summary>
     Private Function getFieldFullName(ByVal sField As String, ByRef Fields As MutableEntityFieldDescriptor()) As String
         If Not Fields Is Nothing Then
@@ -340,7 +340,7 @@ Public Class AutoDataScript
         End Try
 
         If ListField Is Nothing Then
-            m_sError = m_Res.GetText(16, sField)
+            m_sError = m_Res.GetText(clRes.enmResText.FeldNichtGefunden, sField)
             If showErrorMessage = True Then MsgBox(m_sError)
 
             Return ""
@@ -515,7 +515,7 @@ Public Class AutoDataScript
         End Try
 
         If ListField Is Nothing Then
-            m_sError = m_Res.GetText(16, sField)
+            m_sError = m_Res.GetText(clRes.enmResText.FeldNichtGefunden, sField)
             If showErrorMessage = True Then MsgBox(m_sError)
             Exit Sub
         End If
@@ -555,7 +555,7 @@ Public Class AutoDataScript
                     If sValueOld <> sValue Then
                         'Do you want to overwrite the...?
                         Dim writebackDialogResult As MsgBoxResult
-                        writebackDialogResult = MsgBox(m_Res.GetText(15, sField, sValueOld, sValue), MsgBoxStyle.YesNo)
+                        writebackDialogResult = MsgBox(m_Res.GetText(clRes.enmResText.FeldUeberschreiben, sField, sValueOld, sValue), MsgBoxStyle.YesNo)
                         If writebackDialogResult = MsgBoxResult.No Then
 
                         Else
@@ -586,7 +586,7 @@ Public Class AutoDataScript
                 End If
             End If
         Else
-            MsgBox(m_Res.GetText(25, sValue, sField))
+            MsgBox(m_Res.GetText(clRes.enmResText.MsgWriteTestmode, sValue, sField))
         End If
 
     End Sub
@@ -595,7 +595,7 @@ Public Class AutoDataScript
 
     ''' <summary>
     ''' Converts sValue with CType for the field's type before SetValue. A string that does not
-    ''' convert, such as "abc" for type 7, lands in the catch with resource text 23 and nothing is
+    ''' convert, such as "abc" for type 7, lands in the catch with the FehlerBeiSetField text and nothing is
     ''' saved.
     ''' </summary>
     Private Sub setFieldValue(ByRef Field As MutableEntityFieldDescriptor, ByRef Entity As MutableEntity, ByVal sValue As String)
@@ -656,7 +656,7 @@ Public Class AutoDataScript
                     Field.SetValue(Entity, value)
             End Select
         Catch ex As Exception
-            m_sError = m_Res.GetText(23, sValue, Field.DisplayName) & vbCrLf & vbCrLf & ex.Message
+            m_sError = m_Res.GetText(clRes.enmResText.FehlerBeiSetField, sValue, Field.DisplayName) & vbCrLf & vbCrLf & ex.Message
             If showErrorMessage = True Then MsgBox(m_sError)
             Exit Sub
         End Try
@@ -783,11 +783,11 @@ Public Class AutoDataScript
 #Region "Control Picklist"
 
     ''' <summary>
-    ''' Resource text 9 is built with a literal "{0}", which the String.Format call for lblQuelle
+    ''' The propSourceCommentStandard text is built with a literal "{0}", which the String.Format call for lblQuelle
     ''' later fills with sSearchTerm.
     ''' </summary>
     Public Function usePicklist(ByVal sPicklist As String, ByVal sSearchTerm As String) As String
-        Return usePicklist(sPicklist, sSearchTerm, m_Res.GetText(9, "{0}"))
+        Return usePicklist(sPicklist, sSearchTerm, m_Res.GetText(clRes.enmResText.propSourceCommentStandard, "{0}"))
     End Function
 
     Public Function usePicklist(ByVal sPicklist As String, ByVal sSearchTerm As String, ByVal sSourceComment As String) As String
@@ -826,7 +826,7 @@ Public Class AutoDataScript
         oPick = m_ACTApp.ActFramework.PickLists.GetPickList(sPicklist)
 
         If oPick Is Nothing Then
-            m_sError = m_Res.GetText(11, sPicklist)
+            m_sError = m_Res.GetText(clRes.enmResText.PicklistNichtGefunden, sPicklist)
             If showErrorMessage = True Then MsgBox(m_sError)
             Return ""
         End If
@@ -933,7 +933,7 @@ Public Class AutoDataScript
 
 
             If ListField Is Nothing Then
-                m_sError = m_Res.GetText(16, prefilled)
+                m_sError = m_Res.GetText(clRes.enmResText.FeldNichtGefunden, prefilled)
                 If showErrorMessage = True Then MsgBox(m_sError)
                 Return ""
             End If
