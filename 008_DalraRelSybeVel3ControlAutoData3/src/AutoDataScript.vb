@@ -864,7 +864,7 @@ Public Class AutoDataScript
         oForm.lvListe.Sorting = Windows.Forms.SortOrder.Ascending
 
         'Prüfen ob der richtige Picklist Eintrag in der Liste vorhanden ist
-        Dim o1000 As Integer = 0
+        Dim iMatchCount As Integer = 0
         Try
             For Each oPI In oPick.Items
                 ' Only items starting with the key plus "=" match, and the key is removed. For
@@ -873,7 +873,7 @@ Public Class AutoDataScript
                 If oPI.Value.ToString.StartsWith(sSearchTerm & sSeperator1) Then
                     oForm.lvListe.Items.Add(oPI.Value.ToString.Substring(oPI.Value.ToString.IndexOf(sSeperator1) + sSeperator1.Length))
                     ' Counts the matches, which decides below whether the dialog can be skipped.
-                    o1000 = o1000 + 1
+                    iMatchCount = iMatchCount + 1
                 End If
             Next
         Catch ex As Exception
@@ -885,7 +885,7 @@ Public Class AutoDataScript
         End Try
 
 
-        'When Multiple then all even if o1000 = 1
+        'When Multiple then all even if iMatchCount = 1
         If bMultiple = True Then
             oForm.lvListe.CheckBoxes = True
         Else
@@ -1009,7 +1009,7 @@ Public Class AutoDataScript
 
 
         'Prüfen, was getan werden soll
-        If o1000 = 1 And bExpandable = False And bMultiple = False Then
+        If iMatchCount = 1 And bExpandable = False And bMultiple = False Then
             Return oForm.lvListe.Items(0).Text
             'Ende, wenn so 
 
