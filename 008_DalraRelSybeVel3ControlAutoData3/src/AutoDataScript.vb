@@ -303,7 +303,6 @@ Public Class AutoDataScript
         Return getFieldValue(sField, m_lFormularMode)
     End Function
     Private Function getFieldValue(ByVal sField As String, ByVal lFormularMode As AutoData3.enmRegion) As String
-        Dim sText As String = ""
 
         'ErrorHandler und CancelHandler
         clearError()
@@ -335,8 +334,7 @@ Public Class AutoDataScript
             m_sError = "Beim Finden des FieldDescriptors ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
             If showErrorMessage = True Then MsgBox(m_sError)
 
-            sText = ""
-            Return sText
+            Return ""
         End Try
 
         If ListField Is Nothing Then
@@ -359,8 +357,7 @@ Public Class AutoDataScript
             m_sError = "Beim Bestimmen des aktuellen Datensatzes ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
             If showErrorMessage = True Then MsgBox(m_sError)
 
-            sText = ""
-            Return sText
+            Return ""
         End Try
 
 
@@ -371,8 +368,7 @@ Public Class AutoDataScript
             m_sError = "Bei Field.GetValue() ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
             If showErrorMessage = True Then MsgBox(m_sError)
 
-            sText = ""
-            Return sText
+            Return ""
         End Try
 
         ' A field with no value gives "" without calling convertFieldValue.
@@ -385,8 +381,7 @@ Public Class AutoDataScript
                 m_sError = "Bei der Funktion convertFieldValue ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
                 If showErrorMessage = True Then MsgBox(m_sError)
 
-                sText = ""
-                Return sText
+                Return ""
             End Try
 
 
@@ -685,7 +680,6 @@ Public Class AutoDataScript
     ''' becomes its own list item.
     ''' </summary>
     Public Function selectString(ByVal sStringList As String, ByVal sDescription As String, ByVal sPreselection As String) As String
-        Dim sTest As String = ""
         Dim oForm As ChosePickListForm
 
         clearError()
@@ -720,8 +714,7 @@ Public Class AutoDataScript
                 m_sError = "Beim Erstellen des String-Auswahlfensters ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
                 If showErrorMessage = True Then MsgBox(m_sError)
 
-                sTest = ""
-                Return sTest
+                Return ""
             End Try
 
             oForm.sPreselection = sPreselection
@@ -746,8 +739,7 @@ Public Class AutoDataScript
                 m_sError = "Beim Positionieren des String-Auswahlfensters ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
                 If showErrorMessage = True Then MsgBox(m_sError)
 
-                sTest = ""
-                Return sTest
+                Return ""
             End Try
 
             ' Owned by the application window so the dialog stays in front of it.
@@ -774,7 +766,7 @@ Public Class AutoDataScript
 
         End If
 
-        Return sTest
+        Return ""
     End Function
 
 
@@ -808,7 +800,6 @@ Public Class AutoDataScript
     ''' </summary>
     Private Function usePicklist(ByVal sPicklist As String, ByVal sSearchTerm As String, ByVal sSourceComment As String, ByVal sTargetField As String, ByVal bExpandable As Boolean, ByVal bMultiple As Boolean, ByVal lFormularMode As AutoData3.enmRegion) As String
 
-        Dim sTest As String = ""
 
         clearError()
         m_bCanceled = False
@@ -845,8 +836,7 @@ Public Class AutoDataScript
             m_sError = "Beim Erstellen des AutoData3-Auswahlfensters ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
             If showErrorMessage = True Then MsgBox(m_sError)
 
-            sTest = ""
-            Return sTest
+            Return ""
         End Try
 
         oForm.m_ACTApp = m_ACTApp
@@ -880,8 +870,7 @@ Public Class AutoDataScript
             m_sError = "Beim Durchsuchen der Dropdown-Liste ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
             If showErrorMessage = True Then MsgBox(m_sError)
 
-            sTest = ""
-            Return sTest
+            Return ""
         End Try
 
 
@@ -927,8 +916,7 @@ Public Class AutoDataScript
                 m_sError = "Beim Finden des FieldDescriptors ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
                 If showErrorMessage = True Then MsgBox(m_sError)
 
-                sTest = ""
-                Return sTest
+                Return ""
             End Try
 
 
@@ -953,8 +941,7 @@ Public Class AutoDataScript
                 m_sError = "Beim Bestimmen des aktuellen Datensatzes ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
                 If showErrorMessage = True Then MsgBox(m_sError)
 
-                sTest = ""
-                Return sTest
+                Return ""
             End Try
 
             'Find the value of the field
@@ -964,8 +951,7 @@ Public Class AutoDataScript
                 m_sError = "Bei Field.GetValue() ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
                 If showErrorMessage = True Then MsgBox(m_sError)
 
-                sTest = ""
-                Return sTest
+                Return ""
             End Try
 
 
@@ -1040,8 +1026,7 @@ Public Class AutoDataScript
             m_sError = "Beim Positionieren des AutoData3-Auswahlfensters ist ein Fehler aufgetreten." & vbCrLf & vbCrLf & ex.Message
             If showErrorMessage = True Then MsgBox(m_sError)
 
-            sTest = ""
-            Return sTest
+            Return ""
         End Try
 
 
@@ -1083,7 +1068,7 @@ Public Class AutoDataScript
                 Return ""
         End Select
 
-        Return sTest
+        Return ""
     End Function
 
 #End Region
