@@ -33,12 +33,12 @@ Public Class ChosePickListForm
                 ' IndexOf matches by Equals, so only an item equal to this string is found;
                 ' otherwise the first entry is selected.
                 If Liste.Items.IndexOf(sPreselection) >= 0 Then
-                    Liste.SetSelected(CType(Liste.Items.IndexOf(sPreselection), Integer), True)
+                    Liste.SetSelected(Liste.Items.IndexOf(sPreselection), True)
                 Else
-                    Liste.SetSelected(CType(0, Integer), True)
+                    Liste.SetSelected(0, True)
                 End If
             Else
-                Liste.SetSelected(CType(0, Integer), True)
+                Liste.SetSelected(0, True)
             End If
         End If
 
