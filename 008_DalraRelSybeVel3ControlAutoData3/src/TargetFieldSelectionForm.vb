@@ -67,13 +67,13 @@ Public Class TargetFieldSelectionForm
 
         For Each desc As Act.Framework.MutableEntities.MutableEntityFieldDescriptor In oEntityFieldDescriptors
             ' Only writable fields whose ACTFieldType is in this set are offered.
-            If Not desc.IsReadOnly And (CBool(desc.ACTFieldType = 0) Or CBool(desc.ACTFieldType = 7) _
-             Or CBool(desc.ACTFieldType = 9) _
-             Or CBool(desc.ACTFieldType = 8) Or CBool(desc.ACTFieldType = 10) Or CBool(desc.ACTFieldType = 12) _
-             Or CBool(desc.ACTFieldType = 11) _
-             Or CBool(desc.ACTFieldType = 13) Or CBool(desc.ACTFieldType = 1) Or CBool(desc.ACTFieldType = 16) Or CBool(desc.ACTFieldType = 2) _
-             Or CBool(desc.ACTFieldType = 3) Or CBool(desc.ACTFieldType = 5) Or CBool(desc.ACTFieldType = 17) _
-             Or CBool(desc.ACTFieldType = 4) Or CBool(desc.ACTFieldType = 6)) Then
+            If Not desc.IsReadOnly And (desc.ACTFieldType = 0 Or desc.ACTFieldType = 7 _
+             Or desc.ACTFieldType = 9 _
+             Or desc.ACTFieldType = 8 Or desc.ACTFieldType = 10 Or desc.ACTFieldType = 12 _
+             Or desc.ACTFieldType = 11 _
+             Or desc.ACTFieldType = 13 Or desc.ACTFieldType = 1 Or desc.ACTFieldType = 16 Or desc.ACTFieldType = 2 _
+             Or desc.ACTFieldType = 3 Or desc.ACTFieldType = 5 Or desc.ACTFieldType = 17 _
+             Or desc.ACTFieldType = 4 Or desc.ACTFieldType = 6) Then
                 Dim bIsSelected As Boolean = False
                 If sFieldListArray Is Nothing = False Then
                     For i As Integer = 0 To sFieldListArray.Length - 1
