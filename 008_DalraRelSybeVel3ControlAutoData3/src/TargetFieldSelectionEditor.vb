@@ -20,20 +20,20 @@ Friend Class TargetFieldSelectionEditor
         ' The picker receives the current value before either dialog opens.
         frmSelect.Value = value
 
-        Dim t1 As New RegionSelectionForm
-        Dim t1result As System.Windows.Forms.DialogResult
+        Dim fRegionForm As New RegionSelectionForm
+        Dim dRegion As System.Windows.Forms.DialogResult
         Dim lText As String
         Dim lValue As Object
 
-        t1result = edSvc.ShowDialog(t1)
+        dRegion = edSvc.ShowDialog(fRegionForm)
 
-        If t1result = Windows.Forms.DialogResult.OK Then
-            If t1.optContact.Checked Then
+        If dRegion = Windows.Forms.DialogResult.OK Then
+            If fRegionForm.optContact.Checked Then
                 frmSelect.lFormularMode = enmRegion.Contact
-            ElseIf t1.optGroup.Checked Then
+            ElseIf fRegionForm.optGroup.Checked Then
                 frmSelect.lFormularMode = enmRegion.Group
 
-            ElseIf t1.optCompany.Checked Then
+            ElseIf fRegionForm.optCompany.Checked Then
                 frmSelect.lFormularMode = enmRegion.Company
             Else
                 ' If no option is checked, the old value is kept.
