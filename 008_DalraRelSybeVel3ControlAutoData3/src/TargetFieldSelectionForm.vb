@@ -202,8 +202,8 @@ Public Class TargetFieldSelectionForm
     ''' minimum width is 347; the height is unchanged.
     ''' </summary>
     Public Sub RefreshMinSize()
-        Dim si As Integer = 144
-        Dim s As New Size(SplitterLeftRight.Left + SplitterLeftRight.Width + si, Me.MinimumSize.Height)
+        Dim iPixelWidthOfText As Integer = 144
+        Dim s As New Size(SplitterLeftRight.Left + SplitterLeftRight.Width + iPixelWidthOfText, Me.MinimumSize.Height)
         Me.MinimumSize = s
     End Sub
 
