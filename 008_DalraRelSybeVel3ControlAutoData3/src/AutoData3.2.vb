@@ -180,7 +180,6 @@ Imports Act.Framework.MutableEntities
                 Return Nothing
             End If
 
-            Dim oResult As String = String.Empty
             ' Placeholders are filled before compiling, so record field values become part of the
             ' script source text. If filling fails, nothing is compiled.
             Dim sSourceConverted As String = m_oAutoData.FillACTFieldPlaceHolders(sSource)
@@ -224,8 +223,7 @@ Imports Act.Framework.MutableEntities
                 m_Error = True
                 Return Nothing
             End If
-            oResult = sResult
-            Return oResult
+            Return sResult
         Catch ex As Exception
             SetError(ex, ResAutoData.msgErrorOccoured)
             Return String.Empty
