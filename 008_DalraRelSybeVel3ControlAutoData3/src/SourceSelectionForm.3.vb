@@ -321,8 +321,6 @@ Partial Public Class SourceSelectionForm
     Public Function calcSource(ByVal sSource As String, ByVal lFormularMode As enmRegion) As String
         If sSource = "" Then Exit Function
 
-        Dim sReturn As String = ""
-
         Dim sCode As String = Me.finishCode(sSource, lFormularMode)
 
         Dim AutoData As New AutoData3
@@ -342,8 +340,7 @@ Partial Public Class SourceSelectionForm
             MsgBox(oEngine.ErrorMessage)
             Exit Function
         Else
-            sReturn = result
-            Return sReturn
+            Return result
         End If
     End Function
 
@@ -426,8 +423,7 @@ Partial Public Class SourceSelectionForm
         ' depends on which contact, group or company is open.
         Dim oVal As Object = Field.GetValue(oEntity)
 
-        Dim sRet As String = Me.convertFieldValue(Field, oVal, bCultureEnUS)
-        Return sRet
+        Return Me.convertFieldValue(Field, oVal, bCultureEnUS)
     End Function
 
     ''' <summary>
