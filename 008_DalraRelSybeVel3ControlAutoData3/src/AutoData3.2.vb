@@ -804,7 +804,7 @@ Imports Act.Framework.MutableEntities
 
             m_Error = False
             Try
-                Dim oResult As Integer = displayOutput(oOutput, _
+                displayOutput(oOutput, _
                                                         m_oActRegion, _
                                                         m_sTargetFields, _
                                                         m_bOverwriteAlways, _
