@@ -86,7 +86,7 @@
         m_bOverwriteAlways = True
         m_bCopyToClipboard = False
         m_bShowMsgBox = False
-        m_PositionMode = 1
+        m_PositionMode = enmPositionMode.UntenNachRechts
         m_AutoDataFormSize = New Drawing.Size(160, 270)
         ' SourceComment and MsgText are format strings; {0} is replaced with the source value or
         ' the output.

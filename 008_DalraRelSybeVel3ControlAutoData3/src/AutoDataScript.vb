@@ -729,7 +729,7 @@ Public Class AutoDataScript
 
                 ' PositionMode 0 or 9 and above centres the dialog on its parent. Values 1 to 8 go
                 ' through positionControl.
-                If oAutoData3.PositionMode = 0 Or oAutoData3.PositionMode >= 9 Then
+                If oAutoData3.PositionMode = AutoData3.enmPositionMode.CenterParent Or oAutoData3.PositionMode >= 9 Then
                     oForm.StartPosition = Windows.Forms.FormStartPosition.CenterParent
                 Else
                     oForm.StartPosition = Windows.Forms.FormStartPosition.Manual
@@ -1016,7 +1016,7 @@ Public Class AutoDataScript
             ' Example: a form 300 wide gives a column 276 wide.
             oForm.lvListe.Columns(0).Width = oForm.Width - 4 - 20
 
-            If oAutoData3.PositionMode = 0 Or oAutoData3.PositionMode >= 9 Then
+            If oAutoData3.PositionMode = AutoData3.enmPositionMode.CenterParent Or oAutoData3.PositionMode >= 9 Then
                 oForm.StartPosition = Windows.Forms.FormStartPosition.CenterParent
             Else
                 oForm.StartPosition = Windows.Forms.FormStartPosition.Manual
