@@ -21,7 +21,7 @@ Imports Act.Framework.MutableEntities
                                     ByVal sField As String) As MutableEntityFieldDescriptor
         Try
 
-            If CObj(m_ACTApp) IsNot Nothing AndAlso Not String.IsNullOrEmpty(sField) Then
+            If m_ACTApp IsNot Nothing AndAlso Not String.IsNullOrEmpty(sField) Then
                 Select Case lRegion
                     Case ActGlobal.ActRegion.Contact : Return m_ACTApp.ActFramework.Contacts.GetContactFieldDescriptor(sField, True)
                     Case ActGlobal.ActRegion.Group : Return m_ACTApp.ActFramework.Groups.GetGroupFieldDescriptor(sField, True)
