@@ -109,7 +109,7 @@ Public Class AutoDataDesigner
 
             If form.ShowDialog() = DialogResult.OK Then
                 Dim pm As New PrefManagerXML
-                Dim xiAutoDatas As XmlItem = pm.buildXmlItemAutoData(CType(Me, ControlDesigner), Nothing)
+                Dim xiAutoDatas As XmlItem = pm.buildXmlItemAutoData(Me, Nothing)
                 pm.writeXML(form.FileName, xiAutoDatas)
             End If
 
