@@ -89,7 +89,7 @@ Partial Public Class ActPlusClass
     ''' </summary>
     Public Sub TabActivities_LinkToSelectedOpportunity_Popup(ByVal ctxMenuItem As ActContextMenuItem, ByVal ctxSelectedOpportunity As ActContextMenuItem)
         Try
-            If CBool(ctxMenuItem.MenuItem Is Nothing) Then Exit Sub
+            If ctxMenuItem.MenuItem Is Nothing Then Exit Sub
 
             Dim bEnable As Boolean = False
             Dim OpportunityNameOfSelectedOpportunity As String = Nothing
@@ -284,7 +284,7 @@ Partial Public Class ActPlusClass
     ''' </summary>
     Public Sub TabHistory_LinkToCompanyOfContact_Popup(ByVal ctxMenuItem As ActContextMenuItem)
         Try
-            If CBool(ctxMenuItem.MenuItem Is Nothing) Then Exit Sub
+            If ctxMenuItem.MenuItem Is Nothing Then Exit Sub
 
             Dim bEnable As Boolean = False
             Dim strCompanyName As String = Nothing
@@ -379,7 +379,7 @@ Partial Public Class ActPlusClass
     ''' </summary>
     Public Sub TabNotes_LinkToCompanyOfContact_Popup(ByVal ctxMenuItem As ActContextMenuItem)
         Try
-            If CBool(ctxMenuItem.MenuItem Is Nothing) Then Exit Sub
+            If ctxMenuItem.MenuItem Is Nothing Then Exit Sub
 
             Dim bEnable As Boolean = False
             Dim strCompanyName As String = Nothing
@@ -465,7 +465,7 @@ Partial Public Class ActPlusClass
     ''' </summary>
     Public Sub TabOpportunity_LinkToCompanyOfContact_Popup(ByVal ctxMenuItem As ActContextMenuItem)
         Try
-            If CBool(ctxMenuItem.MenuItem Is Nothing) Then Exit Sub
+            If ctxMenuItem.MenuItem Is Nothing Then Exit Sub
 
             Dim bEnable As Boolean = False
             Dim strCompanyName As String = Nothing
@@ -542,7 +542,7 @@ Partial Public Class ActPlusClass
     ''' </summary>
     Public Sub TabActivities_LinkToCompanyOfContact_Popup(ByVal ctxMenuItem As ActContextMenuItem)
         Try
-            If CBool(ctxMenuItem.MenuItem Is Nothing) Then Exit Sub
+            If ctxMenuItem.MenuItem Is Nothing Then Exit Sub
 
             Dim bEnable As Boolean = False
             Dim strCompanyName As String = Nothing
