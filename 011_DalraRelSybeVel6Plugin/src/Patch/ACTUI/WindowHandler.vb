@@ -404,7 +404,7 @@ Namespace Patch.ACTUI
                                             SMTO_ABORTIFHUNG,
                                             timeoutMs,
                                             hwnd)
-                Return CBool(result <> IntPtr.Zero)
+                Return result <> IntPtr.Zero
             End Function
 
 
