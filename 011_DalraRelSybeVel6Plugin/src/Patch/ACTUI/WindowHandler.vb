@@ -314,7 +314,7 @@ Namespace Patch.ACTUI
 
                     ' At most 1000 windows are examined. When the cap is reached the loop ends and
                     ' the function returns IntPtr.Zero.
-                    Const SafteyCount As Int32 = 1000
+                    Const SafetyCount As Int32 = 1000
 
                     '***********************************************************************************************
                     'GetWindow Command Parameter
@@ -332,7 +332,7 @@ Namespace Patch.ACTUI
                             Return IntPtr.Zero
                         End If
                         count = count + 1
-                        If count > SafteyCount Then Exit Do
+                        If count > SafetyCount Then Exit Do
 
                         Dim MessageLength As Integer
                         Dim WindowText As String
