@@ -540,15 +540,15 @@ Namespace Patch.ACTUI
                         ' value.
                         Do While hwnd <> IntPtr.Zero
 
-                            Dim sText As IntPtr
+                            Dim WinChildOfThisChild As IntPtr
 
                             Dim hwnd2 As IntPtr
                             hwnd2 = GetWindow(hwnd, enmGetWindowCommand.GW_CHILD)
                             If Not hwnd2 = IntPtr.Zero Then
-                                sText = andWindowNameBeginsWith(hwnd, v_WindowName)
+                                WinChildOfThisChild = andWindowNameBeginsWith(hwnd, v_WindowName)
 
-                                If Not sText = IntPtr.Zero Then
-                                    Return sText
+                                If Not WinChildOfThisChild = IntPtr.Zero Then
+                                    Return WinChildOfThisChild
                                 End If
                             End If
 
