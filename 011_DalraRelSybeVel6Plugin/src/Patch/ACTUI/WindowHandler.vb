@@ -542,9 +542,9 @@ Namespace Patch.ACTUI
 
                             Dim WinChildOfThisChild As IntPtr
 
-                            Dim hwnd2 As IntPtr
-                            hwnd2 = GetWindow(hwnd, enmGetWindowCommand.GW_CHILD)
-                            If Not hwnd2 = IntPtr.Zero Then
+                            Dim hFirstChild As IntPtr
+                            hFirstChild = GetWindow(hwnd, enmGetWindowCommand.GW_CHILD)
+                            If Not hFirstChild = IntPtr.Zero Then
                                 WinChildOfThisChild = andWindowNameBeginsWith(hwnd, v_WindowName)
 
                                 If Not WinChildOfThisChild = IntPtr.Zero Then
@@ -621,10 +621,10 @@ Namespace Patch.ACTUI
                         hwnd = GetWindow(WindowHandler.ParentHandle, enmGetWindowCommand.GW_CHILD)
                         Do While hwnd <> IntPtr.Zero
 
-                            Dim hwnd2 As IntPtr
-                            hwnd2 = GetWindow(hwnd, enmGetWindowCommand.GW_CHILD)
+                            Dim hFirstChild As IntPtr
+                            hFirstChild = GetWindow(hwnd, enmGetWindowCommand.GW_CHILD)
 
-                            If Not hwnd2 = IntPtr.Zero Then
+                            If Not hFirstChild = IntPtr.Zero Then
 
                                 WinChildOfThisChild = WindowBeginsWithAndClassName(hwnd, v_ClassName, v_WindowName)
 
