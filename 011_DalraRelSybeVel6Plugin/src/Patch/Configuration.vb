@@ -39,7 +39,7 @@ Public Class Configuration
     ''' </summary>
     Public Shared Function GetPath() As String
         ' Erstellen des vollständigen Pfades zur Konfigurationsdatei
-        Return "" & Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\DalraRel\SybeVel\Patch.Configuration.xml"
+        Return Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\DalraRel\SybeVel\Patch.Configuration.xml"
     End Function
 
 
