@@ -126,15 +126,13 @@ Public Class Configuration
     Public Shared Function Load(ByVal sPath As String) As Configuration
         Dim sr As System.IO.StreamReader = Nothing
         Dim serializer As Xml.Serialization.XmlSerializer
-        Dim c As Configuration
 
         Try
             ' With no file, or after any read error, defaults from New are returned.
             If System.IO.File.Exists(sPath) = False Then Return New Configuration
             serializer = New Xml.Serialization.XmlSerializer(GetType(Configuration))
             sr = New System.IO.StreamReader(sPath)
-            c = CType(serializer.Deserialize(sr), Configuration)
-            Return c
+            Return CType(serializer.Deserialize(sr), Configuration)
         Catch ex As Exception
             MsgBox(String.Format("Es konnte nicht die Konfiguration '{0}' geladen werden.", sPath) & vbCrLf & ex.Message, MsgBoxStyle.Information)
             Return New Configuration
