@@ -308,14 +308,13 @@ Namespace ActRemote
 
 		Public Function GetRemotingURL() As String
 			Dim pluginKey As String = "SOFTWARE\DalraRel\ACTRemote"
-			Dim sValue As String = sRegValueRemotingURL
 
 			Dim regSubKey As Microsoft.Win32.RegistryKey = Registry.CurrentUser.OpenSubKey(pluginKey)
 
 			If regSubKey Is Nothing Then
 				Return String.Empty
 			Else
-				Return CType(regSubKey.GetValue(sValue, String.Empty), String)
+				Return CType(regSubKey.GetValue(sRegValueRemotingURL, String.Empty), String)
 			End If
 
 		End Function
