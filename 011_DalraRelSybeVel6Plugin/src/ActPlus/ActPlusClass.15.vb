@@ -73,7 +73,7 @@ Namespace ActPlus
                 If ctxMenuItem.MenuItem Is Nothing Then
                     Return
                 End If
-                Dim eEnabled As Boolean = False
+                Dim bEnabled As Boolean = False
                 Dim iNum As Integer = 0
                 Dim oTaskV As TaskView = _
                     TryCast(ActGlobal.getCurrentViewControl(Me.oActApp), TaskView)
@@ -85,7 +85,7 @@ Namespace ActPlus
                                 If Not activities(0).ActivityContacts Is Nothing Then
                                     iNum = activities(0).ActivityContacts.Count
                                     If iNum > 0 Then
-                                        eEnabled = True
+                                        bEnabled = True
                                     End If
                                 End If
                             End If
@@ -97,7 +97,7 @@ Namespace ActPlus
                 ' selection. For example, 3 linked contacts gives that count in the label and an
                 ' enabled entry, and no selection gives 0 and a disabled entry.
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoContactWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
@@ -162,7 +162,7 @@ Namespace ActPlus
                 If ctxMenuItem.MenuItem Is Nothing Then
                     Return
                 End If
-                Dim eEnabled As Boolean = False
+                Dim bEnabled As Boolean = False
                 Dim iNum As Integer = 0
                 Dim oTaskV As TaskView = _
                     TryCast(ActGlobal.getCurrentViewControl(Me.oActApp), TaskView)
@@ -177,7 +177,7 @@ Namespace ActPlus
                                 If Not oList Is Nothing Then
                                     iNum = oList.Count
                                     If iNum > 0 Then
-                                        eEnabled = True
+                                        bEnabled = True
                                     End If
                                 End If
                             End If
@@ -185,7 +185,7 @@ Namespace ActPlus
                     End If
                 End If
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoGroupWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
@@ -234,7 +234,7 @@ Namespace ActPlus
                 If ctxMenuItem.MenuItem Is Nothing Then
                     Return
                 End If
-                Dim eEnabled As Boolean = False
+                Dim bEnabled As Boolean = False
                 Dim iNum As Integer = 0
                 Dim oTaskV As TaskView = _
                     TryCast(ActGlobal.getCurrentViewControl(Me.oActApp), TaskView)
@@ -247,7 +247,7 @@ Namespace ActPlus
                                 If Not oList Is Nothing Then
                                     iNum = oList.Count
                                     If iNum > 0 Then
-                                        eEnabled = True
+                                        bEnabled = True
                                     End If
                                 End If
                             End If
@@ -255,7 +255,7 @@ Namespace ActPlus
                     End If
                 End If
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoCompanyWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
@@ -306,7 +306,7 @@ Namespace ActPlus
                 If ctxMenuItem.MenuItem Is Nothing Then
                     Return
                 End If
-                Dim eEnabled As Boolean = False
+                Dim bEnabled As Boolean = False
                 Dim iNum As Integer = 0
                 Dim oTaskV As TaskView = _
                     TryCast(ActGlobal.getCurrentViewControl(Me.oActApp), TaskView)
@@ -319,7 +319,7 @@ Namespace ActPlus
                                 If Not oList Is Nothing Then
                                     iNum = oList.Count
                                     If iNum > 0 Then
-                                        eEnabled = True
+                                        bEnabled = True
                                     End If
                                 End If
                             End If
@@ -327,7 +327,7 @@ Namespace ActPlus
                     End If
                 End If
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoOpportunityWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
@@ -374,7 +374,7 @@ Namespace ActPlus
         Public Sub Calendar_GotoContact_Popup( _
            ByVal ctxMenuItem As ActContextMenuItem)
 
-            Dim eEnabled As Boolean = False
+            Dim bEnabled As Boolean = False
             Dim iNum As Integer = 0
             Dim activities() As Act.Framework.Activities.Activity = Nothing
 
@@ -422,7 +422,7 @@ Namespace ActPlus
                                 If activities(0).ActivityContacts Is Nothing = False Then
                                     iNum = activities(0).ActivityContacts.Count
                                     If iNum > 0 Then
-                                        eEnabled = True
+                                        bEnabled = True
                                     End If
                                 End If
                             End If
@@ -431,7 +431,7 @@ Namespace ActPlus
 
                 End If
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoContactWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
@@ -503,7 +503,7 @@ Namespace ActPlus
         ''' </summary>
         Public Sub Calendar_GotoGroup_Popup( _
                     ByVal ctxMenuItem As ActContextMenuItem)
-            Dim eEnabled As Boolean = False
+            Dim bEnabled As Boolean = False
             Dim iNum As Integer = 0
             Dim activities() As Act.Framework.Activities.Activity = Nothing
             Try
@@ -535,7 +535,7 @@ Namespace ActPlus
                                 If Not oList Is Nothing Then
                                     iNum = oList.Count
                                     If iNum > 0 Then
-                                        eEnabled = True
+                                        bEnabled = True
                                     End If
                                 End If
                             End If
@@ -543,7 +543,7 @@ Namespace ActPlus
                     End If
                 End If
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoGroupWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
@@ -605,7 +605,7 @@ Namespace ActPlus
         ''' </summary>
         Public Sub Calendar_GotoCompany_Popup( _
             ByVal ctxMenuItem As ActContextMenuItem)
-            Dim eEnabled As Boolean = False
+            Dim bEnabled As Boolean = False
             Dim iNum As Integer = 0
             Dim activities() As Act.Framework.Activities.Activity = Nothing
             Try
@@ -638,7 +638,7 @@ Namespace ActPlus
                                 If Not oList Is Nothing Then
                                     iNum = oList.Count
                                     If iNum > 0 Then
-                                        eEnabled = True
+                                        bEnabled = True
                                     End If
                                 End If
                             End If
@@ -646,7 +646,7 @@ Namespace ActPlus
                     End If
                 End If
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoCompanyWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
@@ -706,7 +706,7 @@ Namespace ActPlus
         ''' </summary>
         Public Sub Calendar_GotoOpportunity_Popup( _
             ByVal ctxMenuItem As ActContextMenuItem)
-            Dim eEnabled As Boolean = False
+            Dim bEnabled As Boolean = False
             Dim iNum As Integer = 0
             Dim activities() As Act.Framework.Activities.Activity = Nothing
             Try
@@ -737,7 +737,7 @@ Namespace ActPlus
                                 If Not oList Is Nothing Then
                                     iNum = oList.Count
                                     If iNum > 0 Then
-                                        eEnabled = True
+                                        bEnabled = True
                                     End If
                                 End If
                             End If
@@ -745,7 +745,7 @@ Namespace ActPlus
                     End If
                 End If
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoOpportunityWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
@@ -809,7 +809,7 @@ Namespace ActPlus
                     Return
                 End If
 
-                Dim eEnabled As Boolean = False
+                Dim bEnabled As Boolean = False
                 Dim iNum As Integer = 0
                 ' Without a history control the entry keeps the count 0 and is disabled.
                 If Not ctxMenuItem.HistoryStriker Is Nothing Then
@@ -820,13 +820,13 @@ Namespace ActPlus
                         If Not ctxMenuItem.HistoryStriker.SelectedHistories(0).ContactList Is Nothing Then
                             iNum = ctxMenuItem.HistoryStriker.SelectedHistories(0).ContactList.Count
                             If iNum > 0 Then
-                                eEnabled = True
+                                bEnabled = True
                             End If
                         End If
                     End If
                 End If
                 ctxMenuItem.MenuItem.Text = String.Format(ResACTPlus.GotoContactWithNum, iNum)
-                ctxMenuItem.MenuItem.Enabled = eEnabled
+                ctxMenuItem.MenuItem.Enabled = bEnabled
 
             Catch ex As Exception
                 MSGlobal.ErrorMsgBox(ex)
