@@ -52,19 +52,19 @@ Partial Public Class ActPlusClass
                             objStatusForm.lblInfo2.Text = String.Empty
                             objStatusForm.picIcon.Image = ResACTPlus.Logo32_ACTPlus
 
-                            Dim aacList As New ActOpportunityList(oActApp)
+                            Dim opportunityList As New ActOpportunityList(oActApp)
                             ' The note's current opportunities are loaded before the new one is
                             ' added, because the whole list is then assigned back to the note.
                             ' Assigning a list holding only the new opportunity would drop every
                             ' link the note already had.
-                            aacList.loadByOpportunityList(ctxMenuItem.NotesStriker.SelectedNotes(0).OpportunityList)
+                            opportunityList.loadByOpportunityList(ctxMenuItem.NotesStriker.SelectedNotes(0).OpportunityList)
                             ' The status form's labels are set before it is passed to
                             ' addOpportunity.
-                            aacList.addOpportunity(objStatusForm, ctxSelectedOpportunity.OpportunityStriker.SelectedOpportunities(0))
+                            opportunityList.addOpportunity(objStatusForm, ctxSelectedOpportunity.OpportunityStriker.SelectedOpportunities(0))
 
                             'store
                             '
-                            ctxMenuItem.NotesStriker.SelectedNotes(0).OpportunityList = aacList.List
+                            ctxMenuItem.NotesStriker.SelectedNotes(0).OpportunityList = opportunityList.List
                             ' Assigning OpportunityList only changes the note in memory. The link
                             ' is saved only when Update runs, so it must stay after the
                             ' assignment.
@@ -161,16 +161,16 @@ Partial Public Class ActPlusClass
                                 objStatusForm.lblInfo2.Text = String.Empty
                                 objStatusForm.picIcon.Image = ResACTPlus.Logo32_ACTPlus
 
-                                Dim aacList As New ActOpportunityList(oActApp)
+                                Dim opportunityList As New ActOpportunityList(oActApp)
                                 ' The activity's existing opportunities are loaded first so that
                                 ' SetOpportunities receives the old links plus the new one, not
                                 ' the new one alone.
-                                aacList.loadByOpportunityList(arrSelectedActivities(0).GetOpportunities)
-                                aacList.addOpportunity(objStatusForm, ctxSelectedOpportunity.OpportunityStriker.SelectedOpportunities(0))
+                                opportunityList.loadByOpportunityList(arrSelectedActivities(0).GetOpportunities)
+                                opportunityList.addOpportunity(objStatusForm, ctxSelectedOpportunity.OpportunityStriker.SelectedOpportunities(0))
 
                                 'store
                                 '
-                                arrSelectedActivities(0).SetOpportunities(aacList.List)
+                                arrSelectedActivities(0).SetOpportunities(opportunityList.List)
                                 ' SetOpportunities alone does not save. Update must follow it for
                                 ' the link to be stored.
                                 arrSelectedActivities(0).Update()
@@ -352,16 +352,16 @@ Partial Public Class ActPlusClass
                             objStatusForm.lblInfo2.Text = String.Empty
                             objStatusForm.picIcon.Image = ResACTPlus.Logo32_ACTPlus
 
-                            Dim aacList As New ActCompanyList(oActApp)
+                            Dim opportunityList As New ActCompanyList(oActApp)
                             ' The existing company links are loaded before adding, because
-                            ' CompanyList is replaced by aacList.List as a whole below.
-                            aacList.loadByCompanyList(ctxMenuItem.HistoryStriker.SelectedHistories(0).CompanyList)
+                            ' CompanyList is replaced by opportunityList.List as a whole below.
+                            opportunityList.loadByCompanyList(ctxMenuItem.HistoryStriker.SelectedHistories(0).CompanyList)
                             ' The status form's labels are set before it is passed to addCompany.
-                            aacList.addCompany(objStatusForm, objCompany)
+                            opportunityList.addCompany(objStatusForm, objCompany)
 
                             'store
                             '
-                            ctxMenuItem.HistoryStriker.SelectedHistories(0).CompanyList = aacList.List
+                            ctxMenuItem.HistoryStriker.SelectedHistories(0).CompanyList = opportunityList.List
                             ' The history keeps the new company list only after Update; the
                             ' assignment above changes it in memory only.
                             ctxMenuItem.HistoryStriker.SelectedHistories(0).Update()
@@ -440,13 +440,13 @@ Partial Public Class ActPlusClass
                             objStatusForm.lblInfo2.Text = String.Empty
                             objStatusForm.picIcon.Image = ResACTPlus.Logo32_ACTPlus
 
-                            Dim aacList As New ActCompanyList(oActApp)
-                            aacList.loadByCompanyList(ctxMenuItem.NotesStriker.SelectedNotes(0).CompanyList)
-                            aacList.addCompany(objStatusForm, objCompany)
+                            Dim opportunityList As New ActCompanyList(oActApp)
+                            opportunityList.loadByCompanyList(ctxMenuItem.NotesStriker.SelectedNotes(0).CompanyList)
+                            opportunityList.addCompany(objStatusForm, objCompany)
 
                             'store
                             '
-                            ctxMenuItem.NotesStriker.SelectedNotes(0).CompanyList = aacList.List
+                            ctxMenuItem.NotesStriker.SelectedNotes(0).CompanyList = opportunityList.List
                             ' Update saves the note with the merged company list; without it the
                             ' assignment above is not stored.
                             ctxMenuItem.NotesStriker.SelectedNotes(0).Update()
