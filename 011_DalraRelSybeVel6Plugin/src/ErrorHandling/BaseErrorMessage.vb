@@ -22,9 +22,7 @@ Public Class BaseErrorMessage
     <System.ComponentModel.Browsable(False)> _
     Public ReadOnly Property [ErrorMessage]() As String
         Get
-            Dim ret As String = m_sErrorMessage
-
-            Return ret
+            Return m_sErrorMessage
         End Get
     End Property
 
@@ -33,7 +31,7 @@ Public Class BaseErrorMessage
         Get
             ' Each SetError call always appends the source line, so this becomes True even after
             ' SetError with an empty message.
-            Return CBool(m_sErrorMessage.Length <> 0)
+            Return m_sErrorMessage.Length <> 0
         End Get
     End Property
 
