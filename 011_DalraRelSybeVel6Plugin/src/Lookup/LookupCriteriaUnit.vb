@@ -25,46 +25,46 @@ Namespace Lookup
 
         Public Property Parent() As LookupCriteriaUnit
             Get
-                Return CType(_Parent, LookupCriteriaUnit)
+                Return _Parent
             End Get
             Set(ByVal Value As LookupCriteriaUnit)
-                _Parent = CType(Value, LookupCriteriaUnit)
+                _Parent = Value
             End Set
         End Property
 
         Public Property bIsItemArray() As Boolean
             Get
-                Return CType(_bIsItemArray, Boolean)
+                Return _bIsItemArray
             End Get
             Set(ByVal Value As Boolean)
-                _bIsItemArray = CType(Value, Boolean)
+                _bIsItemArray = Value
             End Set
         End Property
 
         Public Property ItemArray() As LookupCriteriaItem()
             Get
-                Return CType(_ItemArray, LookupCriteriaItem())
+                Return _ItemArray
             End Get
             Set(ByVal Value As LookupCriteriaItem())
-                _ItemArray = CType(Value, LookupCriteriaItem())
+                _ItemArray = Value
             End Set
         End Property
 
         Public Property UnitArray() As LookupCriteriaUnit()
             Get
-                Return CType(_UnitArray, LookupCriteriaUnit())
+                Return _UnitArray
             End Get
             Set(ByVal Value As LookupCriteriaUnit())
-                _UnitArray = CType(Value, LookupCriteriaUnit())
+                _UnitArray = Value
             End Set
         End Property
 
         Public Property LogicalOperator() As LogicalOperator
             Get
-                Return CType(_LogicalOperator, LogicalOperator)
+                Return _LogicalOperator
             End Get
             Set(ByVal Value As LogicalOperator)
-                _LogicalOperator = CType(Value, LogicalOperator)
+                _LogicalOperator = Value
             End Set
         End Property
 
@@ -130,7 +130,7 @@ Namespace Lookup
         Public Sub New(ByRef NewParent As LookupCriteriaUnit, ByVal NewActRegion As ActGlobal.ActRegion)
             Try
 
-                _Parent = CType(NewParent, LookupCriteriaUnit)
+                _Parent = NewParent
                 oActRegion = NewActRegion
 
             Catch SysEx As System.Exception
@@ -142,9 +142,9 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _ItemArray = CType(NewItemArray, LookupCriteriaItem())
+                _ItemArray = NewItemArray
                 _UnitArray = Nothing
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
+                _LogicalOperator = NewLogicalOperator
                 oActRegion = NewActRegion
 
             Catch SysEx As System.Exception
@@ -156,10 +156,10 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _ItemArray = CType(NewItemArray, LookupCriteriaItem())
+                _ItemArray = NewItemArray
                 _UnitArray = Nothing
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
-                _Parent = CType(NewParent, LookupCriteriaUnit)
+                _LogicalOperator = NewLogicalOperator
+                _Parent = NewParent
                 oActRegion = NewActRegion
 
             Catch SysEx As System.Exception
@@ -172,8 +172,8 @@ Namespace Lookup
 
                 _bIsItemArray = False
                 _ItemArray = Nothing
-                _UnitArray = CType(NewUnitArray, LookupCriteriaUnit())
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
+                _UnitArray = NewUnitArray
+                _LogicalOperator = NewLogicalOperator
                 oActRegion = NewActRegion
 
             Catch SysEx As System.Exception
@@ -186,9 +186,9 @@ Namespace Lookup
 
                 _bIsItemArray = False
                 _ItemArray = Nothing
-                _UnitArray = CType(NewUnitArray, LookupCriteriaUnit())
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
-                _Parent = CType(NewParent, LookupCriteriaUnit)
+                _UnitArray = NewUnitArray
+                _LogicalOperator = NewLogicalOperator
+                _Parent = NewParent
                 oActRegion = NewActRegion
 
             Catch SysEx As System.Exception
@@ -204,7 +204,7 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _LogicalOperator = CType(Act.Framework.Lookups.LogicalOperator.And, LogicalOperator)
+                _LogicalOperator = Act.Framework.Lookups.LogicalOperator.And
                 ReDim _ItemArray(0)
                 _ItemArray(0) = New LookupCriteriaItem(Field, LookupOperator, SearchString)
                 oActRegion = Field.ActRegion
@@ -218,7 +218,7 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
+                _LogicalOperator = NewLogicalOperator
 
                 ' IsEmpty and IsNotEmpty take no value, so exactly one item with a Nothing value
                 ' is built. The search strings are never read on that path.
@@ -243,8 +243,8 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
-                _Parent = CType(NewParent, LookupCriteriaUnit)
+                _LogicalOperator = NewLogicalOperator
+                _Parent = NewParent
 
                 ' IsEmpty and IsNotEmpty take no value, so exactly one item with a Nothing value
                 ' is built. The search strings are never read on that path.
@@ -269,7 +269,7 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
+                _LogicalOperator = NewLogicalOperator
 
                 ' A Nothing or empty field array ends the constructor early. The item array then
                 ' stays Nothing and the region is not set.
@@ -291,8 +291,8 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
-                _Parent = CType(NewParent, LookupCriteriaUnit)
+                _LogicalOperator = NewLogicalOperator
+                _Parent = NewParent
 
                 If FieldArray Is Nothing Then Exit Sub
                 If FieldArray.Length <= 0 Then Exit Sub
@@ -311,7 +311,7 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
+                _LogicalOperator = NewLogicalOperator
 
                 ' A Nothing or empty field array ends the constructor early. The item array then
                 ' stays Nothing and the region is not set.
@@ -338,8 +338,8 @@ Namespace Lookup
             Try
 
                 _bIsItemArray = True
-                _LogicalOperator = CType(NewLogicalOperator, LogicalOperator)
-                _Parent = CType(NewParent, LookupCriteriaUnit)
+                _LogicalOperator = NewLogicalOperator
+                _Parent = NewParent
 
                 If FieldArray Is Nothing Then Exit Sub
                 If FieldArray.Length <= 0 Then Exit Sub
