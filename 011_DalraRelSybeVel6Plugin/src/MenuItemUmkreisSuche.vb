@@ -738,7 +738,7 @@ Public Class MenuItemUmkreisSuche
         Try
             ' The configured region and the two field names go in as stored. Both field names
             ' default to an empty string until preferences set them.
-            Me.oUmkreisSuche.runUmkreisSuche(CType(Me._ActRegion, ActGlobal.ActRegion), Me._sFieldPLZ, Me._sFieldLand)
+            Me.oUmkreisSuche.runUmkreisSuche(Me._ActRegion, Me._sFieldPLZ, Me._sFieldLand)
 
             ' Errors from runUmkreisSuche are reported through HasAnError and not as
             ' exceptions, so both this check and the Catch below are needed.

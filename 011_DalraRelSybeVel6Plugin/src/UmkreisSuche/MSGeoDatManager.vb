@@ -67,7 +67,7 @@ Public Class MSGeoDatManager
             m_sSQL = String.Format( _
                 ResMSGeoDat.ConstMaskSQLQueryGetCoordinates, _
                 ZIP.Replace("'", "''"), _
-                CType(CountryCode, Integer))
+                CountryCode)
             If Not TryGetDataReader(m_sSQL, oReader) Then GoTo CleanUp
             Dim iRecordCount As Integer
             Try
