@@ -681,33 +681,33 @@ Namespace UmkreisSuche
                                                      ByRef dMaxLongitudeD As Double) As Boolean
             ' Radius in metres. It matches the distance, which is multiplied by 1000 below, so the
             ' dialog value is taken as kilometres.
-            Dim Bradius As Double = 6378137
+            Dim dEarthRadius As Double = 6378137
             Dim maxLat As Double
             Dim minLat As Double
             Dim tmpMinLon As Double
             Dim tmpMaxLon As Double
-            Dim InRed As Double
-            Dim InBreitenradiant As Double
+            Dim dStartLatitudeR As Double
+            Dim dStartLongitudeR As Double
 
             TryCalculateAreaCoordinates = False
 
             Try
-                ' InBreitenradiant holds the start longitude in radians and InRed the start
+                ' dStartLongitudeR holds the start longitude in radians and dStartLatitudeR the start
                 ' latitude in radians. The formulas below depend on that pairing.
-                InBreitenradiant = dStartLongitudeD * Math.PI / 180
+                dStartLongitudeR = dStartLongitudeD * Math.PI / 180
 
-                InRed = dStartLatitudeD * Math.PI / 180
+                dStartLatitudeR = dStartLatitudeD * Math.PI / 180
 
                 dDistance = dDistance * 1000
 
                 ' A degree of longitude shrinks with the cosine of the latitude, so the longitude
                 ' span widens toward the poles. Near ±90° the cosine approaches zero and the span
                 ' grows without bound.
-                tmpMinLon = InBreitenradiant - dDistance / (Bradius * Math.Cos(InRed))
-                tmpMaxLon = InBreitenradiant + dDistance / (Bradius * Math.Cos(InRed))
+                tmpMinLon = dStartLongitudeR - dDistance / (dEarthRadius * Math.Cos(dStartLatitudeR))
+                tmpMaxLon = dStartLongitudeR + dDistance / (dEarthRadius * Math.Cos(dStartLatitudeR))
 
-                minLat = InRed - dDistance / Bradius
-                maxLat = InRed + dDistance / Bradius
+                minLat = dStartLatitudeR - dDistance / dEarthRadius
+                maxLat = dStartLatitudeR + dDistance / dEarthRadius
 
                 ' The inputs were treated as degrees, so the results are converted back to
                 ' degrees.
