@@ -19,7 +19,7 @@ Partial Public Class SyntaxHighlighter
             If c = "'"c Then
                 Dim lEnd As Integer = sText.IndexOf(vbLf, i)
                 If lEnd < 0 Then lEnd = sText.Length
-                rtf.Append("\cf2 " & ParseRtf2(sText.Substring(i, lEnd - i)) & "\cf0 ")
+                rtf.Append("\cf2 " & ParseRtfLines(sText.Substring(i, lEnd - i)) & "\cf0 ")
                 i = lEnd
             ElseIf c = """"c Then
                 Dim lEnd As Integer = sText.IndexOf(""""c, i + 1)
@@ -44,7 +44,7 @@ Partial Public Class SyntaxHighlighter
                 While lEnd < sText.Length AndAlso Not (Char.IsLetter(sText(lEnd)) OrElse sText(lEnd) = "_"c OrElse sText(lEnd) = "'"c OrElse sText(lEnd) = """"c)
                     lEnd += 1
                 End While
-                rtf.Append(ParseRtf2(sText.Substring(i, lEnd - i)))
+                rtf.Append(ParseRtfLines(sText.Substring(i, lEnd - i)))
                 i = lEnd
             End If
         End While
@@ -64,7 +64,7 @@ Partial Public Class SyntaxHighlighter
         While iField >= 0
             Dim iClose As Integer = sText.IndexOf("}", iField)
             If iClose < 0 Then Exit While
-            rtf.Append(ParseRtf2(sText.Substring(iStart, iField - iStart)))
+            rtf.Append(ParseRtfLines(sText.Substring(iStart, iField - iStart)))
             Dim sBlock As String = sText.Substring(iField, iClose - iField + 1)
             If checkFieldName(sBlock.Substring(2, sBlock.Length - 3), oRegion, If(fields, New List(Of String))) Then
                 rtf.Append("\highlight8 \cf0 " & ParseRtf(sBlock) & "\highlight0 \cf0 ")
@@ -74,7 +74,7 @@ Partial Public Class SyntaxHighlighter
             iStart = iClose + 1
             iField = sText.IndexOf("{!", iStart)
         End While
-        rtf.Append(ParseRtf2(sText.Substring(iStart)) & "}")
+        rtf.Append(ParseRtfLines(sText.Substring(iStart)) & "}")
         SetRtf(rtb, rtf.ToString())
     End Sub
 

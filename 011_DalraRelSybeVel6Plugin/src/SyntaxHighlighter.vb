@@ -244,7 +244,7 @@ Partial Public Class SyntaxHighlighter
         Return token.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}").Replace("?", "\?")
     End Function
 
-    Private Function ParseRtf2(ByVal token As String) As String
+    Private Function ParseRtfLines(ByVal token As String) As String
         ' Escaping runs before \par is inserted so its backslash is not doubled: x, LF, y
         ' becomes x\par, LF, y.
         Return ParseRtf(token).Replace(vbLf, "\par" & vbLf)
