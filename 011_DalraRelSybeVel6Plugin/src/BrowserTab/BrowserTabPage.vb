@@ -537,7 +537,7 @@ Public Class BrowserTabPage
     ''' Fügt einen Text als Absatz an der 1. Stelle des aktuelle Dokumentes in Browserfenster an
     ''' </summary>
     ''' <param name="Text">Absatz</param>
-    Public Sub AddParagraph2(ByVal Text As String)
+    Public Sub PrependParagraph(ByVal Text As String)
         If Me.m_oDoc Is Nothing Then Exit Sub
         Me.m_oDoc.Body.InnerHtml = "<p>" & System.Web.HttpUtility.HtmlEncode(Text).Replace(ControlChars.CrLf, "<br />") & "</p>" & Me.m_oDoc.Body.InnerHtml
     End Sub
