@@ -350,7 +350,6 @@ Public Class BrowserTabPage
                     End If
                 Else
                     If m_lRefreshPageCounter = 1 Then
-                        'Refresh Bug KI 55958
                         If Me.Init(String.Format(ResBrowserTab.txtBrowserTabTitle, MSGlobal.GetModuleDisplayName(MSGlobal.enmModule.BrowserTab), Me.Name)) Then
                             Threading.Thread.Sleep(300)
                         End If
@@ -359,7 +358,6 @@ Public Class BrowserTabPage
                     Me.AddParagraph(ResBrowserTab.txtLoadingPage)
                     Application.DoEvents()
                     If m_lRefreshPageCounter <= 1 Then
-                        'Refresh Bug KI 55958
                         Try
                             Me.webBrowser1.Navigate(myURL)
                         Catch ex As Exception
@@ -377,7 +375,7 @@ Public Class BrowserTabPage
                 End Try
             End If
         End If
-        m_lRefreshPageCounter -= 1 'Refresh Bug KI 55958
+        m_lRefreshPageCounter -= 1
     End Sub
 
     ''' <summary>
@@ -389,7 +387,6 @@ Public Class BrowserTabPage
         Dim myURL As String = URL
         m_lLoadCurrentURLCounter += 1
         If m_lLoadCurrentURLCounter <= 1 Then
-            'Refresh Bug KI 55958
             If Me.webBrowser1.IsBusy Then
                 Me.webBrowser1.Stop()
                 Application.DoEvents()
@@ -410,7 +407,7 @@ Public Class BrowserTabPage
                 End Try
             End If
         End If
-        m_lLoadCurrentURLCounter -= 1 'Refresh Bug KI 55958
+        m_lLoadCurrentURLCounter -= 1
     End Sub
 
     ''' <summary>
