@@ -924,11 +924,11 @@ Public Class PrefManagerXML
     Private Sub fillListViewWithItems(ByVal TypeName As String, ByVal oXmlRoot As XmlItem, ByVal oListView As System.Windows.Forms.ListView, ByVal icon As PrefManagerXML.IconIndex, ByVal oListViewGroup As System.Windows.Forms.ListViewGroup)
         Try
             'fill the listview with items
-            Dim oOLC As New PrefManagerXML
+            Dim oPrefXML As New PrefManagerXML
             ' Each call merges duplicate SybeVelItems containers in oXmlRoot in place. Only
             ' SybeVelItems is searched: entries under AutoDataItems are never listed, and
             ' ACTRemote entries appear only when stored inside SybeVelItems.
-            Dim oSybeVelItems As XmlItem = oOLC.getSybeVelItems(oXmlRoot)
+            Dim oSybeVelItems As XmlItem = oPrefXML.getSybeVelItems(oXmlRoot)
 
             For Each oXmlItem As XmlItem In oSybeVelItems.filterChildren(TypeName)
                 Dim oListViewItem As System.Windows.Forms.ListViewItem = createListViewItem(oXmlItem, icon, oListViewGroup)
