@@ -601,7 +601,7 @@ Public Class ActGroupList
             ' Selected groups can only be read in the group list view. In any other view the
             ' function returns False without changing _GroupList.
             If ActGlobal.getCurrentActView(oActApp) = ActGlobal.ActView.GroupListView Then
-                Dim acrVersion As String = ActGlobal.getACTVersion(Me.oActApp)
+                Dim ACTVersion As String = ActGlobal.getACTVersion(Me.oActApp)
 
                 Dim actColumn As Act.Framework.MetaData.Column
 
@@ -610,7 +610,7 @@ Public Class ActGroupList
                     ' Only the first sort criterion is checked. Its property is cast to a group
                     ' field descriptor to find its column.
                     actColumn = oActApp.ActFramework.Lookups.GetCriteriaColumn(CType(CObj(sortCriteria(0).Property), Groups.GroupFieldDescriptor)).Column
-                    If ActGlobal.compareVersion("9", acrVersion) < 0 Then
+                    If ActGlobal.compareVersion("9", ACTVersion) < 0 Then
                         ' When the version check holds and the sort column's type is not 0, the
                         ' user is asked. Answering Yes aborts with False and keeps the current
                         ' _GroupList.
@@ -630,7 +630,7 @@ Public Class ActGroupList
                     Return True
                 Catch ex As Exception
                     ' On version 10.1 the recorded message adds a hint to update.
-                    If acrVersion.StartsWith("10.1") Then
+                    If ACTVersion.StartsWith("10.1") Then
                         Me.ErrorManager.SetError("Fehler beim Laden der ausgewählten Gruppen." & vbCrLf & "Dies liegt an einem Problem in der ACT! Version 10.1. Bitte machen Sie ein Update auf ACT! Version 10.2 oder höher um den Fehler zu beheben." & vbCrLf & vbCrLf & ex.Message)
                     Else
                         Me.ErrorManager.SetError("Fehler beim Laden der ausgewählten Gruppen." & vbCrLf & vbCrLf & ex.Message)
@@ -653,10 +653,10 @@ Public Class ActGroupList
 
             Dim oContactList As ContactList = CType(oContactManager.GetContactsFromGroups(Me._GroupList, sortCriteria), ContactList)
 
-            Dim occl As New ActContactList(oActApp)
-            occl.loadByContactList(oContactList)
+            Dim oActContactList As New ActContactList(oActApp)
+            oActContactList.loadByContactList(oContactList)
 
-            Return occl
+            Return oActContactList
 
         Catch ex As Exception
             MSGlobal.ErrorMsgBox(ex)
