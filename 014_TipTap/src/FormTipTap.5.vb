@@ -143,11 +143,11 @@ Do_Exit:
         Dim nHistoryCount As Integer
         Dim nCount As Integer
         Dim ActType As SystemHistoryType
-        Dim sHistoryID As String
-        Dim nActCode As Integer
-        Dim nSecretNumber As Integer
-        Dim asOtherChoices() As String
-        Dim sGerman As String
+        Dim sActivityName As String
+        Dim nActivityID As Integer
+        Dim nHistoryID As Integer
+        Dim asRegardings() As String
+        Dim sHistoryName As String
 
         If oCallItemWithACTData Is Nothing Then Exit Sub
         If oCallItemWithCallData Is Nothing Then Exit Sub
@@ -207,9 +207,9 @@ Do_Exit:
                     .txbDetails.Text = oCallItemWithCallData.RecordDescription
 
                     nHistoryCount = oACTApplication.GetHistoryTypesCount
-                    sHistoryID = String.Empty
-                    sGerman = String.Empty
-                    asOtherChoices = Nothing
+                    sActivityName = String.Empty
+                    sHistoryName = String.Empty
+                    asRegardings = Nothing
                     For nCount = 0 To nHistoryCount - 1
                         ' Progress is shown on every seventh index: with 20 types it reads (1/20),
                         ' (8/20) and (15/20).
@@ -222,12 +222,12 @@ Do_Exit:
                         If oACTApplication.IsHistoryTypeUserRecordable(nCount) And _
                            (oACTApplication.GetHistoryTypeActivityName(nCount)).Length > 0 Then
                             If oACTApplication.TryGetActivityHistoryType(nCount, _
-                                                                         sHistoryID, _
-                                                                         nActCode, _
-                                                                         sGerman, _
-                                                                         nSecretNumber, _
-                                                                         asOtherChoices) Then
-                                .AddActivityHistoryType(sHistoryID, nActCode, sGerman, nSecretNumber, asOtherChoices)
+                                                                         sActivityName, _
+                                                                         nActivityID, _
+                                                                         sHistoryName, _
+                                                                         nHistoryID, _
+                                                                         asRegardings) Then
+                                .AddActivityHistoryType(sActivityName, nActivityID, sHistoryName, nHistoryID, asRegardings)
                             End If
                         End If
                         ' Checked after every index: the first ACT! error ends the method before
