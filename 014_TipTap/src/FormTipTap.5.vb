@@ -322,7 +322,7 @@ Do_Exit:
     Private Sub DoCommandShowNumbersOfACTContact(ByVal sContactID As String)
 
         Dim oACTApplication As ACTApplication = Nothing
-        Dim oGermanDate As Date
+        Dim oEditDate As Date
 
         Cursor = Cursors.WaitCursor
         Dim bIsListSelected As Boolean
@@ -358,10 +358,10 @@ Do_Exit:
         ' and database Sales give "ACT!, SRV1, Sales". Any other spelling misses the
         ' DataSourceList entry, and the user is asked to add the database.
         If g_Configuration.DataSourceList.Contains(sHashKey) Then
-            If oACTApplication.TryGetEditDate(sContactID, oGermanDate) Then
+            If oACTApplication.TryGetEditDate(sContactID, oEditDate) Then
                 ' The cache entry is refreshed only when the contact was edited after the search
                 ' cache was created; otherwise the cached rows are shown as they are.
-                If oGermanDate > g_CallSearch.CreateDate Then
+                If oEditDate > g_CallSearch.CreateDate Then
                     If Not g_CallSearch.TryUpdateACTData(sHashKey, _
                                                          sACTServer, _
                                                          sACTCurrentDB, _
