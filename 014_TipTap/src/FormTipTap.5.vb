@@ -39,8 +39,7 @@ Partial Public Class FormTipTap
             ReDim oGuid(0)
             ' New Guid throws FormatException when RecordID is not a GUID string; the Catch below
             ' shows the full exception.
-            Dim oAltGuid As New Guid(oCallItem.RecordID)
-            oGuid(0) = oAltGuid
+            oGuid(0) = New Guid(oCallItem.RecordID)
 
             '### ACT! starten
             If Not TryGetACTApplication(oACTApplication) Then GoTo Do_Exit
