@@ -453,13 +453,13 @@ Do_Exit:
                 If m_Tapi.HasAnError Then MsgBox(m_Tapi.ErrorMessage, MsgBoxStyle.OkOnly)
 
                 'DisconnectTime ergänzen
-                Dim oAltCi As New CallHistoryItem
+                Dim oDisconnectItem As New CallHistoryItem
                 ' After the drop, a separate item with the same CallID is queued with
                 ' CallStartDate = Now as the disconnect time and no end date. It is queued even
                 ' when DropCall reported an error. Only the later CallState assignment,
                 ' Disconnected, holds. String.Copy throws on Nothing, so CallNumber and
                 ' CallAddress must be set.
-                With oAltCi
+                With oDisconnectItem
                     .CallID = oItem.CallID
                     .CallNumber = String.Copy(oItem.CallNumber)
                     .CallStartDate = Now
@@ -469,7 +469,7 @@ Do_Exit:
                     .CallDirection = oItem.CallDirection
                     .CallState = CallHistoryItemStates.Disconnected
                 End With
-                m_CallBuffer.Add(oAltCi)
+                m_CallBuffer.Add(oDisconnectItem)
 
                 UpdateCountPanels()
             Case CallHistoryItemStates.NewIncoming
