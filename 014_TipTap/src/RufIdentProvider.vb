@@ -74,7 +74,7 @@ Partial Public Class RufIdentProvider
 
     Public Function TryGetNameForPhoneNumber(PhoneNumber As String, ByRef Result As String) As Boolean
         ClearError()
-        Dim lry As Boolean = False
+        Dim bResult As Boolean = False
         Result = String.Empty
 
         If (m_oBrowser Is Nothing) Then m_oBrowser = New HTTPBrowser(m_sURLMask, New String() {String.Empty}, m_sRegExp, RegexOptions.IgnoreCase Or RegexOptions.ExplicitCapture Or RegexOptions.Compiled Or RegexOptions.Singleline)
@@ -92,75 +92,75 @@ Partial Public Class RufIdentProvider
                 End If
                 If m_oBrowser.MatchCount > 0 Then Result = CreateResultFromMatches()
             End If
-            lry = True
+            bResult = True
         End If
 
-        Return lry
+        Return bResult
     End Function
 
     Private Function CreateResultFromMatches() As String
         Dim i, u As Integer
-        Dim lryName, lryAddress As String
-        lryName = String.Empty
-        lryAddress = String.Empty
-        Dim lry As String = String.Empty
+        Dim sName, sAddress As String
+        sName = String.Empty
+        sAddress = String.Empty
+        Dim sResult As String = String.Empty
 
-        If (m_oBrowser Is Nothing) Then Return lry
+        If (m_oBrowser Is Nothing) Then Return sResult
 
         For i = 0 To m_oBrowser.MatchCount - 1
             If (m_oBrowser(i) > 0) Then
                 For u = 0 To m_oBrowser(i) - 1
-                    lryName = m_oBrowser.Match(i, "Name", u).Trim
-                    lryAddress = String.Empty
+                    sName = m_oBrowser.Match(i, "Name", u).Trim
+                    sAddress = String.Empty
                     If m_sRegExp.IndexOf("(?<Address>") >= 0 Then
-                        lryAddress = m_oBrowser.Match(i, "Address", u).Trim
+                        sAddress = m_oBrowser.Match(i, "Address", u).Trim
                     Else
-                        If m_sRegExp.IndexOf("(?<Street>") >= 0 Then lryAddress = lryAddress & m_oBrowser.Match(i, "Street", u).Trim & ", "
-                        If m_sRegExp.IndexOf("(?<PostalCode>") >= 0 Then lryAddress = lryAddress & m_oBrowser.Match(i, "PostalCode", u).Trim & " "
-                        If m_sRegExp.IndexOf("(?<Location>") >= 0 Then lryAddress = lryAddress & m_oBrowser.Match(i, "Location", u).Trim
+                        If m_sRegExp.IndexOf("(?<Street>") >= 0 Then sAddress = sAddress & m_oBrowser.Match(i, "Street", u).Trim & ", "
+                        If m_sRegExp.IndexOf("(?<PostalCode>") >= 0 Then sAddress = sAddress & m_oBrowser.Match(i, "PostalCode", u).Trim & " "
+                        If m_sRegExp.IndexOf("(?<Location>") >= 0 Then sAddress = sAddress & m_oBrowser.Match(i, "Location", u).Trim
                     End If
-                    If lryName.Length > 0 Then
-                        lryName = m_oBrowser.GetTextOnly(lryName)
-                        lryName = m_oBrowser.RemoveWhiteSpaceAndEnter(lryName)
-                        lryName = m_oBrowser.RemoveMultiSpaces(lryName)
+                    If sName.Length > 0 Then
+                        sName = m_oBrowser.GetTextOnly(sName)
+                        sName = m_oBrowser.RemoveWhiteSpaceAndEnter(sName)
+                        sName = m_oBrowser.RemoveMultiSpaces(sName)
 
-                        lryName = lryName.Replace(" ,", ",")
-                        lryName = lryName.Replace(",,", ",")
-                        If lryName.Length > 0 AndAlso lryName.Substring(lryName.Length - 1) = "," Then lryName = lryName.Substring(0, lryName.Length - 1)
+                        sName = sName.Replace(" ,", ",")
+                        sName = sName.Replace(",,", ",")
+                        If sName.Length > 0 AndAlso sName.Substring(sName.Length - 1) = "," Then sName = sName.Substring(0, sName.Length - 1)
 
-                        If lryName.IndexOf("1. ") = 0 Then lryName = lryName.Substring(3)
+                        If sName.IndexOf("1. ") = 0 Then sName = sName.Substring(3)
                     End If
-                    If lryAddress.Length > 0 Then
-                        lryAddress = lryAddress.Replace("<br />", ", ")
-                        lryAddress = lryAddress.Replace("<br/>", ", ")
-                        lryAddress = lryAddress.Replace("<br>", ", ")
-                        lryAddress = lryAddress.Replace("</div>", ", ")
-                        lryAddress = lryAddress.Replace("</p>", ", ")
+                    If sAddress.Length > 0 Then
+                        sAddress = sAddress.Replace("<br />", ", ")
+                        sAddress = sAddress.Replace("<br/>", ", ")
+                        sAddress = sAddress.Replace("<br>", ", ")
+                        sAddress = sAddress.Replace("</div>", ", ")
+                        sAddress = sAddress.Replace("</p>", ", ")
 
-                        lryAddress = m_oBrowser.GetTextOnly(lryAddress)
-                        lryAddress = m_oBrowser.RemoveWhiteSpaceAndEnter(lryAddress)
-                        lryAddress = m_oBrowser.RemoveMultiSpaces(lryAddress)
+                        sAddress = m_oBrowser.GetTextOnly(sAddress)
+                        sAddress = m_oBrowser.RemoveWhiteSpaceAndEnter(sAddress)
+                        sAddress = m_oBrowser.RemoveMultiSpaces(sAddress)
 
-                        lryAddress = lryAddress.Replace(" ,", ",")
-                        lryAddress = lryAddress.Replace(",,", ",")
-                        If lryAddress.Length > 0 AndAlso lryAddress.Substring(lryAddress.Length - 1) = "," Then lryAddress = lryAddress.Substring(0, lryAddress.Length - 1)
+                        sAddress = sAddress.Replace(" ,", ",")
+                        sAddress = sAddress.Replace(",,", ",")
+                        If sAddress.Length > 0 AndAlso sAddress.Substring(sAddress.Length - 1) = "," Then sAddress = sAddress.Substring(0, sAddress.Length - 1)
                     End If
 
-                    If lryName.Length = 0 And lryAddress.Length = 0 Then Continue For
-                    If lry.Length > 0 Then lry = lry & "; "
+                    If sName.Length = 0 And sAddress.Length = 0 Then Continue For
+                    If sResult.Length > 0 Then sResult = sResult & "; "
 
-                    If lryName.Length = 0 Then
-                        lry = lry & lryAddress.Trim
-                    ElseIf lryAddress.Length = 0 Then
-                        lry = lry & lryName.Trim
+                    If sName.Length = 0 Then
+                        sResult = sResult & sAddress.Trim
+                    ElseIf sAddress.Length = 0 Then
+                        sResult = sResult & sName.Trim
                     Else
-                        lry = lry & String.Format("{0}, {1}", lryName.Trim, lryAddress.Trim).Replace(" ,", ",").Replace(",,", ",").Trim
+                        sResult = sResult & String.Format("{0}, {1}", sName.Trim, sAddress.Trim).Replace(" ,", ",").Replace(",,", ",").Trim
                     End If
                 Next
             End If
         Next
 
-        Return lry
+        Return sResult
     End Function
 End Class
 #End Region
