@@ -32,7 +32,6 @@ Public Class SpeechManager
 
     Public Function TryText2Speech(ByVal Text As String) As Boolean
 
-        Dim lry As Boolean = False
         ClearError()
 
         If (m_oAssembly Is Nothing) Then
