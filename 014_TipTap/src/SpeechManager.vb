@@ -81,12 +81,12 @@ Public Class SpeechManager
         op_VolumeProperty.SetValue(i_SpeechSynthesizerInstance, m_lVolume, System.Reflection.BindingFlags.CreateInstance, Nothing, Nothing, Nothing)
 
         s_PropertyName = "Rate"
-        Dim la_RateProperty As Reflection.PropertyInfo = ot_SpeechSynthesizerKlass.GetProperty(s_PropertyName)
-        If (la_RateProperty Is Nothing) Then
+        Dim op_RateProperty As Reflection.PropertyInfo = ot_SpeechSynthesizerKlass.GetProperty(s_PropertyName)
+        If (op_RateProperty Is Nothing) Then
             SetError(SpeechRes.errUnableToGetPropertyX, s_PropertyName)
             Return False
         End If
-        la_RateProperty.SetValue(i_SpeechSynthesizerInstance, m_lRate, System.Reflection.BindingFlags.CreateInstance, Nothing, Nothing, Nothing)
+        op_RateProperty.SetValue(i_SpeechSynthesizerInstance, m_lRate, System.Reflection.BindingFlags.CreateInstance, Nothing, Nothing, Nothing)
 
         Dim s_MethodName As String = "SpeakAsync"
         Dim om_SpeakMethod As Reflection.MethodInfo
