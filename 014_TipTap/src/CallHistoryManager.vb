@@ -322,7 +322,7 @@ Public Class CallHistoryManager
                             Case DbType.Boolean
                                 .TextAlign = HorizontalAlignment.Left
                             Case Else
-                                MsgBox("Der Datentyp wurde noch nicht berücksichtigt. (" & CType(.DataType, DbType).ToString & ")")
+                                MsgBox("Der Datentyp wurde noch nicht berücksichtigt. (" & .DataType.ToString & ")")
                                 .TextAlign = HorizontalAlignment.Left
                         End Select
                     End With
@@ -652,7 +652,7 @@ Public Class CallHistoryManager
     End Function
 
     Public Function GetItem(ByVal CallID As System.Guid) As CallHistoryItem
-        Return CType(m_CallList.Item(CallID), CallHistoryItem)
+        Return m_CallList.Item(CallID)
     End Function
 
     ''' <summary>
@@ -1356,7 +1356,7 @@ R:
             Case DbType.String
                 oReturn = ADOX.DataTypeEnum.adVarWChar
             Case Else
-                MsgBox("Unknown ADO.NET Type '" & CType(Type, DbType).ToString & "' to translate in ADO-DataType.")
+                MsgBox("Unknown ADO.NET Type '" & Type.ToString & "' to translate in ADO-DataType.")
                 oReturn = ADOX.DataTypeEnum.adVarWChar
         End Select
         Return oReturn
@@ -1518,7 +1518,7 @@ R:
                 ' Writes True or False, which Jet SQL reads as Boolean literals.
                 sReturn = CBool(oProperty.GetValue(oCallItem, Nothing)).ToString
             Case Else
-                MsgBox("Datentyp noch nicht berücksichtigt. GetSQLTextValueFromProperty Type=" & CType(lAttibuteDataMapping.Type, DbType).ToString)
+                MsgBox("Datentyp noch nicht berücksichtigt. GetSQLTextValueFromProperty Type=" & lAttibuteDataMapping.Type.ToString)
                 sReturn = oProperty.GetValue(oCallItem, Nothing).ToString
         End Select
         Return sReturn
