@@ -460,14 +460,15 @@ Public Class ACTApplication
                 SetError(ACTApplicationRes.NoACTDatabaseOpen)
                 Exit Sub
             End If
-            ' Views 3 and 4 are used as they are. Any other view is switched to 4 first.
-            If Not m_oACTApp.CurrentView = 4 And Not m_oACTApp.CurrentView = 3 Then
+            ' The company list and detail views are used as they are. Any other view is switched to
+            ' the company list first.
+            If Not m_oACTApp.CurrentView = ViewType.CompanyListView And Not m_oACTApp.CurrentView = ViewType.CompanyDetailView Then
                 ' If the switch reports failure, pending window messages are processed and the
-                ' view is read again. Only if it is still not 4 is the user asked to change it by
-                ' hand, and no error is set.
-                If m_oACTApp.ChangeCurrentView(4) = False Then
+                ' view is read again. Only if it is still not the company list is the user asked to
+                ' change it by hand, and no error is set.
+                If m_oACTApp.ChangeCurrentView(ViewType.CompanyListView) = False Then
                     System.Windows.Forms.Application.DoEvents()
-                    If Not m_oACTApp.CurrentView = 4 Then
+                    If Not m_oACTApp.CurrentView = ViewType.CompanyListView Then
                         MsgBox(ACTApplicationRes.PleaseChangeToCompanyListView, MsgBoxStyle.Information)
                         Me.BringToFront()
                         Exit Sub
@@ -488,12 +489,12 @@ Public Class ACTApplication
                 SetError(ACTApplicationRes.NoACTDatabaseOpen)
                 Exit Sub
             End If
-            ' Views 5 and 6 are used as they are. Any other view is switched to 6, with the same
-            ' retry and message as for companies.
-            If Not m_oACTApp.CurrentView = 6 And Not m_oACTApp.CurrentView = 5 Then
-                If m_oACTApp.ChangeCurrentView(6) = False Then
+            ' The group list and detail views are used as they are. Any other view is switched to
+            ' the group list, with the same retry and message as for companies.
+            If Not m_oACTApp.CurrentView = ViewType.GroupListView And Not m_oACTApp.CurrentView = ViewType.GroupDetailView Then
+                If m_oACTApp.ChangeCurrentView(ViewType.GroupListView) = False Then
                     System.Windows.Forms.Application.DoEvents()
-                    If Not m_oACTApp.CurrentView = 6 Then
+                    If Not m_oACTApp.CurrentView = ViewType.GroupListView Then
                         MsgBox(ACTApplicationRes.PleaseChangeToGroupListView, MsgBoxStyle.Information)
                         Me.BringToFront()
                         Exit Sub
