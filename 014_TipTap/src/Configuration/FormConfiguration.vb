@@ -781,7 +781,7 @@ Public Class FormConfiguration
     End Sub
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        TabControl.SelectedTab = TabControl.TabPages(2)
+        TabControl.SelectedTab = TabControl.TabPages(ConfigurationTab.PopUp)
     End Sub
 
     ''' <summary>
