@@ -97,7 +97,6 @@ Public Class FormDataSource
       End Sub
 
       Private Sub txbACTDatabaseName_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txbACTDatabaseName.Validating
-            Dim ParentForm As TextBox = Me.txbACTDatabaseName
             Dim txb As TextBox = CType(sender, TextBox)
             txb.Text = txb.Text.Trim
             If txb.Text.Length = 0 Then
@@ -110,7 +109,6 @@ Public Class FormDataSource
                   CType(sender, TextBox).Focus()
             End If
             txb = Nothing
-            ParentForm = Nothing
       End Sub
 
       Private Sub lbOptions_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbOptions.Click
