@@ -312,8 +312,8 @@ Leave:
         ' Without a country list, the result is empty.
         If m_Countries Is Nothing Then Return String.Empty
         Dim i As Integer
-        Dim b2 As Boolean
-        Dim b3 As Boolean
+        Dim bMatched As Boolean
+        Dim bAmbiguous As Boolean
         Dim lCodeListCounter As Integer = m_Countries.Count
         Dim lCodeListIndex As Integer = -1
 
@@ -325,21 +325,21 @@ Leave:
         ' 1 is already unique.
         For j As Integer = 1 To Number.Length
             Dim NumberPart As String = Number.Substring(0, j)
-            b2 = False
-            b3 = False
+            bMatched = False
+            bAmbiguous = False
             For i = 0 To lCodeListCounter - 1
                 If m_Countries.Item(i).Code.IndexOf(NumberPart) = 0 Then
-                    If b2 = False Then
+                    If bMatched = False Then
                         lCodeListIndex = i
-                        b2 = True
+                        bMatched = True
                     Else
-                        b3 = True
+                        bAmbiguous = True
                         Exit For
                     End If
                 End If
             Next
-            If (b2 = True) Then
-                If b3 = False Then
+            If (bMatched = True) Then
+                If bAmbiguous = False Then
                     'Eindeutig!
                     If Number.IndexOf(m_Countries(lCodeListIndex).Code) = 0 Then
                         Return m_Countries(lCodeListIndex).Code
@@ -348,7 +348,7 @@ Leave:
                     End If
                 End If
             Else
-                If b3 = False Then
+                If bAmbiguous = False Then
                     'Index vorhanden
                     If lCodeListIndex <> -1 Then
                         If Number.IndexOf(m_Countries(lCodeListIndex).Code) = 0 Then
@@ -393,8 +393,8 @@ Leave:
     Public Function GetAreaCodeFromNumber(ByVal CountryCode As String, ByVal Number As String) As String
         Dim oItem As CountryItem
         Dim i As Integer
-        Dim b2 As Boolean
-        Dim b3 As Boolean
+        Dim bMatched As Boolean
+        Dim bAmbiguous As Boolean
         Dim lCountryCodeLength As Integer
         Dim lCodeListCounter As Integer
         Dim lCodeListIndex As Integer
@@ -413,21 +413,21 @@ Leave:
         ' gives up after six digits (lCountryCodeLength).
         For j As Integer = 1 To Number.Length
             Dim NumberPart As String = Number.Substring(0, j)
-            b2 = False
-            b3 = False
+            bMatched = False
+            bAmbiguous = False
             For i = 0 To lCodeListCounter - 1
                 If oItem.Areas.Item(i).Code.IndexOf(NumberPart) = 0 Then
-                    If b2 = False Then
+                    If bMatched = False Then
                         lCodeListIndex = i
-                        b2 = True
+                        bMatched = True
                     Else
-                        b3 = True
+                        bAmbiguous = True
                         Exit For
                     End If
                 End If
             Next
-            If (b2 = True) Then
-                If b3 = False Then
+            If (bMatched = True) Then
+                If bAmbiguous = False Then
                     'Eindeutig!
                     If Number.IndexOf(oItem.Areas.Item(lCodeListIndex).Code) = 0 Then
                         Return oItem.Areas.Item(lCodeListIndex).Code
@@ -436,7 +436,7 @@ Leave:
                     End If
                 End If
             Else
-                If b3 = False Then
+                If bAmbiguous = False Then
                     'Index vorhanden
                     If lCodeListIndex <> -1 Then
                         If Number.IndexOf(oItem.Areas.Item(lCodeListIndex).Code) = 0 Then
