@@ -105,8 +105,7 @@ Public Class ImporterACT
         For x As Integer = 0 To lCount - 1
             If m_aTags(x).ToLower.IndexOf(ValueName.ToLower) = 0 Then
                 'We have the tag ... so return the value
-                Dim sEnd As String = m_aTags(x).Substring(ValueName.Length)
-                Return sEnd
+                Return m_aTags(x).Substring(ValueName.Length)
             End If
         Next
 
