@@ -66,8 +66,7 @@ Module Access64BitRegistry
 
         ' The raw handle is used without adding a reference, so parentKey must stay open until
         ' RegOpenKeyEx returns.
-        Dim key As IntPtr = handle.DangerousGetHandle
-        Return key
+        Return handle.DangerousGetHandle
     End Function
 
 
