@@ -216,8 +216,7 @@ Public Class CallHistoryManager
                 ' has Days = 2 and is kept with a setting of 3. With a setting of 0, every
                 ' call is removed except ones dated at least a full day ahead.
                 If g_Configuration.FormTipTap.RemoveOldCalls > -1 Then
-                    Dim lNow = Now()
-                    Dim lDiff As TimeSpan = lNow.Subtract(oItem.CallStartDate)
+                    Dim lDiff As TimeSpan = Now().Subtract(oItem.CallStartDate)
                     If lDiff.Days >= g_Configuration.FormTipTap.RemoveOldCalls Then
                         Remove.Add(oItem.CallID)
                     Else
