@@ -51,7 +51,7 @@ Public Class TipTapApplication
         Dim sCfgFile As String = "config.xml"
         ' Prefix for the backup of the migrated file, giving "Old_config.xml" in the TipTap2
         ' folder.
-        Dim sCfgBackupCallHistoryFile As String = "Old_"
+        Dim sCfgBackupPrefix As String = "Old_"
         Dim sCallHistoryFile As String = "callhistory.mdb"
         Dim sCallHistoryTable As String = "TBL_TipTap_CallHistory"
         ' Gives ApplicationData\<CompanyName>\<ProductName>; the settings and the call history
@@ -77,10 +77,10 @@ Public Class TipTapApplication
                 ' leaves the old file in place.
                 System.IO.File.Copy(System.IO.Path.Combine(sOldAppPath, sCfgFile), System.IO.Path.Combine(sAppPath, sCfgFile))
                 ' File.Move throws if the target exists, so an earlier backup is removed first.
-                If System.IO.File.Exists(System.IO.Path.Combine(sOldAppPath, sCfgBackupCallHistoryFile & sCfgFile)) Then
-                    System.IO.File.Delete(System.IO.Path.Combine(sOldAppPath, sCfgBackupCallHistoryFile & sCfgFile))
+                If System.IO.File.Exists(System.IO.Path.Combine(sOldAppPath, sCfgBackupPrefix & sCfgFile)) Then
+                    System.IO.File.Delete(System.IO.Path.Combine(sOldAppPath, sCfgBackupPrefix & sCfgFile))
                 End If
-                System.IO.File.Move(System.IO.Path.Combine(sOldAppPath, sCfgFile), System.IO.Path.Combine(sOldAppPath, sCfgBackupCallHistoryFile & sCfgFile))
+                System.IO.File.Move(System.IO.Path.Combine(sOldAppPath, sCfgFile), System.IO.Path.Combine(sOldAppPath, sCfgBackupPrefix & sCfgFile))
             Catch ex As Exception
                 'any unexpected error occured
                 MsgBox(String.Format(TipTapApplicationRes.ErrorWhileGettingOldTipTap2ConfigFile, System.IO.Path.Combine(sOldAppPath, sCfgFile)) & vbNewLine & ex.Message & vbNewLine & TipTapApplicationRes.MsgYouMayHaveToValidateTheTipTapPreferences, MsgBoxStyle.Information)
