@@ -620,9 +620,6 @@ Partial Public Class FormTipTap
             .EndUpdate()
         End With
 
-        ' ext. menu
-        Dim header As New ExtendedColumnHeader
-
     End Sub
 
     Public Sub UpdateCountPanels()
