@@ -1404,10 +1404,10 @@ Leave:
 #End Region
 #Region "TAPI Events"
 
-    Private Sub m_Tapi_OnCallerID1(ByVal m_Call As TAPIEx.TAPICall, ByVal CallerName As String, ByVal CallerNumber As String) Handles m_Tapi.OnCallerID
+    Private Sub m_Tapi_OnCallerID(ByVal m_Call As TAPIEx.TAPICall, ByVal CallerName As String, ByVal CallerNumber As String) Handles m_Tapi.OnCallerID
 
     End Sub
-    Private Sub m_Tapi_OnCallInfoChanged1(ByVal m_Call As TAPIEx.TAPICall, ByVal CallInfoState As TAPIEx.LINECALLINFOSTATE) Handles m_Tapi.OnCallInfoChanged
+    Private Sub m_Tapi_OnCallInfoChanged(ByVal m_Call As TAPIEx.TAPICall, ByVal CallInfoState As TAPIEx.LINECALLINFOSTATE) Handles m_Tapi.OnCallInfoChanged
         ' Like every handler here, this drops events that arrive while OnNewCall is raising its
         ' own event.
         If m_bEventIsRunning = True Then Exit Sub
@@ -1448,7 +1448,7 @@ Leave:
 
         m_bEventIsRunning = False
     End Sub
-    Private Sub m_Tapi_OnCallStateChange1(ByVal m_Call As TAPIEx.TAPICall, ByVal NewState As TAPIEx.TAPI_CALLSTATE) Handles m_Tapi.OnCallStateChange
+    Private Sub m_Tapi_OnCallStateChange(ByVal m_Call As TAPIEx.TAPICall, ByVal NewState As TAPIEx.TAPI_CALLSTATE) Handles m_Tapi.OnCallStateChange
         If m_bEventIsRunning = True Then Exit Sub
 
         Select Case NewState
@@ -1489,7 +1489,7 @@ Leave:
     ''' Number and address swap with the direction. Outgoing calls report the called ID with the
     ''' caller ID as address; incoming calls report the reverse.
     ''' </summary>
-    Private Sub m_Tapi_OnConnected1(ByVal m_Call As TAPIEx.TAPICall, ByVal ConnectedMode As TAPIEx.LINECONNECTEDMODE) Handles m_Tapi.OnConnected
+    Private Sub m_Tapi_OnConnected(ByVal m_Call As TAPIEx.TAPICall, ByVal ConnectedMode As TAPIEx.LINECONNECTEDMODE) Handles m_Tapi.OnConnected
         If m_bEventIsRunning = True Then Exit Sub
 
         With m_Call
@@ -1504,7 +1504,7 @@ Leave:
         m_bEventIsRunning = False
 
     End Sub
-    Private Sub m_Tapi_OnDialTone1(ByVal m_Call As TAPIEx.TAPICall, ByVal DialtoneMode As TAPIEx.LINEDIALTONEMODE) Handles m_Tapi.OnDialTone
+    Private Sub m_Tapi_OnDialTone(ByVal m_Call As TAPIEx.TAPICall, ByVal DialtoneMode As TAPIEx.LINEDIALTONEMODE) Handles m_Tapi.OnDialTone
         If m_bEventIsRunning = True Then Exit Sub
 
         With m_Call
@@ -1517,10 +1517,10 @@ Leave:
     End Sub
 
     ''' <summary>
-    ''' Listeners must expect Disconnected more than once for the same call. This handler, OnIdle1
+    ''' Listeners must expect Disconnected more than once for the same call. This handler, OnIdle
     ''' and, when configured, the idle state change can all report it.
     ''' </summary>
-    Private Sub m_Tapi_OnDisConnected1(ByVal m_Call As TAPIEx.TAPICall, ByVal DisconnectedMode As TAPIEx.LINEDISCONNECTMODE) Handles m_Tapi.OnDisConnected
+    Private Sub m_Tapi_OnDisConnected(ByVal m_Call As TAPIEx.TAPICall, ByVal DisconnectedMode As TAPIEx.LINEDISCONNECTMODE) Handles m_Tapi.OnDisConnected
         If m_bEventIsRunning = True Then Exit Sub
 
         With m_Call
@@ -1542,7 +1542,7 @@ Leave:
         m_bEventIsRunning = False
 
     End Sub
-    Private Sub m_Tapi_OnHold1(ByVal m_Call As TAPIEx.TAPICall) Handles m_Tapi.OnHold
+    Private Sub m_Tapi_OnHold(ByVal m_Call As TAPIEx.TAPICall) Handles m_Tapi.OnHold
         If m_bEventIsRunning = True Then Exit Sub
 
         With m_Call
@@ -1562,7 +1562,7 @@ Leave:
 
     End Sub
 
-    Private Sub m_Tapi_OnIdle1(ByVal m_Call As TAPIEx.TAPICall) Handles m_Tapi.OnIdle
+    Private Sub m_Tapi_OnIdle(ByVal m_Call As TAPIEx.TAPICall) Handles m_Tapi.OnIdle
         If m_bEventIsRunning = True Then Exit Sub
 
         With m_Call
@@ -1584,7 +1584,7 @@ Leave:
     ''' GetTapiCallFromCallID identify the call by it. While this handler runs, m_bEventIsRunning
     ''' makes the other handlers drop any TAPI event raised from inside CallEvent.
     ''' </summary>
-    Private Sub m_Tapi_OnNewCall1(ByVal m_Call As TAPIEx.TAPICall) Handles m_Tapi.OnNewCall
+    Private Sub m_Tapi_OnNewCall(ByVal m_Call As TAPIEx.TAPICall) Handles m_Tapi.OnNewCall
         If m_bEventIsRunning = True Then Exit Sub
         m_bEventIsRunning = True
 
@@ -1608,7 +1608,7 @@ Leave:
         m_bEventIsRunning = False
     End Sub
 
-    Private Sub m_Tapi_OnRequestMakeCall1(ByVal DestAddress As String, ByVal AppName As String, ByVal CalledParty As String, ByVal Comment As String) Handles m_Tapi.OnRequestMakeCall
+    Private Sub m_Tapi_OnRequestMakeCall(ByVal DestAddress As String, ByVal AppName As String, ByVal CalledParty As String, ByVal Comment As String) Handles m_Tapi.OnRequestMakeCall
 
     End Sub
     ''' <summary>
