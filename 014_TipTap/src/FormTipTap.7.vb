@@ -740,7 +740,7 @@ Partial Public Class FormTipTap
         Me.PrintStatus(String.Empty, False)
     End Sub
 
-    Private Sub m_oRufIdent_StatusChanged1(ByVal Status As String, ByVal Append As Boolean) Handles m_oRufIdent.StatusChanged
+    Private Sub m_oRufIdent_StatusChanged(ByVal Status As String, ByVal Append As Boolean) Handles m_oRufIdent.StatusChanged
         Call Me.PrintStatus(Status, Append)
     End Sub
 
