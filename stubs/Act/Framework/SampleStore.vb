@@ -174,7 +174,6 @@ Namespace Act.Framework
             Next
             For Each kv In PrefValues
                 Dim sep = kv.Key.IndexOf("|"c)
-                Dim v = kv.Value
                 Dim enc = PrefEncode(kv.Value)
                 root.Add(New XElement("Pref", New XAttribute("user", kv.Key.Substring(0, sep)), New XAttribute("path", kv.Key.Substring(sep + 1)), New XAttribute("type", enc(0)), enc(1)))
             Next
