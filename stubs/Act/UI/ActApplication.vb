@@ -427,8 +427,7 @@ Namespace Act.UI
                     mi.MenuItems.Add(ToMenuItem(s))
                 Next
             Else
-                Dim cmd = c
-                AddHandler mi.Click, Sub() cmd.PerformClick()
+                AddHandler mi.Click, Sub() c.PerformClick()
             End If
             Return mi
         End Function
