@@ -384,7 +384,6 @@ Namespace Act.UI
             fileMenu.AddSubItem(New Act.UI.Core.CommandBarButton("E&xit", Nothing, Sub() Close(), "act-ui://com.act/application/menu/file/exit", ""))
         End Sub
 
-        ''' <summary>Moves to the previous/next record of the current list in the current region.</summary>
         ''' <summary>Opens the layout designer for the current view's region (contact by default).</summary>
         Public Function OpenLayoutDesigner() As Act.UI.Designer.Layout.DesignerForm
             Dim v = TryCast(_currentView, EntityViewBase)
@@ -398,6 +397,7 @@ Namespace Act.UI
             dialog.ShowDialog(Me)
         End Sub
 
+        ''' <summary>Moves to the previous/next record of the current list in the current region.</summary>
         Private Sub MoveRecord(delta As Integer)
             Dim v = TryCast(_currentView, EntityViewBase)
             Dim region = If(v Is Nothing, "Contact", v.Region)
