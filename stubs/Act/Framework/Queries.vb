@@ -128,8 +128,7 @@ Namespace Act.Framework.Groups
             End Get
         End Property
         Public Function GetContacts(Optional sort As Act.Shared.Collections.SortCriteria() = Nothing) As Act.Framework.Contacts.ContactList
-            Dim fw = Manager.Framework
-            Return New Act.Framework.Contacts.ContactList(fw.Contacts.Linked(Me), sort)
+            Return New Act.Framework.Contacts.ContactList(Manager.Framework.Contacts.Linked(Me), sort)
         End Function
     End Class
 
