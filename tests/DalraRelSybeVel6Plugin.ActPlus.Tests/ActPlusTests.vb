@@ -203,7 +203,7 @@ Public Class ActPlusTests
     Public Sub ContactHistoryTab_GotoContact_ShowsTheHistorysContacts()
         Using h As New TestHost()
             Dim oPlus As ActPlusClass = Start(h)
-            Dim oTab As Object = CType(Field(h.App.CurrentView, "Tabs2"), IDictionary)("historyTab")
+            Dim oTab As Object = CType(Field(h.App.CurrentView, "TabPagesByName"), IDictionary)("historyTab")
             Dim oGrid As ListView = CType(Field(Field(oTab, "GridTabPage"), "theGrid"), ListView)
             Assert.NotEmpty(oGrid.Items)
             oGrid.Items(0).Selected = True

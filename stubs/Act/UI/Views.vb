@@ -172,7 +172,7 @@ Namespace Act.UI
         Friend ReadOnly DetailSplitter As New Act.UI.Widgets.ThemedSplitter
         Private ReadOnly _editors As New Dictionary(Of String, System.Windows.Forms.TextBox)
         Private _shown As MutableEntity
-        Friend ReadOnly Tabs2 As New Dictionary(Of String, Act.UI.GridTabPage)
+        Friend ReadOnly TabPagesByName As New Dictionary(Of String, Act.UI.GridTabPage)
 
         Protected Sub New(app As ActApplication, region As String, linkedRegions As String())
             MyBase.New(app, region)
@@ -204,7 +204,7 @@ Namespace Act.UI
 
         Private Sub AddTab(name As String, title As String, striker As Object, ParamArray columns As String())
             Dim page As New Act.UI.GridTabPage(App, name, title, striker, columns)
-            Tabs2(name) = page
+            TabPagesByName(name) = page
             tabs.TabPages.Add(page)
         End Sub
 
@@ -233,12 +233,12 @@ Namespace Act.UI
             Next
             PanelDetail.ResumeLayout()
             Dim fw = App.ActFramework
-            Tabs2("historyTab").Fill(If(e Is Nothing, {}, fw.Histories.GetHistories(e)).Select(Function(h) New Object() {h, h.StartTime.ToString("g"), h.HistoryTypeName, h.Regarding}))
-            Tabs2("notesTab").Fill(If(e Is Nothing, {}, fw.Notes.GetNotes(e)).Select(Function(n) New Object() {n, n.StartTime.ToString("g"), n.Details}))
-            Tabs2("activitiesTab").Fill(fw.Activities.Items.Where(Function(a) a.IsOf(e)).Select(Function(a) New Object() {a, a.StartTime.ToString("g"), a.ActivityTypeName, a.Regarding}))
+            TabPagesByName("historyTab").Fill(If(e Is Nothing, {}, fw.Histories.GetHistories(e)).Select(Function(h) New Object() {h, h.StartTime.ToString("g"), h.HistoryTypeName, h.Regarding}))
+            TabPagesByName("notesTab").Fill(If(e Is Nothing, {}, fw.Notes.GetNotes(e)).Select(Function(n) New Object() {n, n.StartTime.ToString("g"), n.Details}))
+            TabPagesByName("activitiesTab").Fill(fw.Activities.Items.Where(Function(a) a.IsOf(e)).Select(Function(a) New Object() {a, a.StartTime.ToString("g"), a.ActivityTypeName, a.Regarding}))
             For Each r In {"Contact", "Group", "Company", "Opportunity"}
                 Dim t As Act.UI.GridTabPage = Nothing
-                If Tabs2.TryGetValue(If(r = "Opportunity", "opportunityTab", r.ToLower() & "Tab"), t) Then t.Fill(App.ManagerOf(r).Linked(e).Select(Function(x) New Object() {x, x.ToString()}))
+                If TabPagesByName.TryGetValue(If(r = "Opportunity", "opportunityTab", r.ToLower() & "Tab"), t) Then t.Fill(App.ManagerOf(r).Linked(e).Select(Function(x) New Object() {x, x.ToString()}))
             Next
         End Sub
 
