@@ -270,7 +270,7 @@ Namespace Editor
         End Sub
 
         ''' <summary>
-        ''' Replaces all lines. With bKeepMarks, lines equal to the old ones at the start and at the
+        ''' Replaces all lines. Lines equal to the old ones at the start and at the
         ''' end keep their read-only marks, the others are editable.
         ''' </summary>
         Friend Sub SetLines(ByVal oNew As List(Of String), ByVal bUndoable As Boolean)
