@@ -37,13 +37,13 @@ Namespace Global.System.Management
                 Dim lPid As Integer
                 If Not Integer.TryParse(IO.Path.GetFileName(sDir), lPid) Then Continue For
                 Try
-                    Dim sArgs() As String = IO.File.ReadAllText(sDir & "/cmdline").Split(ChrW(0))
+                    Dim sArgs() As String = IO.File.ReadAllText(sDir & "/cmdline").Split(ControlChars.NullChar)
                     Dim sProgram As String = IO.Path.GetFileName(sArgs(0))
                     If sProgram.StartsWith("mono") AndAlso sArgs.Length > 1 Then sProgram = IO.Path.GetFileName(sArgs(1))
                     Dim sComm As String = IO.File.ReadAllText(sDir & "/comm").Trim()
                     Dim sName As String = oNames.FirstOrDefault(Function(n) String.Equals(sProgram, n, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(sComm, n, StringComparison.OrdinalIgnoreCase))
                     If sName Is Nothing Then Continue For
-                    Dim sUid As String = IO.File.ReadAllLines(sDir & "/status").First(Function(s) s.StartsWith("Uid:")).Split(New Char() {ChrW(9), " "c}, StringSplitOptions.RemoveEmptyEntries)(1)
+                    Dim sUid As String = IO.File.ReadAllLines(sDir & "/status").First(Function(s) s.StartsWith("Uid:")).Split(New Char() {ControlChars.Tab, " "c}, StringSplitOptions.RemoveEmptyEntries)(1)
                     oFound.Add(New ManagementObject(lPid, sName, sUid))
                 Catch ex As IO.IOException
                     ' (the process has ended meanwhile)
