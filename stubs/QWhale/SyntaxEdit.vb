@@ -474,7 +474,7 @@ Namespace Editor
                     Case Keys.Enter, Keys.Tab, Keys.Space, Keys.Oemtilde, Keys.OemQuotes
                         bChanges = True
                     Case Else
-                        bChanges = (e.KeyValue >= 48 AndAlso e.KeyValue <= 90) OrElse (e.KeyValue >= 96 AndAlso e.KeyValue <= 111) OrElse e.KeyValue >= 186
+                        bChanges = (e.KeyValue >= Keys.D0 AndAlso e.KeyValue <= Keys.Z) OrElse (e.KeyValue >= Keys.NumPad0 AndAlso e.KeyValue <= Keys.Divide) OrElse e.KeyValue >= Keys.OemSemicolon
                 End Select
                 If bChanges AndAlso TouchesReadonly(oFrom.Y, oTo.Y) Then
                     e.SuppressKeyPress = True
