@@ -371,7 +371,7 @@ Public Module Driver
         oConfig.FormPopup.PopUpClickShowInACT = True
         oConfig.Tapi.DialTheCurrentActNumberByPressingEnter = True
         Dim sServer As String = oHost.ActFramework.CurrentHost
-        ' The name is the key that FormTipTap.5.vb:356 builds for the host's open database.
+        ' The name is the key that FormTipTap.DoCommandShowNumbersOfACTContact builds for the host's open database.
         oConfig.DataSourceList.Add(New TipTap.Configuration.Settings.DataSourceItem With {.Name = "ACT!, " & sServer & ", ActDemo", .Type = TipTap.Configuration.TipTapDataSourceType.ACT, .Connection = sServer, .DataQuery = "ActDemo"})
         oConfig.Save(sConfig)
         Return oHost
