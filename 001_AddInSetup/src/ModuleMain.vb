@@ -298,7 +298,7 @@ Module ModuleMain
                                     GoTo Label_Exit
                             End Select
                             ' Check argument for load behaviour
-                            If Not Integer.TryParse(Args(4), iValue) OrElse (iValue < 0 OrElse iValue > 16) Then
+                            If Not Integer.TryParse(Args(4), iValue) OrElse (iValue < 0 OrElse (iValue > 9 AndAlso iValue <> 16)) Then
                                 SetError("'{0}' bad argument for loadbehavior (0-9,16).", Args(4))
                                 GoTo Label_Exit
                             End If
@@ -660,6 +660,7 @@ Label_Exit:
 
         If oRegistryValue Is Nothing Then
             SetError("Registry key '{0}\{1}' in registry view '{2}' have no value '{3}'.", lRegistryHive, sSubKey, lRegistryView, sKey)
+            lRegistryKey.Close()
             GoTo Label_Exit
         End If
 
@@ -667,6 +668,7 @@ Label_Exit:
         ' another type, stops the call without writing anything.
         If Not TypeOf oRegistryValue Is Integer Then
             SetError("The '{0}' value is not an integer value.", sKey)
+            lRegistryKey.Close()
             GoTo Label_Exit
         End If
 

@@ -64,6 +64,9 @@ Public Class ModuleMainTests
 
         ' Load behaviour of the local machine's entry, e.g. for a daemon add-in.
         Assert.Equal(-1, AddInSetup.ModuleMain.Main({"-setloadbehaviourlocalmachine", "WordAddIn1", "Word", "32", "17"}))
+        ' Office knows no load behaviour between 9 and 16.
+        Assert.Equal(-1, AddInSetup.ModuleMain.Main({"-setloadbehaviourlocalmachine", "WordAddIn1", "Word", "32", "12"}))
+        Assert.Equal(3, AddInKey(Registry.LocalMachine, "Word", "WordAddIn1").GetValue("LoadBehavior"))
         Assert.Equal(0, AddInSetup.ModuleMain.Main({"-setloadbehaviourlocalmachine", "WordAddIn1", "Word", "32", "16"}))
         Assert.Equal(16, AddInKey(Registry.LocalMachine, "Word", "WordAddIn1").GetValue("LoadBehavior"))
 
