@@ -97,7 +97,7 @@ Public Class BaseErrorMessage
 
        Public Sub WriteErrorToEventLog(ByVal appName As String, ByVal eltType As System.Diagnostics.EventLogEntryType)
            Dim sMessage As String
-           Dim oLogApp As EventLog
+           Dim oLogApp As EventLog = Nothing
 
            'text qui sera ecrit dans le fichier log
            sMessage = appName & vbCrLf & m_sErrorMessage
@@ -114,6 +114,10 @@ Public Class BaseErrorMessage
                ' Any failure while writing is shown in a message box instead of being raised, so
                ' the call waits until the box is closed.
                MsgBox(ex.ToString)
+           Finally
+               If Not oLogApp Is Nothing Then
+                   oLogApp.Dispose()
+               End If
            End Try
            End Sub
 End Class
