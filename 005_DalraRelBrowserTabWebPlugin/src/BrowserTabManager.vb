@@ -399,7 +399,9 @@ Public Class BrowserTabManager
 
         If oACTReg IsNot Nothing Then
 
-            Return CType(oACTReg.GetValue("InstallPath", String.Empty), String)
+            Using oACTReg
+                Return CType(oACTReg.GetValue("InstallPath", String.Empty), String)
+            End Using
         Else
             Return String.Empty
         End If
