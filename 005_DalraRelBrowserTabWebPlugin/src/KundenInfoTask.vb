@@ -46,7 +46,11 @@ Public Class KundenInfoTask
             Me.SetStatus(m_oTask.Status.ToString)
         Else
             'Mit fertigem Ergebnis zurückkehren
-            If m_oTask.Status = TaskStatus.RanToCompletion Then Return True
+            If m_oTask.Status = TaskStatus.RanToCompletion Then
+                m_sResult = m_oTask.Result
+                m_oTask = Nothing
+                Return True
+            End If
         End If
 
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -74,6 +78,7 @@ Public Class KundenInfoTask
             ' Exception is only set for a faulted task, and Status then holds the full
             ' exception text.
             Me.SetStatus(m_oTask.Exception.ToString)
+            m_oTask = Nothing
             Return False
         End If
 
@@ -98,7 +103,7 @@ Public Class KundenInfoTask
             Me.SetStatus(String.Format(ResBrowserTab.txtTaskTookLongerThanXSeconds, TimeOutLimit \ 1000))
             'Task wird zwar sofort beendet, braucht aber definitiv eine gewisse Zeit, bis er das tut
             m_oTask.Wait(10)
-            m_oTask = Nothing
+            ' The running task is kept, so the next call waits on it again.
             Return False
         End If
 
@@ -122,15 +127,18 @@ Public Class KundenInfoTask
 
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         Dim oKIServer As KIServer = New KIServer
-        If oKIServer.TryCreateTempFile(KIArg.URL, KIArg.Commands, KIArg.Values) Then
-            mResult = oKIServer.TempFile
-        Else
-            If oKIServer.HasAnError Then Me.SetStatus(oKIServer.ErrorMessage)
-        End If
+        Try
+            If oKIServer.TryCreateTempFile(KIArg.URL, KIArg.Commands, KIArg.Values) Then
+                mResult = oKIServer.TempFile
+            Else
+                If oKIServer.HasAnError Then Me.SetStatus(oKIServer.ErrorMessage)
+            End If
 
-        ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-        Runtime.InteropServices.Marshal.ReleaseComObject(oKIServer)
-        oKIServer = Nothing
+            ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+        Finally
+            Runtime.InteropServices.Marshal.ReleaseComObject(oKIServer)
+            oKIServer = Nothing
+        End Try
         Return mResult
     End Function
 
