@@ -18,6 +18,7 @@ Public Class RibbonAddIns
     Private m_oACTRemotePort As Act.Shared.Utilities.TcpPortNumber
     Private m_oError As ErrorManager
     Private m_oTimer As Timers.Timer
+    Private ReadOnly m_oTimerLock As New Object
     Private m_oDialogSaveAs As DialogRemoteController
     ''' <summary>
     ''' Remaining timer ticks before the dialog watch gives up. StartTimer sets it and
@@ -28,7 +29,7 @@ Public Class RibbonAddIns
     Private m_bIsNewActTemplate As Boolean
     ''' <summary>
     ''' The three document fields are filled by the click handlers and read later by timer ticks. A
-    ''' new click overwrites them even if an earlier dialog watch is still counting down.
+    ''' new click stops an earlier dialog watch before it fills them again.
     ''' </summary>
     Private m_sActiveDocumentDirectory As String
     Private m_sActiveDocumentExtension As String
@@ -53,6 +54,7 @@ Public Class RibbonAddIns
 #Region " Ribbon Buttons "
 
     Private Sub ButtonSave_Click(sender As Object, e As RibbonControlEventArgs) Handles ButtonActSave.Click
+        StopDialogWatch()
         m_oError.ClearError()
         m_bIsNewActTemplate = False
         Dim bIsTimerStarted As Boolean = False
@@ -100,11 +102,13 @@ Public Class RibbonAddIns
             ' started.
             m_lButtonPressed = AddInButtons.None
             If bIsTimerStarted = True Then
+                SyncLock m_oTimerLock
                 m_lButtonPressed = AddInButtons.ActSave
                 ' The timer must be armed before Save, because Save on a never-saved document
                 ' opens the save dialog and does not return until it closes. The timer ticks are
                 ' what type into that dialog.
                 StartTimer()
+                End SyncLock
             End If
             ' When no timer was started, this is a plain save with no dialog steering.
             Globals.AOWAddIn.Application.ActiveDocument.Save()
@@ -124,6 +128,7 @@ CleanUp:
     End Sub
 
     Private Sub ButtonActSaveAs_Click(sender As Object, e As RibbonControlEventArgs) Handles ButtonActSaveAs.Click
+        StopDialogWatch()
         m_oError.ClearError()
         m_bIsNewActTemplate = False
         Dim bIsTimerStarted As Boolean = False
@@ -160,10 +165,12 @@ CleanUp:
             m_oError.LogMessage("Act! AddIn '{0}' detected. Calling Document.Save...", AddInRes.constProdIdActWordAddIn23)
             m_lButtonPressed = AddInButtons.None
             If bIsTimerStarted = True Then
+                SyncLock m_oTimerLock
                 m_lButtonPressed = AddInButtons.ActSaveAs
                 ' Same order as the Save button: arm the timer first, then call Save, which may
                 ' block on the dialog.
                 StartTimer()
+                End SyncLock
             End If
             Globals.AOWAddIn.Application.ActiveDocument.Save()
         Else
@@ -399,6 +406,14 @@ CleanUp:
 
 #Region " Private Methods "
 
+    'stop a running dialog watch before the shared fields are filled again
+    Private Sub StopDialogWatch()
+        SyncLock m_oTimerLock
+            m_lButtonPressed = AddInButtons.None
+            If m_oTimer IsNot Nothing Then m_oTimer.Enabled = False
+        End SyncLock
+    End Sub
+
     'open a timer
     Private Sub StartTimer()
         If m_oTimer Is Nothing Then
@@ -427,9 +442,13 @@ CleanUp:
         Dim iSettingsDelayBeforeSendNextText As Integer = My.Settings.lDelayBeforeSendNextText
         Dim iSettingsDelayBetweenChars As Integer = My.Settings.lDelayBetweenChars
 
+        SyncLock m_oTimerLock
         ' Ticks are switched off while this one runs, so a slow tick cannot overlap the next one.
         ' Only the CleanUp block re-enables the timer.
         m_oTimer.Enabled = False
+        ' A tick left over from a stopped watch does nothing.
+        If m_lButtonPressed = AddInButtons.None Then Exit Sub
+        End SyncLock
         bIsAnotherTimerEventNeeded = False
         bDefaultDialogFound = False
         m_oError.LogMessage("Timer count={0}", m_lCount)
@@ -577,6 +596,7 @@ CleanUp:
         End If
 
 CleanUp:
+        SyncLock m_oTimerLock
         ' With an interval of 250 ms and a count of 20, the watch gives up after about 20 ticks,
         ' roughly 5 seconds plus the time spent inside each tick.
         m_lCount -= 1
@@ -590,6 +610,7 @@ CleanUp:
             System.Windows.Forms.Application.DoEvents()
             m_oTimer.Enabled = True
         End If
+        End SyncLock
 
     End Sub
 
@@ -852,9 +873,9 @@ NoData:
         Dim oWordBasic As Object = Globals.AOWAddIn.Application.WordBasic
         Dim oVal As Object
 
-        Runtime.InteropServices.Marshal.ReleaseComObject(oWordBasic)
-
         oVal = oWordBasic.GetType().InvokeMember("IsAutosaveEvent", Reflection.BindingFlags.GetProperty, Nothing, oWordBasic, Nothing)
+
+        Runtime.InteropServices.Marshal.ReleaseComObject(oWordBasic)
         If oVal Is Nothing Then GoTo NoData
 
         ' A value of 1 counts as an autosave and any other number as not. A value that is not
