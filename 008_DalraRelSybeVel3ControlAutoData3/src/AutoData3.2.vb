@@ -226,7 +226,8 @@ Imports Act.Framework.MutableEntities
             Return sResult
         Catch ex As Exception
             SetError(ex, ResAutoData.msgErrorOccoured)
-            Return String.Empty
+            m_Error = True
+            Return Nothing
         End Try
     End Function
 

@@ -106,6 +106,17 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub UnclosedPlaceholder_StopsWithoutWriting()
+        Using h As New TestHost
+            h.Control.Source = "Return ""{!First Name"""
+            h.Control.TargetFields = "User 1"
+            h.SetValue("User 1", "before")
+            Assert.Null(h.Run())
+            Assert.Equal("before", h.Value("User 1"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MissingTargetField_IsSkippedAndOthersWritten()
         Using h As New TestHost, d As New DialogCloser
             h.Control.Source = "Return ""x"""
