@@ -207,8 +207,10 @@ ToolboxBitmap(GetType(AutoData3))> Partial Public Class AutoData3
         m_AutoDataFormSize = New Drawing.Size(160, 270)
         ' SourceComment and MsgText are format strings; {0} is replaced with the source value or
         ' the output.
-        m_sSourceComment = m_Res.GetText(clRes.enmResText.AutoDataSourceComment, "{0}")
-        m_sMsgText = m_Res.GetText(clRes.enmResText.AutoDataMsgText, "{0}")
+        If Not m_Res Is Nothing Then
+            m_sSourceComment = m_Res.GetText(clRes.enmResText.AutoDataSourceComment, "{0}")
+            m_sMsgText = m_Res.GetText(clRes.enmResText.AutoDataMsgText, "{0}")
+        End If
         m_bRefreshLoadedViews = False
 
     'Add any initialization after the InitializeComponent() call
@@ -1048,6 +1050,7 @@ Public Property FlatStyle() As FlatStyle
             End If
 
             m_ACTApp.AddOwnedForm(frmSelectPicklist)
+            Try
 
             ' Every outcome other than OK with a text entry sets m_Error and returns Nothing,
             ' which ends the click handler without a further message.
@@ -1063,6 +1066,10 @@ Public Property FlatStyle() As FlatStyle
                 Case Else
                     m_Error = True
             End Select
+            Finally
+                m_ACTApp.RemoveOwnedForm(frmSelectPicklist)
+                frmSelectPicklist.Dispose()
+            End Try
         End If
 
       End If
@@ -1221,6 +1228,7 @@ Public Property FlatStyle() As FlatStyle
                     End If
 
                     m_ACTApp.AddOwnedForm(frmUsePicklist)
+                    Try
                     Select Case frmUsePicklist.ShowDialog(m_ACTApp)
                         Case System.Windows.Forms.DialogResult.OK
                             If Not bMultiple Then
@@ -1254,6 +1262,10 @@ Public Property FlatStyle() As FlatStyle
                         Case Else
                             m_Error = True
                     End Select
+                    Finally
+                        m_ACTApp.RemoveOwnedForm(frmUsePicklist)
+                        frmUsePicklist.Dispose()
+                    End Try
 
                 End If
 
