@@ -607,6 +607,11 @@ Partial Public Class AutoData3
             sCode = finishCode(sSource, m_oActRegion)
 #End Region
 
+            If sCode Is Nothing Then
+                m_Error = True
+                Return Nothing
+            End If
+
             oScript = New AutoDataScript(m_ACTApp, Me, m_Res, m_oActRegion, False)
             oVBEngine = New VBEngine
             sOutput = oVBEngine.Run(sCode, m_ACTApp, oScript)
@@ -625,7 +630,8 @@ Partial Public Class AutoData3
 
         Catch ex As System.Exception
             MsgBox("Fehler in AutoData3.calcSource()" & vbCrLf & vbCrLf & ex.ToString)
-            Return String.Empty
+            m_Error = True
+            Return Nothing
         End Try
     End Function
 
@@ -642,6 +648,7 @@ Partial Public Class AutoData3
         Dim sField As String
         Dim sRight As String
         Dim sReplaceString As String
+        Dim iStart As Integer = 0
 
         Try
             'Quellcode prüfen
@@ -651,7 +658,7 @@ Partial Public Class AutoData3
 
             'solange {!..} ersetzen
             Do
-                iPosA = sSub.IndexOf(cA)
+                iPosA = sSub.IndexOf(cA, iStart)
                 If iPosA = -1 Then Exit Do
                 iPosZ = sSub.IndexOf(cZ, iPosA)
                 sLeft = sSub.Substring(0, iPosA)
@@ -659,6 +666,7 @@ Partial Public Class AutoData3
                 sRight = sSub.Substring(iPosZ + cZ.Length, sSub.Length - (iPosZ + cZ.Length))
                 sReplaceString = getFieldValue(sField, m_oActRegion, True)
                 sSub = sLeft & sReplaceString & sRight
+                iStart = iPosA + Len(sReplaceString)
             Loop
 
             'Rückgabe
@@ -666,7 +674,7 @@ Partial Public Class AutoData3
 
         Catch ex As System.Exception
             MsgBox("Fehler in AutoData3.finishCode()" & vbCrLf & vbCrLf & ex.ToString)
-            Return String.Empty
+            Return Nothing
         End Try
     End Function
 
@@ -972,7 +980,7 @@ Partial Public Class AutoData3
 #Region "Auswahl Picklist"
     Public Function selectPicklist(ByVal sPicklists As String, ByVal sSearchTerm As String) As String
         Dim aPicklists() As String
-        Dim frmChosePicklist As ChosePickListForm
+        Dim frmChosePicklist As ChosePickListForm = Nothing
 
         Try
             If String.IsNullOrEmpty(sPicklists) Then
@@ -1035,6 +1043,8 @@ Partial Public Class AutoData3
         Catch ex As Exception
             MsgBox("Fehler in AutoData3.selectPicklist()" & vbCrLf & vbCrLf & ex.ToString)
             Return Nothing
+        Finally
+            If frmChosePicklist IsNot Nothing Then frmChosePicklist.Dispose()
         End Try
     End Function
 
@@ -1045,6 +1055,7 @@ Partial Public Class AutoData3
         'liest die Einträge der Pickliste sPicklist, gefiltert durch sSearchTerm,
         'stellt die Werte in Liste frmPickList.lvListe dar
         'und markiert den Wert des ersten Zielfelds in dieser Liste
+        Dim frmPickList As AutoData3Form = Nothing
         Try
             'PickList
             Dim oPickList As Act.Framework.PickLists.PickList
@@ -1060,7 +1071,7 @@ Partial Public Class AutoData3
             End If
 
             'AutoData3Form anzeigen (frmPickList)
-            Dim frmPickList As New AutoData3Form
+            frmPickList = New AutoData3Form
             Dim bcounter As Integer
 
             frmPickList.m_ActApp = m_ACTApp
@@ -1223,6 +1234,8 @@ Partial Public Class AutoData3
         Catch ex As Exception
             MsgBox("Fehler in AutoData3.usePicklist()" & vbCrLf & vbCrLf & ex.ToString)
             Return Nothing
+        Finally
+            If frmPickList IsNot Nothing Then frmPickList.Dispose()
         End Try
 
     End Function
