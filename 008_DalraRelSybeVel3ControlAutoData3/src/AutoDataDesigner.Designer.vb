@@ -21,9 +21,9 @@ Public Class AutoDataDesigner
         Try
             Dim pd As PropertyDescriptor = TypeDescriptor.GetProperties(Me.Component)("Source")
             Dim curSource As String = TryCast(pd.GetValue(Me.Component), String)
-            Dim selForm As New SourceSelectionForm
+            Using selForm As New SourceSelectionForm
             selForm.Value = curSource
-            Dim frm As New RegionSelectionForm
+            Using frm As New RegionSelectionForm
             Dim layoutType As String
             layoutType = Nothing
             Try
@@ -81,6 +81,8 @@ Public Class AutoDataDesigner
 
                 Me.RaiseComponentChanged(pd, curSource, selForm.txtCode.Text.Trim(vbCrLf.ToCharArray))
             End If
+            End Using
+            End Using
 
 
         Catch ex As Exception
