@@ -30,14 +30,18 @@ Friend Class AutoDataFormSizeEditor
         frm.Width = CType(value, System.Drawing.Size).Width + (frm.Size.Width - frm.PanelForm.Size.Width)
         frm.Height = CType(value, System.Drawing.Size).Height + (frm.Size.Height - frm.PanelForm.Size.Height)
 
-        ' Zeigt das Formular modal an
-        Dim result As DialogResult = editorService.ShowDialog(frm)
+        Try
+            ' Zeigt das Formular modal an
+            Dim result As DialogResult = editorService.ShowDialog(frm)
 
-        ' Die neue Größe zurückgeben, wenn der Benutzer mit OK bestätigt hat
-        If result = DialogResult.OK Then
-            ' Return the panel size, not the form size.
-            Return frm.PanelForm.Size
-        End If
+            ' Die neue Größe zurückgeben, wenn der Benutzer mit OK bestätigt hat
+            If result = DialogResult.OK Then
+                ' Return the panel size, not the form size.
+                Return frm.PanelForm.Size
+            End If
+        Finally
+            frm.Dispose()
+        End Try
         Return value
     End Function
 
