@@ -103,8 +103,16 @@ Public Class FormVBNetEditor
         End Try
         If m_oACTOpt Is Nothing Then
             MsgBox(ResAutoData.msgCantFindSybeVelPlugin, MsgBoxStyle.Information)
-            Me.Close()
+            If Me.IsHandleCreated Then
+                Me.Close()
+            Else
+                AddHandler Me.Load, AddressOf closeOnLoad
+            End If
         End If
+    End Sub
+
+    Private Sub closeOnLoad(ByVal sender As Object, ByVal e As EventArgs)
+        Me.Close()
     End Sub
 
     Private Sub getACTOpt(ByVal obj As Object)
