@@ -13,7 +13,7 @@ Friend Class PickListSelectionEditor
             Return value
         End If
 
-        Dim picker As New PickListSelectionForm()
+        Using picker As New PickListSelectionForm()
         picker.Value = CStr(value)
 
 
@@ -33,6 +33,7 @@ Friend Class PickListSelectionEditor
             ' Cancel or close keeps the previous value.
             Return value
         End If
+        End Using
     End Function
 
     Public Overloads Overrides Function GetEditStyle(ByVal context As ITypeDescriptorContext) As UITypeEditorEditStyle
