@@ -23,7 +23,7 @@ Friend Class PositionModeEditor
             Return value
         End If
 
-        Dim ctrl As New PositionModeForm
+        Using ctrl As New PositionModeForm
 
 
         Dim objDialogResult As System.Windows.Forms.DialogResult
@@ -112,6 +112,9 @@ Friend Class PositionModeEditor
 
         End If
 
+        Return value
+
+        End Using
 
     End Function
 

@@ -329,6 +329,14 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub PositionModeEditor_OkWithNoButtonCheckedKeepsValue()
+        Using c As New AutoData3, d As New DialogCloser(Sub(f) f.DialogResult = DialogResult.OK)
+            Dim oPosition = DirectCast(TypeDescriptor.GetProperties(c)("PositionMode").GetEditor(GetType(Drawing.Design.UITypeEditor)), Drawing.Design.UITypeEditor)
+            Assert.Equal(Of Object)(9, oPosition.EditValue(Nothing, New EditorService, 9))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Properties_AreLocalizedAndContainerPropertiesHidden()
         Using c As New AutoData3
             Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(c)
