@@ -13,11 +13,11 @@ Class SourceSelectionEditor
         ' untouched.
         If edSvc Is Nothing Then Return value
 
-        Dim theEditor As New SourceSelectionForm
+        Using theEditor As New SourceSelectionForm
         theEditor.Value = value
 
 
-        Dim fRegionForm As New RegionSelectionForm
+        Using fRegionForm As New RegionSelectionForm
         Dim dRegion As DialogResult
         Dim d As DialogResult
 
@@ -46,6 +46,8 @@ Class SourceSelectionEditor
                 Return value
             End If
         End If
+        End Using
+        End Using
 
         Return value
     End Function
