@@ -16,6 +16,7 @@ Partial Public Class SourceSelectionForm
 
     Private Sub SourceSelectionForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         getACTApp()
+        If m_ACTApp Is Nothing Then Exit Sub
         fillComboBoxFields(cbFields, lFormularMode)
         fillComboBoxFields(cbFieldsGet, lFormularMode)
         fillComboBoxFields(cbFieldsSet, lFormularMode)
@@ -29,7 +30,7 @@ Partial Public Class SourceSelectionForm
                 cbPicklist.Items.Add(pl.Name)
             End If
         Next
-        cbPicklist.SelectedIndex = 0
+        If cbPicklist.Items.Count > 0 Then cbPicklist.SelectedIndex = 0
 
         ' The first option of each group is checked before the refresh calls, so the enabled
         ' controls match the checked option.
@@ -350,8 +351,8 @@ Partial Public Class SourceSelectionForm
 
     ''' <summary>
     ''' Replaces every {!DisplayName} placeholder with the current record's value before the script
-    ''' runs. Each pass searches again from index 0, so a substituted value that itself contains
-    ''' "{!" is expanded on the next pass.
+    ''' runs. Each pass searches from the end of the last substituted value, so a substituted value
+    ''' that itself contains "{!" is not expanded again.
     ''' </summary>
     Private Function finishCode(ByVal sCode As String, ByVal lFormularMode As enmRegion) As String
         'Hier ersetzen wir die Platzhalter durch Text
@@ -361,11 +362,12 @@ Partial Public Class SourceSelectionForm
         Const sPlatzhalterEnde As String = "}"
 
         Dim sNewCode As String = sCode
+        Dim iStart As Integer = 0
 
         Do While True
             ' Example: "x = {!Name}" gives iPos = 4, iEndPos = 10, sWithin = "Name" (start 6,
             ' length 4) and sAfter = "" (start 11, length 0).
-            Dim iPos As Integer = sNewCode.IndexOf(sPlatzhalterAnfang)
+            Dim iPos As Integer = sNewCode.IndexOf(sPlatzhalterAnfang, iStart)
             If iPos = -1 Then Exit Do
 
             ' The closing brace is searched from the opening position onward. If no "}" follows,
@@ -379,7 +381,12 @@ Partial Public Class SourceSelectionForm
             ' The value is always formatted with en-US culture here, so numbers reach the script
             ' engine with a decimal point. When the field is not found the call returns Nothing,
             ' and concatenation then drops the placeholder.
-            sNewCode = sBefore & Me.getFieldValue(sWithin, lFormularMode, True) & sAfter
+            Dim sValue As String = Me.getFieldValue(sWithin, lFormularMode, True)
+            If sValue IsNot Nothing Then
+                sValue = sValue.Replace("""", """""").Replace(ChrW(&H201C).ToString, ChrW(&H201C) & ChrW(&H201C)).Replace(ChrW(&H201D).ToString, ChrW(&H201D) & ChrW(&H201D))
+            End If
+            sNewCode = sBefore & sValue & sAfter
+            iStart = (sBefore & sValue).Length
         Loop
 
         Return sNewCode
@@ -463,7 +470,7 @@ Partial Public Class SourceSelectionForm
                 sRet = value2.ToString
             Case Act.Framework.Database.FieldDataType.DateYear
                 Dim value2 As DateTime = CType(Value, DateTime)
-                sRet = value2.ToShortTimeString
+                sRet = value2.Year.ToString
             Case Act.Framework.Database.FieldDataType.DateYMD
                 Dim value2 As DateTime = CType(Value, DateTime)
                 sRet = value2.ToString
@@ -551,13 +558,14 @@ Partial Public Class SourceSelectionForm
     End Sub
 
     ''' <summary>
-    ''' Any exception thrown during the test, for example from an unclosed placeholder, is swallowed
-    ''' here without a message.
+    ''' Any exception thrown during the test, for example from an unclosed placeholder, is shown
+    ''' here as a message.
     ''' </summary>
     Private Sub cmdTesten_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTesten.Click
         Try
             MsgBox(calcSource(txtCode.Text, lFormularMode))
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
     End Sub
