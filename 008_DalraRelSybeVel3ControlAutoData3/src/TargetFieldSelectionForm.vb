@@ -18,6 +18,7 @@ Public Class TargetFieldSelectionForm
 
     Private Sub TargetFieldSelectionForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         getACTApp()
+        If m_ACTApp Is Nothing Then Exit Sub
         'here we have to populate the listbox with the possible optionsettings
         'like in frmContent
         'Values werden so übergeben:
