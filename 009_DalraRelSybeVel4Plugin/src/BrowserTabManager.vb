@@ -197,9 +197,9 @@ Public Class BrowserTabManager
     ''' </summary>
     Public Sub addBrowserTabContact(ByVal oBrowserTabItem As BrowserTabItem)
         Try
-            Me.setValidName(oBrowserTabItem, Me._BrowserTabsContact.ToArray)
             ' The ID is taken before Add, so the tab's own earlier ID is not counted as used.
             oBrowserTabItem.ID = getFreeID(ActGlobal.ActRegion.Contact)
+            Me.setValidName(oBrowserTabItem, Me._BrowserTabsContact.ToArray)
             oBrowserTabItem.ActRegion = ActGlobal.ActRegion.Contact
 
             ' The move and settings handlers route by ActRegion, so the region is set before
@@ -435,8 +435,8 @@ Public Class BrowserTabManager
     ''' </summary>
     Public Sub addBrowserTabGroup(ByVal oBrowserTabItem As BrowserTabItem)
         Try
-            Me.setValidName(oBrowserTabItem, Me._BrowserTabsGroup.ToArray)
             oBrowserTabItem.ID = getFreeID(ActGlobal.ActRegion.Group)
+            Me.setValidName(oBrowserTabItem, Me._BrowserTabsGroup.ToArray)
             oBrowserTabItem.ActRegion = ActGlobal.ActRegion.Group
 
             AddHandler oBrowserTabItem.SettingsChanged, AddressOf Me.SettingsChanged
@@ -630,8 +630,8 @@ Public Class BrowserTabManager
     ''' </summary>
     Public Sub addBrowserTabCompany(ByVal oBrowserTabItem As BrowserTabItem)
         Try
-            Me.setValidName(oBrowserTabItem, Me._BrowserTabsCompany.ToArray)
             oBrowserTabItem.ID = getFreeID(ActGlobal.ActRegion.Company)
+            Me.setValidName(oBrowserTabItem, Me._BrowserTabsCompany.ToArray)
             oBrowserTabItem.ActRegion = ActGlobal.ActRegion.Company
 
             AddHandler oBrowserTabItem.SettingsChanged, AddressOf Me.SettingsChanged
