@@ -330,9 +330,9 @@ Public Class ActField
                 Case ActGlobal.ActRegion.Contact
                     actFieldDescriptor = oActApp.ActFramework.Fields.GetFields(Act.Framework.RecordType.Contact).FindByColumnName(_Field.ColumnName)
                 Case ActGlobal.ActRegion.Group
-                    actFieldDescriptor = oActApp.ActFramework.Fields.GetFields(Act.Framework.RecordType.Contact).FindByColumnName(_Field.ColumnName)
+                    actFieldDescriptor = oActApp.ActFramework.Fields.GetFields(Act.Framework.RecordType.Group).FindByColumnName(_Field.ColumnName)
                 Case ActGlobal.ActRegion.Company
-                    actFieldDescriptor = oActApp.ActFramework.Fields.GetFields(Act.Framework.RecordType.Contact).FindByColumnName(_Field.ColumnName)
+                    actFieldDescriptor = oActApp.ActFramework.Fields.GetFields(Act.Framework.RecordType.Company).FindByColumnName(_Field.ColumnName)
                 Case Else
                     Me.ErrorManager.SetError("Fehler bei ActField.getLength: ActRegion unbekannt.")
                     Return -1
@@ -348,6 +348,7 @@ Public Class ActField
             End If
         Catch ex As Exception
             MsgBox("Fehler in ActField.getLength()" & ControlChars.CrLf & ControlChars.CrLf & ex.ToString())
+            Return -1
         End Try
     End Function
 
@@ -363,6 +364,7 @@ Public Class ActField
                 ' The phone descriptor is looked up by the internal name of the field that was
                 ' just written.
                 Dim oPhoneNumberField As Act.Framework.Phones.PhoneNumberFieldDescriptor = oActApp.ActFramework.PhoneManager.GetPhoneNumberFieldDescriptor(oField.Name)
+                If oPhoneNumberField Is Nothing Then Exit Sub
                 oPhoneNumber = CType(oPhoneNumberField.GetValue(oItem), Act.Framework.Phones.PhoneNumber)
                 If Not oPhoneNumber Is Nothing Then
                     ' The raw number must equal the digits of the formatted number. Nothing is
