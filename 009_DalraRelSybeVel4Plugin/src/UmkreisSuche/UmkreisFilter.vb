@@ -87,12 +87,12 @@ Namespace UmkreisSuche
 
                 Case UmkreisModes.Box
 
-                    compOne = New CompareCriterion(Me.FieldLatitude, CType(BaseMath.Plus(Me.GetMinLatitude.Value, Me.RadiusKilometers), Mapping.Cast.MDouble), GreaterThanEqualTo.Instance)
-                    compTwo = New CompareCriterion(Me.FieldLatitude, CType(BaseMath.Minus(Me.GetMaxLatitude.Value, Me.RadiusKilometers), Mapping.Cast.MDouble), LessThanEqualTo.Instance)
+                    compOne = New CompareCriterion(Me.FieldLatitude, CType(BaseMath.Minus(Me.GetMinLatitude.Value, Me.RadiusKilometers), Mapping.Cast.MDouble), GreaterThanEqualTo.Instance)
+                    compTwo = New CompareCriterion(Me.FieldLatitude, CType(BaseMath.Plus(Me.GetMaxLatitude.Value, Me.RadiusKilometers), Mapping.Cast.MDouble), LessThanEqualTo.Instance)
                     compLat = LogicalAndCriterion.CriteriaInstance(New Criterion() {compOne, compTwo})
 
-                    compOne = New CompareCriterion(Me.FieldLongitude, CType(BaseMath.Plus(Me.GetMinLongitude.Value, Me.RadiusKilometers), Mapping.Cast.MDouble), GreaterThanEqualTo.Instance)
-                    compTwo = New CompareCriterion(Me.FieldLongitude, CType(BaseMath.Minus(Me.GetMaxLongitude.Value, Me.RadiusKilometers), Mapping.Cast.MDouble), LessThanEqualTo.Instance)
+                    compOne = New CompareCriterion(Me.FieldLongitude, CType(BaseMath.Minus(Me.GetMinLongitude.Value, Me.RadiusKilometers), Mapping.Cast.MDouble), GreaterThanEqualTo.Instance)
+                    compTwo = New CompareCriterion(Me.FieldLongitude, CType(BaseMath.Plus(Me.GetMaxLongitude.Value, Me.RadiusKilometers), Mapping.Cast.MDouble), LessThanEqualTo.Instance)
                     compLon = LogicalAndCriterion.CriteriaInstance(New Criterion() {compOne, compTwo})
 
                     Return LogicalAndCriterion.CriteriaInstance(New Criterion() {compLat, compLon})
