@@ -105,6 +105,8 @@ Namespace UmkreisSuche
                     Me.oActApp.AddOwnedForm(frmStatus)
                     ' ShowDialog blocks until the status form closes.
                     frmStatus.ShowDialog(Me.oActApp)
+                    Me.oActApp.RemoveOwnedForm(frmStatus)
+                    frmStatus.Dispose()
                 Catch ex As Exception
                     MsgBox("Fehler beim Anzeigen des Status-Fensters für die UmkreisSuche." & ControlChars.CrLf & ControlChars.CrLf & ex.ToString)
                 End Try
@@ -257,7 +259,7 @@ Namespace UmkreisSuche
                     oRS = ocmdLaengeBreite.ExecuteReader()
                 Catch exOleQuery As Exception
                     MsgBox("Es ist ein Fehler beim Abfragen von Daten in der GeoData-Datenbank aufgetreten." & ControlChars.CrLf & exOleQuery.Message, MsgBoxStyle.Exclamation, csMsgBoxTitle)
-                    Exit Sub
+                    GoTo GeoDatenbankSchliessen
                 End Try
 
                 ' On this path the connection is closed at GeoDatenbankSchliessen.
@@ -277,12 +279,12 @@ Namespace UmkreisSuche
                     Dim dInputLaenge As Double
                     If Not Double.TryParse(sFoundLaenge, NumberStyles.Any, oNumberFormatInfo, dInputLaenge) Then
                         MsgBox(String.Format("Falscher Laengenwert '{0}'.", sFoundLaenge), MsgBoxStyle.Exclamation, csMsgBoxTitle)
-                        Exit Sub
+                        GoTo GeoDatenbankSchliessen
                     End If
                     Dim dInputBreite As Double
                     If Not Double.TryParse(sFoundBreite, NumberStyles.Any, oNumberFormatInfo, dInputBreite) Then
                         MsgBox(String.Format("Falscher Breitenwert '{0}'.", sFoundBreite), MsgBoxStyle.Exclamation, csMsgBoxTitle)
-                        Exit Sub
+                        GoTo GeoDatenbankSchliessen
                     End If
 
                     ' Degrees to radians; the cosine of the latitude is needed for the longitude
@@ -329,7 +331,7 @@ Namespace UmkreisSuche
                         oRS = ocmdLaengeBreite.ExecuteReader()
                     Catch exOleQuery As Exception
                         MsgBox("Es ist ein Fehler beim Abfragen von Daten in der GeoData-Datenbank aufgetreten." & ControlChars.CrLf & exOleQuery.Message, MsgBoxStyle.Exclamation, csMsgBoxTitle)
-                        Exit Sub
+                        GoTo GeoDatenbankSchliessen
                     End Try
 
                     If Not oRS.HasRows Then
@@ -376,10 +378,10 @@ Namespace UmkreisSuche
                                 System.Windows.Forms.Application.DoEvents()
                                 System.Windows.Forms.Application.DoEvents()
 
-                                ' A cancel ends the method at once; records already found are not
-                                ' shown.
+                                ' A cancel jumps straight to the cleanup; records already found are
+                                ' not shown.
                                 If _Cancel Then
-                                    Exit Sub
+                                    GoTo GeoDatenbankSchliessen
                                 End If
 
                             Catch exStringBuilderString As Exception
@@ -546,6 +548,9 @@ Namespace UmkreisSuche
 ' Reached after the search and by the GoTo jumps; closes the geodata connection.
 GeoDatenbankSchliessen:
                 ' Geodatenbankverbindung abbauen
+                If Not oRS Is Nothing AndAlso Not oRS.IsClosed Then
+                    oRS.Close()
+                End If
                 If Not oConnection Is Nothing Then
                     oConnection.Close()
                     oConnection = Nothing
