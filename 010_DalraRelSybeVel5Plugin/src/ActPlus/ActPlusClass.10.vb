@@ -97,7 +97,7 @@ Partial Public Class ActPlusClass
 
             End Try
 
-            ' Failures while building the menus are swallowed here, so an error in one Init call
+            ' Failures while building the menus are recorded in the error manager; an error in one Init call
             ' leaves the menus after it unset while construction goes on.
             Try
 
@@ -117,6 +117,8 @@ Partial Public Class ActPlusClass
                 InitContextMenuGoto(oMenuImage, 10)
 
             Catch ex As Exception
+
+                oErrorManager.SetError("Menüs konnten nicht initialisiert werden: " & ex.Message)
 
             End Try
 
