@@ -253,7 +253,7 @@ Partial Public Class ActPlusClass
           If Not resultList Is Nothing Then
             ' The current contact list's sort order is kept when one is set; otherwise the lookup
             ' uses its default order.
-            If Me.oActApp.ApplicationState.CurrentContactList.SortCriteria Is Nothing Then
+            If Me.oActApp.ApplicationState.CurrentContactList Is Nothing OrElse Me.oActApp.ApplicationState.CurrentContactList.SortCriteria Is Nothing Then
               Me.oActApp.UILookupManager.LookupContacts(resultList.List)
             Else
               Me.oActApp.UILookupManager.LookupContacts(Me.oActApp.ApplicationState.CurrentContactList.SortCriteria, resultList.List)
@@ -286,7 +286,7 @@ Partial Public Class ActPlusClass
           resultList = oSelectedCompanies.getContacts(statform)
 
           If Not resultList Is Nothing Then
-            If Me.oActApp.ApplicationState.CurrentContactList.SortCriteria Is Nothing Then
+            If Me.oActApp.ApplicationState.CurrentContactList Is Nothing OrElse Me.oActApp.ApplicationState.CurrentContactList.SortCriteria Is Nothing Then
               Me.oActApp.UILookupManager.LookupContacts(resultList.List)
             Else
               Me.oActApp.UILookupManager.LookupContacts(Me.oActApp.ApplicationState.CurrentContactList.SortCriteria, resultList.List)
