@@ -306,7 +306,7 @@ Namespace ActPlus
                             sInfo = Me.oActApp.ApplicationState.CurrentContact.FullName
 
                             If selectedActivities(0).ActivityContacts Is Nothing Then
-                                bEnable = True
+                                bEnable = False
                             Else
                                 ' The item starts enabled and is turned off only when an
                                 ' ActivityContact key equals the current contact's ID. An empty
@@ -348,7 +348,7 @@ Namespace ActPlus
                 If oViewControl IsNot Nothing Then
                     Dim selectedActivities() As Act.Framework.Activities.Activity = oViewControl.SelectedActivities
                     If selectedActivities IsNot Nothing AndAlso selectedActivities.Length = 1 AndAlso selectedActivities(0) IsNot Nothing Then
-                        If Me.oActApp.ApplicationState.CurrentContact IsNot Nothing Then
+                        If Me.oActApp.ApplicationState.CurrentContact IsNot Nothing AndAlso selectedActivities(0).ActivityContacts IsNot Nothing Then
                             If MsgBox(String.Format(ResACTPlus.QuestionLinkToCurrentContact, ResSybeVel.Activity, Me.oActApp.ApplicationState.CurrentContact.FullName), MsgBoxStyle.YesNo, ResACTPlus.TitleLinkToCurrentContact) = MsgBoxResult.Yes Then
                                 ' The contact is added to the existing ActivityContacts collection
                                 ' rather than replacing it, so earlier contacts stay linked.
