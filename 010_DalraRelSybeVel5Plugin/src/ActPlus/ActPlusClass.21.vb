@@ -409,6 +409,7 @@ Namespace ActPlus
                             ' The contact object itself is added, not its ID as in the opportunity
                             ' handlers.
                             aSelectedActivities(0).ActivityContacts.Add(oActApp.ApplicationState.CurrentContact)
+                            aSelectedActivities(0).Update()
 
                         End If
                     End If
