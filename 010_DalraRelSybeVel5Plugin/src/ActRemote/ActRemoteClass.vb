@@ -91,7 +91,7 @@ Namespace ActRemote
     ' ACTRemote URL
     Public ReadOnly Property URL() As String
         Get
-            If _Enabled Then
+            If _Enabled AndAlso _oACTRemoteHost IsNot Nothing Then
                 Return _oACTRemoteHost.URL
             Else
                 Return ResActRemote.ActRemoteDisabled
@@ -268,6 +268,7 @@ Namespace ActRemote
 
         Catch ex As Exception
             MsgBox("Fehler in ActRemoteClass.InitRemoteHost()" & vbCrLf & vbCrLf & ex.ToString)
+            _Enabled = False
         End Try
     End Sub
 
@@ -544,7 +545,9 @@ Aufraeumen:
             sSubKey = String.Concat(sRegKeyBasis, "\", m_sRemotingName)
             Try
                 oSubKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(sSubKey)
-                oSubKey.SetValue(sRegValueRemotingURL, m_sRemotingURL)
+                Using oSubKey
+                    oSubKey.SetValue(sRegValueRemotingURL, m_sRemotingURL)
+                End Using
             Catch exErr As Exception
                 ErrorManager.SetError(String.Format("Es konnte nicht der Wert '{0}' in der Registry unter 'HKCU\{1}\{2}' gesetzt werden.", m_sRemotingURL, sSubKey, sRegValueRemotingURL) & vbCrLf & vbCrLf & exErr.Message)
             End Try
@@ -573,11 +576,13 @@ Aufraeumen:
 
     ' Auslesen der Remoting-URL aus der Registrierung
     Public Function GetRemotingURL() As String
-        Dim sSubKey As String = "SOFTWARE\DalraRel\ACTRemote"
+        Dim sSubKey As String = String.Concat(sRegKeyBasis, "\", m_sRemotingName)
         Dim sRegValueRemotingURL As String = "RemotingURL"
         Dim Ergebnis As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(sSubKey)
         If Ergebnis IsNot Nothing Then
-            Return CType(Ergebnis.GetValue(sRegValueRemotingURL, String.Empty), String)
+            Using Ergebnis
+                Return CType(Ergebnis.GetValue(sRegValueRemotingURL, String.Empty), String)
+            End Using
         End If
         Return String.Empty
     End Function
