@@ -249,7 +249,7 @@ Public Class ActReplaceForm
             ' straight away; cmdAbbrechen_Click is what sets it to True.
             _Cancel = False
             ' Swaps Schliessen for Abbrechen while doReplace runs; the buttons are switched back
-            ' only after doReplace has returned.
+            ' only after doReplace has returned or thrown.
             setVisibility(True)
 
             'Aktuelle Werte in die Historie übernehmen:
@@ -284,6 +284,7 @@ Public Class ActReplaceForm
 
         Catch ex As Exception
             MsgBox("Fehler in ActReplaceForm.cmdErsetzen_Click()" & vbCrLf & vbCrLf & ex.ToString)
+            setVisibility(False)
         End Try
     End Sub
 
