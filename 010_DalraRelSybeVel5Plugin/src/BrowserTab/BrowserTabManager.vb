@@ -215,10 +215,10 @@ Namespace BrowserTab
         ''' </summary>
         Public Sub addBrowserTabContact(ByVal oBrowserTabItem As BrowserTabItem)
             Try
-                Me.setValidName(oBrowserTabItem, Me._BrowserTabsContact.ToArray, )
                 ' The ID is taken before Add, so it is computed only from the tabs already in the
                 ' list.
                 oBrowserTabItem.ID = Me.getFreeID(ActGlobal.ActRegion.Contact)
+                Me.setValidName(oBrowserTabItem, Me._BrowserTabsContact.ToArray, )
                 oBrowserTabItem.ActRegion = ActGlobal.ActRegion.Contact
                 ' loadBrowserTabsContact wires the same three handlers. A tab without them would
                 ' neither rebuild pages when its settings change nor react to move requests.
