@@ -288,6 +288,7 @@ Namespace Fields
 
                 Try
                     oPhoneNumberFD = oActApp.ActFramework.PhoneManager.GetPhoneNumberFieldDescriptor(oField.Name)
+                    If oPhoneNumberFD Is Nothing Then Exit Sub
                     oPhoneNumber = CType(oPhoneNumberFD.GetValue(oItem), Act.Framework.Phones.PhoneNumber)
                     ' PhoneNumber-Feld kann bei der Übertragung von VCARDs leer und daher nothing sein!
                     If (oPhoneNumber IsNot Nothing) Then
