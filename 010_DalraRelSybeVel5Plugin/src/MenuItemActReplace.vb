@@ -305,7 +305,7 @@ Imports DalraRel.SybeVel5.Plugin.ActReplace
             Try
                 oActReplace = New ActReplace.ActReplaceClass(oActApp, oActOpt)
             Catch ex As Exception
-
+                MsgBox("ActReplaceClass konnte nicht initialisiert werden." & vbNewLine & vbNewLine & ex.ToString)
             End Try
 
             Try
