@@ -26,10 +26,8 @@ Public Class PatchConfigurationForm
 
         m_oACTPatcher.Configuration.CulturePatchIsActive = Me.cbActivateCulturePatch.Checked
         m_oACTPatcher.Configuration.ShowCultureInfos = Me.cbShowCultureInfos.Checked
-        ' This reads the stored ControlPatch flag, not the checkbox, because that flag is only
-        ' overwritten further down. Moving that assignment above this line changes which value
-        ' decides.
-        If m_oACTPatcher.Configuration.ControlPatchIsActive Then
+        ' This follows the culture patch checkbox, which is also what enables both combo boxes.
+        If Me.cbActivateCulturePatch.Checked Then
             ' Both combo boxes need a selected CultureItem here, otherwise .Culture is read on
             ' Nothing and throws.
             m_oACTPatcher.Configuration.CurrentCulture = CType(Me.cbxCurrentCulture.SelectedItem, DalraRel.SybeVel5.Plugin.Patch.ACTUI.CultureItem).Culture.Name
