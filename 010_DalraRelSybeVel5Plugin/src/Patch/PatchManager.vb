@@ -204,12 +204,15 @@ Public Class PatchManager
 
         ' The watcher is paused while the modal dialog is open, so no screen fixes run while
         ' settings are being edited.
-        m_oClickBot.Stop()
+        If Not m_oClickBot Is Nothing Then m_oClickBot.Stop()
         oForm.ShowDialog()
+        oForm.Dispose()
 
         ' The click bot setting is read after the dialog closes, so a change made in the dialog
         ' takes effect right away.
-        If Me.m_oConfiguration.ClickBotIsActive Then
+        If m_oClickBot Is Nothing Then
+            Exit Sub
+        ElseIf Me.m_oConfiguration.ClickBotIsActive Then
             m_oClickBot.Start()
         Else
             m_oClickBot.Stop()
@@ -241,12 +244,17 @@ Public Class PatchManager
                         ACTPlusPatchName, Patch.enmACTEvent.ClickBotEvent)
             End If
 
-            m_oACTPlusPatch.DoPatches(ACTPlusPatchName, oControl)
+            Try
+                m_oACTPlusPatch.DoPatches(ACTPlusPatchName, oControl)
 
-            If m_oACTPlusPatch.HasAnError Then
-                SetError(m_oACTPlusPatch, "Fehler beim Ausführen vom ACTPlusPatch {0}, ausgelöst durch das ACT!-Ereignis '{1}'.", _
+                If m_oACTPlusPatch.HasAnError Then
+                    SetError(m_oACTPlusPatch, "Fehler beim Ausführen vom ACTPlusPatch {0}, ausgelöst durch das ACT!-Ereignis '{1}'.", _
+                        ACTPlusPatchName, Patch.enmACTEvent.ClickBotEvent)
+                End If
+            Catch ex As Exception
+                SetError(ex, "Fehler beim Ausführen vom ACTPlusPatch {0}, ausgelöst durch das ACT!-Ereignis '{1}'.", _
                     ACTPlusPatchName, Patch.enmACTEvent.ClickBotEvent)
-            End If
+            End Try
         End If
 
         If HasAnError Then
