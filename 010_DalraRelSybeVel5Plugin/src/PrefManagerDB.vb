@@ -268,7 +268,7 @@ Public Class PrefManagerDB
                 If TypeOf value Is String() Then
                     PrefSetStringArray(PrefPath, TryCast(value, String()), userID, PrefType)
                 ElseIf value.GetType.IsArray Then
-                    PrefSetObjectArray(PrefPath, TryCast(value, Object()), userID, PrefType)
+                    PrefSetObjectArray(PrefPath, CType(value, Array).Cast(Of Object)().ToArray(), userID, PrefType)
                 ElseIf TypeOf value Is String Then
                     PrefSetString(PrefPath, TryCast(value, String), userID, PrefType)
                 Else
@@ -484,7 +484,7 @@ Public Class PrefManagerDB
                     End If
 
                     arrayInfoTmp = arrayInfo.Substring(STRINGARRAY_START.Length, arrayInfo.Length - STRINGARRAY_START.Length - STRINGARRAY_END.Length)
-                    keys = arrayInfoTmp.Split(","c)
+                    keys = arrayInfoTmp.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
                     ReDim result(0 To keys.Length - 1)
                     For i = 0 To keys.Length - 1
                         tmpPath = String.Concat(PrefPath, PATH_SEPARATOR, keys(i))
@@ -539,7 +539,7 @@ Public Class PrefManagerDB
                     End If
 
                     arrayInfoTmp = arrayInfo.Substring(ARRAY_START.Length, arrayInfo.Length - ARRAY_START.Length - ARRAY_END.Length)
-                    keys = arrayInfoTmp.Split(","c)
+                    keys = arrayInfoTmp.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
                     ReDim result(0 To keys.Length - 1)
                     For i = 0 To keys.Length - 1
                         tmpPath = String.Concat(PrefPath, PATH_SEPARATOR, keys(i))
