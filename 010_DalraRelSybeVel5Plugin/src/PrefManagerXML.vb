@@ -147,7 +147,7 @@ Public Class PrefManagerXML
             End If
 
             'Group SybeVelItems:
-            Dim oSybeVelItemsList As List(Of XmlItem) = oXmlRoot.filterChildren(SYBEVEL_ITEMS)
+            Dim oSybeVelItemsList As List(Of XmlItem) = oXmlRoot.filterChildren(AUTODATA_ITEMS)
             Dim oSybeVelItems As XmlItem
             If oSybeVelItemsList.Count > 0 Then
                 oSybeVelItems = oSybeVelItemsList.Item(0)
@@ -283,12 +283,14 @@ Public Class PrefManagerXML
         Dim oXmlItem As New XmlItem
         Try
             oXmlItem.Name = xr.Name
+            Dim isEmptyElement As Boolean = xr.IsEmptyElement
             'Attribute:
             While xr.MoveToNextAttribute()
                 Dim attName As String = xr.Name
                 Dim attValue As String = xr.Value
                 oXmlItem.Attributes.Add(attName, attValue)
             End While
+            If isEmptyElement Then Return oXmlItem
 
             While xr.Read
                 Select Case xr.NodeType
