@@ -86,6 +86,9 @@ Public Class Reflect
                     ' No index arguments are passed, so an indexed property throws
                     ' TargetParameterCountException instead of returning Nothing.
                     result = info.GetValue(result, Nothing)
+                Case Else
+                    If showErrorMsg Then MsgBox("Der ObjectPath=" & """" & ObjectPath & """" & " wurde nicht gefunden.")
+                    Return Nothing
             End Select
             ' A Nothing value at any step ends the walk. This includes the last segment, so a
             ' member holding Nothing and a member not found both return Nothing and can only
@@ -292,7 +295,13 @@ Public Class Reflect
                     End If
                     result = info.GetValue(result)
                 Case MemberTypes.Property
-                    Dim info As PropertyInfo = oType.GetProperty(path, System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic)
+                    Dim info As PropertyInfo = Nothing
+                    Try
+                        info = oType.GetProperty(path, System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic)
+                    Catch ex As AmbiguousMatchException
+                        If indexValue Is Nothing Then Throw
+                        info = oType.GetProperty(path, System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic, Nothing, Nothing, New Type() {indexValue.GetType()}, Nothing)
+                    End Try
                     If info Is Nothing Then
                         If showErrorMsg Then
                             Dim sMsg As String = "Der ObjectPath=" & """" & ObjectPath & """" & " wurde nicht gefunden."
@@ -312,10 +321,12 @@ Public Class Reflect
                         ' the enumeration rather than through an indexer. Position 3 means the
                         ' fourth item yielded.
                         If (GetType(System.Collections.ICollection).IsAssignableFrom(info.PropertyType) OrElse _
-                            GetType(System.Collections.Generic.ICollection(Of )).IsAssignableFrom(info.PropertyType)) Then
+                            IsGenericCollection(info.PropertyType)) Then
                             Dim i As Integer = 0
-                            For Each value As Object In DirectCast(info.GetValue(result, Nothing), System.Collections.IEnumerable)
-                                If i = index2Value Then
+                            Dim items As System.Collections.IEnumerable = DirectCast(info.GetValue(result, Nothing), System.Collections.IEnumerable)
+                            result = Nothing
+                            For Each value As Object In items
+                                If TypeOf indexValue Is Integer AndAlso i = index2Value Then
                                     result = value
                                     Exit For
                                 End If
@@ -461,6 +472,14 @@ Public Class Reflect
         ' An exception raised inside the called method surfaces as TargetInvocationException.
         ' A Sub returns Nothing.
         Return resultinfo.Invoke(result, parameters)
+    End Function
+
+    Private Shared Function IsGenericCollection(ByVal t As Type) As Boolean
+        If t.IsGenericType AndAlso t.GetGenericTypeDefinition() Is GetType(System.Collections.Generic.ICollection(Of )) Then Return True
+        For Each itf As Type In t.GetInterfaces()
+            If itf.IsGenericType AndAlso itf.GetGenericTypeDefinition() Is GetType(System.Collections.Generic.ICollection(Of )) Then Return True
+        Next
+        Return False
     End Function
 
 End Class
