@@ -90,6 +90,8 @@ Public Class UmkreisSucheClass : Implements IHasErrorManager
                 Me._Cancel = False
                 Me.oActApp.AddOwnedForm(dlg)
                 dlg.ShowDialog(Me.oActApp)
+                Me.oActApp.RemoveOwnedForm(dlg)
+                dlg.Dispose()
             Catch ex As Exception
                 MsgBox("Fehler beim Anzeigen des Status-Fensters für die UmkreisSuche." & vbNewLine & vbNewLine & ex.ToString)
             End Try
@@ -145,7 +147,7 @@ Public Class UmkreisSucheClass : Implements IHasErrorManager
 
             Dim sSelect As String
             Dim sSQL1 As String = "Select Laenge, Breite From PLZGeoDaten Where PLZ=? And Land = UCase(?)"
-            Dim sSQL2 As String = "Select PLZ, Land From PLZGeoDaten Where Laenge >= '{0}' And Laenge <= '{1}' And Breite >= '{2}' And Breite <= '{3}'"
+            Dim sSQL2 As String = "Select PLZ, Land From PLZGeoDaten Where Val(Laenge) >= {0} And Val(Laenge) <= {1} And Val(Breite) >= {2} And Val(Breite) <= {3}"
 
             Dim i1 As Integer
             Dim i2 As Integer
@@ -274,6 +276,7 @@ Public Class UmkreisSucheClass : Implements IHasErrorManager
                 oDBReader = oDBCommand.ExecuteReader
             Catch exc As Exception
                 MsgBox("Es ist ein Fehler beim Abfragen von Daten in der GeoData-Datenbank aufgetreten." & vbNewLine & exc.Message, MsgBoxStyle.Exclamation, sSourceName)
+                oDBConnection.Close()
                 Exit Sub
             End Try
 
@@ -299,10 +302,14 @@ Public Class UmkreisSucheClass : Implements IHasErrorManager
 
             If Not Double.TryParse(sLaengeNumStr, Globalization.NumberStyles.Any, oNFI, dMaxLaengeNew) Then
                 MsgBox(String.Format("Falscher Laengenwert '{0}'.", sLaengeNumStr), MsgBoxStyle.Exclamation, sSourceName)
+                oDBReader.Close()
+                oDBConnection.Close()
                 Exit Sub
             End If
             If Not Double.TryParse(sBreiteNumStr, Globalization.NumberStyles.Any, oNFI, dMaxBreiteNew) Then
                 MsgBox(String.Format("Falscher Breitenwert '{0}'.", sBreiteNumStr), MsgBoxStyle.Exclamation, sSourceName)
+                oDBReader.Close()
+                oDBConnection.Close()
                 Exit Sub
             End If
 
@@ -332,9 +339,9 @@ Public Class UmkreisSucheClass : Implements IHasErrorManager
             minBreiteGrad = minBreite * 180 / Math.PI
             maxBreiteGrad = maxBreite * 180 / Math.PI
 
-            ' The bounds go into the SQL text as quoted strings and are compared with the stored
-            ' text values. That is why they use "." and the fixed "00.00000" layout; for example,
-            ' 8.5 becomes "08.50000".
+            ' The bounds go into the SQL text as numbers and are compared with the stored text
+            ' values converted by Val. That is why they use "." as the decimal separator; for
+            ' example, 8.5 becomes "08.50000".
             sMinLaengeNew = minLaengeGrad.ToString("00.00000", oNFI)
             sMaxLaengeNew = maxLaengeGrad.ToString("00.00000", oNFI)
             sMinBreiteNew = minBreiteGrad.ToString("00.00000", oNFI)
@@ -405,6 +412,8 @@ Public Class UmkreisSucheClass : Implements IHasErrorManager
                     ' Cancelling leaves the current list unchanged, because results are only shown
                     ' after the loop.
                     If Me._Cancel = True Then
+                        oDBReader.Close()
+                        oDBConnection.Close()
                         Exit Sub
                     End If
                 Catch exc As Exception
