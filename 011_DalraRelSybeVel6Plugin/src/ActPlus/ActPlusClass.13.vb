@@ -437,13 +437,17 @@ Namespace ActPlus
             ctxContactOpportunity_LinkToCompanyOfContact.activate()
         End Sub
         ''' <summary>
-        ''' Only the four link entries built in InitContextMenuCopyLink are switched here. The four
-        ''' splitters created beside them are not passed to this method.
+        ''' The four link entries built in InitContextMenuCopyLink are switched here, together
+        ''' with the four splitters created beside them.
         ''' </summary>
         Private Sub activateCopyLink()
             ctxContactDetail_CopyContactLink.activate()
+            ctxContactDetail_CopyContactLinkSplitter1.activate()
+            ctxCompanyDetail_CopyCompanyLinkSplitter1.activate()
             ctxCompanyDetail_CopyCompanyLink.activate()
+            ctxGroupDetail_CopyGroupLinkSplitter1.activate()
             ctxGroupDetail_CopyGroupLink.activate()
+            ctxOpportunityDetail_CopyOpportunityLinkSplitter1.activate()
             ctxOpportunityDetail_CopyOpportunityLink.activate()
         End Sub
 
