@@ -458,8 +458,8 @@ Partial Public Class ActPlusClass
                                 sInfo = oActApp.ApplicationState.CurrentContact.FullName
                                 ' Do we have activtiy contacts
                                 If oActivities(0).ActivityContacts Is Nothing Then
-                                    ' Enable
-                                    bEnabled = True
+                                    ' No collection to add the contact to, so keep disabled
+                                    bEnabled = False
                                 Else
                                     ' Starts as not linked and only the loop below can turn it
                                     ' off, so an empty ActivityContacts collection leaves the
