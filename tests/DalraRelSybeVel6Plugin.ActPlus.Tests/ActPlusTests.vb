@@ -219,4 +219,37 @@ Public Class ActPlusTests
             Assert.True(h.Dialogs.Count = 0, String.Join("|", h.Dialogs))
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Company detail view, Activities tab, one activity selected: "link to current contact" asks,
+    ''' and Yes adds the current contact to the activity and writes it to the database.
+    ''' </summary>
+    <Fact>
+    Public Sub CompanyActivitiesTab_LinkToCurrentContact_IsSaved()
+        Using h As New TestHost()
+            Dim oPlus As ActPlusClass = Start(h)
+            Dim oContact As Act.Framework.Contacts.Contact = h.App.ApplicationState.CurrentContact
+            Dim oGrid As ListView = Nothing
+            For Each oCompany As Act.Framework.Companies.Company In h.App.ActFramework.Companies.GetCompanies(Nothing)
+                h.App.UICompanyManager.ShowCompany(oCompany)
+                Dim oTab As TabPage = CType(CType(Field(h.App.CurrentView, "TabPagesByName"), IDictionary)("activitiesTab"), TabPage)
+                CType(oTab.Parent, TabControl).SelectedTab = oTab
+                Application.DoEvents()
+                oGrid = CType(Field(Field(oTab, "GridTabPage"), "theGrid"), ListView)
+                If oGrid.Items.Count > 0 Then Exit For
+            Next
+            Assert.NotEmpty(oGrid.Items)
+            oGrid.Items(0).Selected = True
+            Dim oActivity As Act.Framework.Activities.Activity = CType(oGrid.Items(0).Tag, Act.Framework.Activities.Activity)
+            Dim oItem As MenuItems.ActContextMenuItem = CType(Field(oPlus, "ctxCompanyActivities_LinkToCurrentContact"), MenuItems.ActContextMenuItem)
+            Assert.Contains(oItem.MenuItem, oGrid.ContextMenu.MenuItems.Cast(Of MenuItem))
+            Handler(oPlus, "TabActivities_LinkToCurrentContact_Popup", oItem)
+            Assert.True(oItem.MenuItem.Enabled)
+
+            Answer(h, DialogResult.Yes)
+            Handler(oPlus, "TabActivities_LinkToCurrentContact_Click", oItem)
+            Dim oSaved As XElement = XDocument.Load(h.Database).Root.Elements("Activity").Single(Function(x) x.Attribute("id").Value = oActivity.ID.ToString())
+            Assert.Contains(oContact.ID.ToString(), oSaved.Attribute("owners").Value)
+        End Using
+    End Sub
 End Class

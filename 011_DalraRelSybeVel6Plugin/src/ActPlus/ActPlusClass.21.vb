@@ -245,6 +245,7 @@ Partial Public Class ActPlusClass
                            MsgBoxStyle.YesNo, ResACTPlus.TitleLinkToCurrentContact) = MsgBoxResult.Yes Then
 
                     activities(0).ActivityContacts.Add(oActApp.ApplicationState.CurrentContact)
+                    activities(0).Update()
 
                 End If
             End If
