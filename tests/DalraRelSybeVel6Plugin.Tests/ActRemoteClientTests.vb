@@ -50,4 +50,26 @@ Public Class ActRemoteClientTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A custom port that another program already holds: the host can't start, and activate
+    ''' reports it (the registry check that follows keeps the host's error).
+    ''' </summary>
+    <Fact>
+    Public Sub PortInUseIsReported()
+        Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        oListener.Start()
+        Try
+            Using h As New TestHost()
+                h.LogOn()
+                Dim oRemote As DalraRel.SybeVel6.Plugin.ActRemote.ActRemoteClass = CType(GetType(DalraRel.SybeVel6.Plugin.SybeVelManager).GetField("_ActRemote", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(h.Manager), DalraRel.SybeVel6.Plugin.ActRemote.ActRemoteClass)
+                oRemote.HasCustomPort = True
+                oRemote.CustomPortNumber = CType(oListener.LocalEndpoint, Net.IPEndPoint).Port
+                oRemote.activate()
+                Assert.Contains(DalraRel.SybeVel6.Plugin.ActRemote.ResActRemote.KeineRemoteInitialisierung, oRemote.ErrorManager.ErrorText)
+            End Using
+        Finally
+            oListener.Stop()
+        End Try
+    End Sub
+
 End Class

@@ -153,6 +153,7 @@ Public Class ActRemoteClass
 #Region "ActivatorInterface"
     Public Sub activate() Implements IPlugin.activate
         Try
+            oErrorManager.ClearError()
             InitRemoteHost()
             ValidateRegistryEntries()
         Catch ex As Exception
@@ -286,10 +287,6 @@ Public Class ActRemoteClass
     End Sub
 
     Public Sub ValidateRegistryEntries()
-        ' The shared error state is cleared first. When called from activate, this also drops any
-        ' error InitRemoteHost set just before.
-        oErrorManager.ClearError()
-
         Dim bRegKeyExist As Boolean
         Dim bValueExist As Boolean
 
@@ -421,6 +418,10 @@ Public Class ActRemoteClass
                     oRegKey.WriteErrorToEventLog("SybeVel", EventLogEntryType.Error)
                     Exit Sub
                 End If
+            Else
+                oErrorManager.SetError(String.Format(ResActRemote.ErrorWhileValidatingRegistryEntries(), GetModuleName(enmModule.ACTRemote)) & ControlChars.NewLine & ResActRemote.RunACTAsAdmin & ControlChars.NewLine & oRegKey.ErrorMessage)
+                oRegKey.WriteErrorToEventLog("SybeVel", EventLogEntryType.Error)
+                Exit Sub
             End If
         End If
 #End Region
@@ -493,6 +494,10 @@ Public Class RegistryManager
             SetError(ex, ResRegistryManager.MsgErrorWhileOpenRegKey, m_sRegKey)
         End Try
 
+        If Not oRegKey Is Nothing Then
+            oRegKey.Close()
+        End If
+
         Return Not oRegKey Is Nothing
     End Function
 
@@ -514,6 +519,10 @@ Public Class RegistryManager
         Catch ex As Exception
             SetError(ex, ResRegistryManager.MsgErrorWhileCreatinRegKey, m_sRegKey)
         End Try
+
+        If Not oRegKey Is Nothing Then
+            oRegKey.Close()
+        End If
 
         Return Not oRegKey Is Nothing
     End Function
