@@ -581,7 +581,7 @@ Partial Public Class BrowserTabItem
         Try
             Dim sKeyStart As String = "{!"
             Dim sKeyEnd As String = "}"
-            Dim iKeyStart, iKeyEnd As Integer
+            Dim iKeyStart, iKeyEnd, iSearchFrom As Integer
             Dim sTemplate, sKey, sFinished, sTemp As String
 
             If sURL Is Nothing Then Return Nothing
@@ -597,11 +597,11 @@ Partial Public Class BrowserTabItem
             ' %VAR% in the template is expanded but text coming from field values is not.
             sTemplate = System.Environment.ExpandEnvironmentVariables(sTemplate)
 
-            ' Each pass replaces the first remaining "{!...}" and searches again from index 0, so
-            ' placeholders are resolved left to right until none is left.
+            ' Each pass replaces the next "{!...}" and searches on from the end of the inserted
+            ' value, so placeholders are resolved left to right until none is left.
             Do Until False
                 'Start of a Formular-Field:
-                iKeyStart = sTemplate.IndexOf(sKeyStart)
+                iKeyStart = sTemplate.IndexOf(sKeyStart, iSearchFrom)
 
                 'If not found any more, all formular-fields are handled:
                 If iKeyStart = -1 Then
@@ -626,6 +626,7 @@ Partial Public Class BrowserTabItem
                     'in UTF8:
                     sTemplate = sFinished + convertToUTF8(getFieldValue(sKey, EntityID)) + sTemp
                 End If
+                iSearchFrom = sTemplate.Length - sTemp.Length
 
             Loop
         Catch ex As Exception
