@@ -22,6 +22,7 @@ Namespace Global.System.Management
     End Class
 
     Public Class ManagementObjectSearcher
+        Implements IDisposable
         Private ReadOnly m_Query As ObjectQuery
 
         Public Sub New(ByVal scope As ManagementScope, ByVal query As ObjectQuery)
@@ -51,10 +52,13 @@ Namespace Global.System.Management
             Next
             Return New ManagementObjectCollection(oFound)
         End Function
+        ''' <summary>Nothing to release here (the real type frees its COM objects).</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementObjectCollection
-        Implements Collections.IEnumerable
+        Implements Collections.IEnumerable, IDisposable
         Private ReadOnly m_Objects As Collections.Generic.List(Of ManagementObject)
         Friend Sub New(ByVal objects As Collections.Generic.List(Of ManagementObject))
             m_Objects = objects
@@ -62,10 +66,14 @@ Namespace Global.System.Management
         Public Function GetEnumerator() As Collections.IEnumerator Implements Collections.IEnumerable.GetEnumerator
             Return m_Objects.GetEnumerator()
         End Function
+        ''' <summary>Nothing to release here (the real type frees its COM objects).</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     ''' <summary>A Win32_Process instance: ProcessId, Handle, Name; GetOwner.</summary>
     Public Class ManagementObject
+        Implements IDisposable
         Private ReadOnly m_Pid As Integer
         Private ReadOnly m_Name, m_Uid As String
 
@@ -92,5 +100,8 @@ Namespace Global.System.Management
             args(1) = Environment.MachineName
             Return CUInt(0)
         End Function
+        ''' <summary>Nothing to release here (the real type frees its COM objects).</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 End Namespace

@@ -583,7 +583,8 @@ Public Class BrowserTabPage
             m_oError.SetError(ResBrowserTab.errUnableToFindFileX, sPathAndFileName)
         Else
             Try
-                System.Diagnostics.Process.Start(sPathAndFileName, sCommand)
+                Using oProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(sPathAndFileName, sCommand)
+                End Using
             Catch ex As Exception
                 m_oError.SetError(ex, ResBrowserTab.errAnErrorOccurredWhileExecutingKIBrowser)
                 '--- An der ACT-Oberfläche die Fehlermeldung anzeigen
@@ -603,11 +604,12 @@ Public Class BrowserTabPage
 
     Private Function GetProcesssID(sWhereClause As String, sUserName As String) As Integer
         Dim sWMIQuery As String = $"select Handle,ProcessId from Win32_Process where {sWhereClause}"
-        Dim moc As System.Management.ManagementObjectCollection = GetResultFromWMIQuery(sWMIQuery)
+        Using moc As System.Management.ManagementObjectCollection = GetResultFromWMIQuery(sWMIQuery)
         If moc Is Nothing Then Return 0
 
         Dim sProperty(2) As String
         For Each moj As System.Management.ManagementObject In moc
+            Using moj
             Try
                 Call moj.InvokeMethod("GetOwner", sProperty)
             Catch ex As Exception
@@ -619,7 +621,9 @@ Public Class BrowserTabPage
             If ((sProperty(0).ToLower = sUserName.ToLower) And (sProperty(0).Length > 0)) Then
                 Return Convert.ToInt32(moj.GetPropertyValue("ProcessId"))
             End If
+            End Using
         Next
+        End Using
         Return 0
     End Function
 
@@ -659,9 +663,10 @@ Public Class BrowserTabPage
             Try
                 ' New Query with Name instead of ProcessID
                 Dim query = New System.Management.ObjectQuery(WMIQuery)
-                Dim searcher As System.Management.ManagementObjectSearcher = New System.Management.ManagementObjectSearcher(mScope, query)
-                System.Threading.Thread.Sleep(100)
-                objectMOC = searcher.Get()
+                Using searcher As System.Management.ManagementObjectSearcher = New System.Management.ManagementObjectSearcher(mScope, query)
+                    System.Threading.Thread.Sleep(100)
+                    objectMOC = searcher.Get()
+                End Using
             Catch ex As Exception
                 If MsgBox(String.Format("Es ist ein Fehler bei der WMI-Abfrage '{0}' aufgetreten.", WMIQuery) & ControlChars.CrLf & ex.Message & ControlChars.CrLf & "Soll die Systemabfrage wiederholt werden?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     Continue Do
