@@ -87,6 +87,7 @@ Namespace BrowserTab
 
             m_lHandleListView = NullHandleRef
             m_lHandleShellDLLDevView = NullHandleRef
+            m_lHandleHeader = NullHandleRef
 
             Dim lWindowDelegate As EnumChildrenCallback = AddressOf EnumChildren
             ' Reading Handle creates the control's window if needed; the HandleRef keeps the
