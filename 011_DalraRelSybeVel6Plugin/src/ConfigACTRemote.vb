@@ -173,7 +173,8 @@ Public Class ConfigActRemote
             If optACTRemoteConnectionCustom.Checked Then
                 ' Empty text counts as out of range, so OK is disabled and the range message is
                 ' shown.
-                If (Not String.IsNullOrEmpty(txtACTRemotePort.Text) AndAlso checkPort(CInt(txtACTRemotePort.Text))) Then
+                Dim lPort As Integer
+                If (Integer.TryParse(txtACTRemotePort.Text, lPort) AndAlso checkPort(lPort)) Then
                     cmdOk.Enabled = True
                     Return String.Empty
                 Else
