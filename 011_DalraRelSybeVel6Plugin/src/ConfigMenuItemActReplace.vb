@@ -234,7 +234,7 @@ Public Class ConfigMenuItemActReplace
             End If
 
             ' Pressing a modifier alone adds no key code, so only the modifiers go to getKey.
-            If e.KeyCode <> Keys.Alt And e.KeyCode <> Keys.ControlKey And e.KeyCode <> Keys.ShiftKey Then
+            If e.KeyCode <> Keys.Menu And e.KeyCode <> Keys.ControlKey And e.KeyCode <> Keys.ShiftKey Then
                 Me.txtShortcut.Text &= e.KeyCode.ToString
                 ctrlKeys.Add(e.KeyCode)
             End If
