@@ -287,7 +287,7 @@ Public Class ConfigMenuItemAutoData
             End If
             ' Pressing only a modifier records the modifiers alone, and the text then ends with
             ' "+".
-            If e.KeyCode <> Keys.Alt And e.KeyCode <> Keys.ControlKey And e.KeyCode <> Keys.ShiftKey Then
+            If e.KeyCode <> Keys.Menu And e.KeyCode <> Keys.ControlKey And e.KeyCode <> Keys.ShiftKey Then
                 Me.txtShortcut.Text &= e.KeyCode.ToString
                 keyList.Add(e.KeyCode)
             End If
