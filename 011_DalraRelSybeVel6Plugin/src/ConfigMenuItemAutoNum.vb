@@ -414,7 +414,7 @@ Public Class ConfigMenuItemAutoNum
                     oList.Add(Keys.Shift)
                 End If
                 ' A modifier pressed alone adds only its prefix, not a key name.
-                If e.KeyCode <> Keys.Alt And e.KeyCode <> Keys.ControlKey And e.KeyCode <> Keys.ShiftKey Then
+                If e.KeyCode <> Keys.Menu And e.KeyCode <> Keys.ControlKey And e.KeyCode <> Keys.ShiftKey Then
                     txtShortcut.Text = txtShortcut.Text & e.KeyCode.ToString
                     oList.Add(e.KeyCode)
                 End If
