@@ -310,7 +310,7 @@ Namespace Entity
 
                 Dim oSortCriteria() As Act.Shared.Collections.SortCriteria
 
-                oSortCriteria = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+                oSortCriteria = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
                 oCompanyList = oActApp.ActFramework.Companies.GetCompanies(oSortCriteria)
                 oCompanyList.TaggedItems.Clear()
 
@@ -418,7 +418,7 @@ Namespace Entity
                 '------------------------------------------------------------
                 'Firmenliste kopieren
                 Dim oSortCriteria() As Act.Shared.Collections.SortCriteria
-                oSortCriteria = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+                oSortCriteria = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
                 oCompanyList = oActApp.ActFramework.Companies.GetCompanies(oSortCriteria)
                 oCompanyList.TaggedItems.Clear()
 
@@ -506,7 +506,7 @@ Namespace Entity
                 '------------------------------------------------------------
                 'Firmenliste kopieren
                 Dim oSortCriteria() As Act.Shared.Collections.SortCriteria
-                oSortCriteria = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+                oSortCriteria = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
 
                 ' The target list is both the source of candidates and the carrier of the tags.
                 oCompanyList = _TargetList.List
