@@ -435,9 +435,10 @@ Public Class ActContactList
             End If
             oSortCriteria = oActApp.ApplicationState.CurrentContactList.SortCriteria
             oContactList = _TargetList.List
-            ' This clears the tags on the target's own ContactList object, which is then used to
-            ' collect the result.
-            oContactList.TaggedItems.Clear()
+            ' The result is collected in a separate list, so the tags on the target's own
+            ' ContactList object stay as they are.
+            Dim oTaggedList As ContactList = oActApp.ActFramework.Contacts.GetContacts(oSortCriteria)
+            oTaggedList.TaggedItems.Clear()
             If _ActContactListArray Is Nothing Then
                 _ContactList = oContactList
                 Return
@@ -466,11 +467,11 @@ Public Class ActContactList
                     End If
                 Next
                 If (bIsInAtLeastAOne) Then
-                    oContactList.TaggedItems.Add(oContactList(i))
+                    oTaggedList.TaggedItems.Add(oContactList(i))
                 End If
             Next
             Try
-                _ContactList = oContactManager.GetTaggedContacts(oSortCriteria, oContactList)
+                _ContactList = oContactManager.GetTaggedContacts(oSortCriteria, oTaggedList)
             Catch ex As Exception
                 ErrorManager.SetError(ex.Message)
             End Try
