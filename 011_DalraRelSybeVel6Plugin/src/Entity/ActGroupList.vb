@@ -281,7 +281,8 @@ Public Class ActGroupList
             End If
             ' The sort of the current group list is used both for the working list and for the
             ' result.
-            Dim sortCriteria As Act.Shared.Collections.SortCriteria() = CType(Me.oActApp.ApplicationState.CurrentGroupList, DataList(Of IData)).SortCriteria
+            Dim sortCriteria As Act.Shared.Collections.SortCriteria() = Nothing
+            If Me.oActApp.ApplicationState.CurrentGroupList IsNot Nothing Then sortCriteria = CType(Me.oActApp.ApplicationState.CurrentGroupList, DataList(Of IData)).SortCriteria
             Dim olistWork As Act.Framework.Groups.GroupList = oActApp.ActFramework.Groups.GetGroups(sortCriteria)
             Dim oInclude As Boolean
             Dim i, j As Integer
@@ -363,7 +364,8 @@ Public Class ActGroupList
                 _GroupList = _ActGroupListArray(0).List
                 Exit Sub
             End If
-            Dim sortCriteria As Act.Shared.Collections.SortCriteria() = CType(Me.oActApp.ApplicationState.CurrentGroupList, DataList(Of IData)).SortCriteria
+            Dim sortCriteria As Act.Shared.Collections.SortCriteria() = Nothing
+            If Me.oActApp.ApplicationState.CurrentGroupList IsNot Nothing Then sortCriteria = CType(Me.oActApp.ApplicationState.CurrentGroupList, DataList(Of IData)).SortCriteria
             Dim olistWork As Act.Framework.Groups.GroupList = oActApp.ActFramework.Groups.GetGroups(sortCriteria)
             Dim oInclude As Boolean
             Dim i, j As Integer
@@ -434,7 +436,8 @@ Public Class ActGroupList
                 Exit Sub
             End If
 
-            Dim sortCriteria As Act.Shared.Collections.SortCriteria() = CType(Me.oActApp.ApplicationState.CurrentGroupList, DataList(Of IData)).SortCriteria
+            Dim sortCriteria As Act.Shared.Collections.SortCriteria() = Nothing
+            If Me.oActApp.ApplicationState.CurrentGroupList IsNot Nothing Then sortCriteria = CType(Me.oActApp.ApplicationState.CurrentGroupList, DataList(Of IData)).SortCriteria
             ' The target list's own GroupList is the working list, so its tags are cleared and set
             ' here.
             Dim olistWork As Act.Framework.Groups.GroupList = _TargetList.List
