@@ -322,7 +322,11 @@ Namespace Entity
                 End If
 
                 'Chancenliste erstellen
-                oSortCriteria = oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+                If oActApp.ApplicationState.CurrentOpportunities Is Nothing Then
+                    oSortCriteria = Nothing
+                Else
+                    oSortCriteria = oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+                End If
                 oList = oActApp.ActFramework.Opportunities.GetOpportunities(oSortCriteria)
                 oList.TaggedItems.Clear()
 
@@ -422,7 +426,11 @@ Namespace Entity
                 End If
 
                 'Chancenliste erstellen
-                oSortCriteria = oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+                If oActApp.ApplicationState.CurrentOpportunities Is Nothing Then
+                    oSortCriteria = Nothing
+                Else
+                    oSortCriteria = oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+                End If
                 oList = oActApp.ActFramework.Opportunities.GetOpportunities(oSortCriteria)
                 oList.TaggedItems.Clear()
 
@@ -501,6 +509,7 @@ Namespace Entity
             Dim oList As OpportunityList
             Dim oSortCriteria() As SortCriteria
 
+            Dim oTagged As OpportunityList
             Dim bIsInOne As Boolean
 
             Try
@@ -514,10 +523,10 @@ Namespace Entity
 
                 'Chancenliste initialisieren
                 oList = _TargetList.List
-                oList.TaggedItems.Clear()
+                oTagged = oActApp.ActFramework.Opportunities.GetOpportunities(Nothing)
+                oTagged.TaggedItems.Clear()
 
-                ' With no lists to subtract, the result is the target list object itself, with its
-                ' tags already cleared.
+                ' With no lists to subtract, the result is the target list object itself.
                 If _ActOpportunityListArray Is Nothing Then
                     _OpportunityList = oList
                     Exit Sub
@@ -551,13 +560,13 @@ Namespace Entity
                         End If
                     Next
                     If bIsInOne Then
-                        oList.TaggedItems.Add(oList.Item(i))
+                        oTagged.TaggedItems.Add(oList.Item(i))
                     End If
                 Next
 
                 'Chancenliste sortieren
                 Try
-                    _OpportunityList = oOpportunityManager.GetTaggedOpportunities(oSortCriteria, oList)
+                    _OpportunityList = oOpportunityManager.GetTaggedOpportunities(oSortCriteria, oTagged)
                 Catch ex As Exception
                     Me.ErrorManager.SetError(ex.Message)
                 End Try
