@@ -100,11 +100,12 @@ Public Class ActField
             ' display name, the first one in the list wins.
             Dim descriptors As Act.Framework.MutableEntities.MutableEntityFieldDescriptor() = Me.getFields([region])
             Dim fullName As String = Me.getFieldFullName(sDisplayName, descriptors)
-            ' When the display name is not found, _ActRegion has already changed but _Field still
-            ' holds any previously loaded field.
+            ' When the display name is not found, _ActRegion has already changed and _Field is
+            ' cleared, as in loadFieldByName.
             If fullName <> String.Empty Then
                 Me.loadFieldByName([region], fullName)
             Else
+                _Field = Nothing
                 Me.oErrorManager.SetError(String.Format(FieldNotFoundDisplayName,
                                                         ActGlobal.getRegionFieldName([region], False), sDisplayName))
             End If
@@ -278,8 +279,8 @@ Public Class ActField
             ' mutable descriptor.
             Select Case Me.ActRegion
                 Case ActGlobal.ActRegion.Contact
-                    ' Requires a loaded field. If an exception is caught below, the function ends
-                    ' without Return and yields 0, while known failures yield -1.
+                    ' Requires a loaded field. If an exception is caught below, the function
+                    ' yields -1, as do known failures.
                     f = Me.oActFramework.Fields.GetFields(Act.Framework.RecordType.Contact).FindByColumnName(Me._Field.ColumnName)
                 Case ActGlobal.ActRegion.Group
                     f = Me.oActFramework.Fields.GetFields(Act.Framework.RecordType.Group).FindByColumnName(Me._Field.ColumnName)
@@ -300,6 +301,7 @@ Public Class ActField
             End If
         Catch ex As Exception
             MSGlobal.ErrorMsgBox(ex)
+            Return -1
         End Try
     End Function
 #End Region
@@ -316,6 +318,9 @@ Public Class ActField
                 Dim diff As Integer
 
                 fPhone = oActFramework.PhoneManager.GetPhoneNumberFieldDescriptor(oField.Name)
+                If fPhone Is Nothing Then
+                    Return
+                End If
                 ppn = CType(fPhone.GetValue(oItem), Act.Framework.Phones.PhoneNumber)
 
                 If Not (ppn Is Nothing) Then
