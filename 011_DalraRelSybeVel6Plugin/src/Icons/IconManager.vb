@@ -102,7 +102,7 @@ Public Class IconManager
     End Sub
 
     Public Function SelectIcon(ByVal sDefaultIcon As String) As String
-        Dim oFormIconSelection As New FormIconSelection
+        Using oFormIconSelection As New FormIconSelection
 
         FillListViewWithImages(oFormIconSelection.ListViewIcons)
         oFormIconSelection.SelectIcon(sDefaultIcon)
@@ -112,6 +112,7 @@ Public Class IconManager
         Else
             Return oFormIconSelection.GetSelectedIcon()
         End If
+        End Using
 
     End Function
 
