@@ -292,6 +292,7 @@ Public Class MenuItemActReplace
             Try
                 oActReplace = New ActReplace.ActReplaceClass(oActApp, oActOpt)
             Catch ex As Exception
+                MSGlobal.ErrorMsgBox(ex)
             End Try
 
             ' ErrorManager
@@ -306,7 +307,7 @@ Public Class MenuItemActReplace
                 _menuItem.Icon = plugin.ActReplace.ResActReplace.IconACTReplace
 
             Catch ex As Exception
-
+                MSGlobal.ErrorMsgBox(ex)
             End Try
             ' Initialisieren des Praeferenzmanagers
             Try
