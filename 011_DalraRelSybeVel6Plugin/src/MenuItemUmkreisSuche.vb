@@ -432,6 +432,7 @@ Public Class MenuItemUmkreisSuche
                 Me.oUmkreisSuche = New UmkreisSuche.UmkreisSucheClass(Me.oActApp)
 
             Catch ex As Exception
+                MSGlobal.ErrorMsgBox(ex)
             End Try
 
             'Create the Errormanager
@@ -452,6 +453,7 @@ Public Class MenuItemUmkreisSuche
                 Me._menuItem.Icon = ResUmkreisSuche.IconUmkreisSuche
 
             Catch ex As Exception
+                MSGlobal.ErrorMsgBox(ex)
             End Try
 
             '' Den PrefManager initialisieren
