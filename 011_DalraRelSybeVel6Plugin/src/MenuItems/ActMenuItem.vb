@@ -312,8 +312,8 @@ Namespace MenuItems
 
     Private Sub remove()
       Try
-        ' Besides disposing the stored button, every control with the URN prefix is removed from
-        ' all bars, including copies not held here.
+        ' Besides disposing the stored button, every control with this URN (optionally followed by
+        ' ":" and a suffix) is removed from all bars, including copies not held here.
         If (_MenuItem IsNot Nothing) Then
           _MenuItem.Dispose()
           _MenuItem = Nothing
@@ -389,8 +389,8 @@ Namespace MenuItems
         ' URN muss gesetzt werden,
         ' sonst wird die Shortcut-Taste nicht um das fehlende URN ergänzt.
         If Not String.IsNullOrEmpty(_sURNMenu) Then
-          ' Every existing entry with this URN prefix is removed first, so recreating never leaves
-          ' duplicates in any bar.
+          ' Every existing entry with this URN (optionally followed by ":" and a suffix) is removed
+          ' first, so recreating never leaves duplicates in any bar.
           removeMenuItems(_sURNMenu)
         Else
           ErrorManager.SetError(String.Format("Fehler: Für den Menüeintrag [{0}] wurde keine URN festgelegt." & vbCrLf &
@@ -483,7 +483,7 @@ Namespace MenuItems
               removeSubMenuItems(oControl, startString)
 
               'U.a. die Urn des Menüs "URN_ACT_CUSTOM_2110:1"
-              If oControl.Command.StartsWith(startString) Then
+              If oControl.Command = startString OrElse oControl.Command.StartsWith(startString & ":") Then
                 ' Falls Shortcut vorhanden, Shortcut vom Icon entfernen,
                 oControl.ShortcutKeys = New Keys() {}
 
@@ -514,7 +514,7 @@ Namespace MenuItems
             Dim oSubItem As CommandBarControl = oControl.SubItems(i)
             removeSubMenuItems(oSubItem, startString)
 
-            If oSubItem.Command.StartsWith(startString) Then
+            If oSubItem.Command = startString OrElse oSubItem.Command.StartsWith(startString & ":") Then
               oControl.RemoveSubItem(oSubItem)
               ' Iteration updaten
               i = -1
