@@ -160,11 +160,15 @@ Namespace OldConfig
         Public Function checkConfigs() As Boolean
             ' This function checks if the current Configuration is correct
 
-            If Not Me.conf_BrowserTab.repairSettings Then
-                ' Settings that cannot be repaired are replaced by defaults, and the stored values
-                ' are lost.
-                Me.conf_BrowserTab = New BrowserTab.clConfigBrowserTab
+            If Not Me.conf_BrowserTab.checkSettings Then
+                If Not Me.conf_BrowserTab.repairSettings OrElse Not Me.conf_BrowserTab.checkSettings Then
+                    ' Settings that cannot be repaired are replaced by defaults, and the stored values
+                    ' are lost.
+                    Me.conf_BrowserTab = New BrowserTab.clConfigBrowserTab
+                End If
+                Return False
             End If
+            Return True
         End Function
 
 #End Region
