@@ -49,7 +49,7 @@ Namespace Patch
             m_oACTPatcher.Configuration.CulturePatchIsActive = cbActivateCulturePatch.Checked
             m_oACTPatcher.Configuration.ShowCultureInfos = cbShowCultureInfos.Checked
 
-            If m_oACTPatcher.Configuration.ControlPatchIsActive Then
+            If m_oACTPatcher.Configuration.CulturePatchIsActive Then
                 m_oACTPatcher.Configuration.CurrentCulture = DirectCast(cbxCurrentCulture.SelectedItem, CultureItem).Culture.Name
                 m_oACTPatcher.Configuration.CurrentUICulture = DirectCast(cbxCurrentUICulture.SelectedItem, CultureItem).Culture.Name
             End If
@@ -297,18 +297,6 @@ Namespace Patch
 
             While oFormAutoDataPatch.ShowDialog() = Windows.Forms.DialogResult.OK
 
-                ' The old file is deleted before the new one is saved. If the save then fails, the
-                ' dialog reopens with the old file already gone, and the next pass tries the
-                ' delete again and shows that error in a message box.
-                If oAutoCopy.Location <> eLocation Or _
-                    oAutoCopy.GetFileName() <> sOldFilename Then
-                    Try
-                        System.IO.File.Delete(sFolder & "\" & sOldFilename)
-                    Catch ex As System.Exception
-                        MsgBox(ex.Message)
-                    End Try
-                End If
-
                 Select Case oAutoCopy.Location
                     Case PatchLocation.FileAllUsers
                         If Not oAutoCopy.TrySave(m_oACTPatcher.FolderAllUsers) Then
@@ -319,6 +307,18 @@ Namespace Patch
                             Continue While
                         End If
                 End Select
+
+                ' The old file is deleted only after the new one is saved. If the save fails, the
+                ' dialog reopens with the old file still in place. A name that changed only in case
+                ' is the file just saved, so it is kept.
+                If oAutoCopy.Location <> eLocation Or _
+                    String.Compare(oAutoCopy.GetFileName(), sOldFilename, True) <> 0 Then
+                    Try
+                        System.IO.File.Delete(sFolder & "\" & sOldFilename)
+                    Catch ex As System.Exception
+                        MsgBox(ex.Message)
+                    End Try
+                End If
 
                 m_oACTPatcher.AutoDataPatcher.Reset()
                 m_oACTPatcher.AutoDataPatcher.ShowInListView(ListViewAutoDataPatch)
