@@ -317,12 +317,15 @@ Namespace Patch
             objPCForm.Icon = m_oSybeVel.ProductIcon
             ' The click watcher stays stopped while the dialog is open, then follows the possibly
             ' changed ClickBotIsActive setting.
-            m_oClickBot.Stop()
+            If Not m_oClickBot Is Nothing Then m_oClickBot.Stop()
             objPCForm.ShowDialog()
-            If m_oConfiguration.ClickBotIsActive Then
-                m_oClickBot.Start()
-            Else
-                m_oClickBot.Stop()
+            objPCForm.Dispose()
+            If Not m_oClickBot Is Nothing Then
+                If m_oConfiguration.ClickBotIsActive Then
+                    m_oClickBot.Start()
+                Else
+                    m_oClickBot.Stop()
+                End If
             End If
         End Sub
 
@@ -351,14 +354,18 @@ Namespace Patch
                     'kein Error setzen
                 Else
                     'CulturePatch "ActPlus:OnClickBot_%new%" soll ein gesetztes Control haben
-                    oControl = GetControlFromHandle(lHandle)
-                    ' A handle that yields no control is recorded as an error, but the patch is
-                    ' still called, with Nothing as the control.
-                    If oControl Is Nothing Then SetError(ResPatchManager.errWhileExecutingACTPlusPatchXWithEventY, ACTPlusPatchName, enmACTEvent.ClickBotEvent)
-                    m_oACTPlusPatch.DoPatches(ACTPlusPatchName, oControl)
-                    If m_oACTPlusPatch.HasAnError Then
-                        SetError(m_oACTPlusPatch, ResPatchManager.errWhileExecutingACTPlusPatchXWithEventY, ACTPlusPatchName, enmACTEvent.ClickBotEvent)
-                    End If
+                    Try
+                        oControl = GetControlFromHandle(lHandle)
+                        ' A handle that yields no control is recorded as an error, but the patch is
+                        ' still called, with Nothing as the control.
+                        If oControl Is Nothing Then SetError(ResPatchManager.errWhileExecutingACTPlusPatchXWithEventY, ACTPlusPatchName, enmACTEvent.ClickBotEvent)
+                        m_oACTPlusPatch.DoPatches(ACTPlusPatchName, oControl)
+                        If m_oACTPlusPatch.HasAnError Then
+                            SetError(m_oACTPlusPatch, ResPatchManager.errWhileExecutingACTPlusPatchXWithEventY, ACTPlusPatchName, enmACTEvent.ClickBotEvent)
+                        End If
+                    Catch objException As Exception
+                        SetError(objException, ResPatchManager.errWhileExecutingACTPlusPatchXWithEventY, ACTPlusPatchName, enmACTEvent.ClickBotEvent)
+                    End Try
                 End If
             End If
 
