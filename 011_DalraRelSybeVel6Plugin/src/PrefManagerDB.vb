@@ -299,7 +299,12 @@ Public Class PrefManagerDB
             If TypeOf value Is String() Then
                 PrefSetStringArray(PrefPath, TryCast(value, String()), userID, PrefType)
             ElseIf value.GetType.IsArray Then
-                PrefSetObjectArray(PrefPath, TryCast(value, Object()), userID, PrefType)
+                Dim objArr As Object() = TryCast(value, Object())
+                If objArr Is Nothing Then
+                    objArr = New Object(DirectCast(value, Array).Length - 1) {}
+                    DirectCast(value, Array).CopyTo(objArr, 0)
+                End If
+                PrefSetObjectArray(PrefPath, objArr, userID, PrefType)
             ElseIf TypeOf value Is String Then
                 PrefSetString(PrefPath, TryCast(value, String), userID, PrefType)
             Else
@@ -353,9 +358,9 @@ Public Class PrefManagerDB
                         oActFramework.Preferences.UserPreferences.SetObjectValue(PrefPath, value, userID)
                     End If
                 Case PrefOptionAttribute.PrefType.PrivatePref
-                    ' PrefExist checks the current user here as well. The empty Char() placeholder
+                    ' Existence is checked for userID here. The empty Char() placeholder
                     ' is written for userID before the real value.
-                    If Not PrefExist(PrefPath) Then
+                    If Not PrefExistForUser(PrefPath, userID) Then
                         'add empty Value to Preferencestructure
                         'otherwise (on some systems) ACT would ask you to Replace systemwide Preference Values
                         Dim oNullArray As Object = New Char(-1) {}
@@ -449,7 +454,7 @@ Public Class PrefManagerDB
             ' skipped, so the result is then shorter without raising an error.
             For i = 0 To infoParts.Length - 1 'Reihenfolge der Strings ist wichtig
                 path = PrefPath & PATH_SEPARATOR & infoParts(i)
-                If PrefExist(path) Then
+                If PrefExistForUser(path, userID) Then
                     longString &= PrefGetString(path, userID)
                 Else
                     ErrorManager.SetError("Pref """ & path & """ existiert nicht!")
@@ -494,12 +499,12 @@ Public Class PrefManagerDB
                 End If
 
                 stringArrayInfo = retval.Substring(STRINGARRAY_START.Length, retval.Length - STRINGARRAY_START.Length - STRINGARRAY_END.Length)
-                arrayInfo = stringArrayInfo.Split(","c)
+                arrayInfo = stringArrayInfo.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
                 ReDim stringArray(arrayInfo.Length - 1)
 
                 For i = 0 To arrayInfo.Length - 1
                     path = PrefPath & PATH_SEPARATOR & arrayInfo(i)
-                    If PrefExist(path) Then
+                    If PrefExistForUser(path, userID) Then
                         stringArray(i) = PrefGetString(path, userID)
                     Else
                         stringArray(i) = String.Empty
@@ -548,12 +553,12 @@ Public Class PrefManagerDB
                 End If
 
                 stringArrayInfo = retval.Substring(ARRAY_START.Length, retval.Length - ARRAY_START.Length - ARRAY_END.Length)
-                arrayInfo = stringArrayInfo.Split(","c)
+                arrayInfo = stringArrayInfo.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
                 ReDim objectArray(arrayInfo.Length - 1)
 
                 For i = 0 To arrayInfo.Length - 1
                     path = PrefPath & PATH_SEPARATOR & arrayInfo(i)
-                    If PrefExist(path) Then
+                    If PrefExistForUser(path, userID) Then
                         objectArray(i) = PrefGetObject(path, userID)
                     Else
                         objectArray(i) = Nothing
@@ -660,6 +665,15 @@ Public Class PrefManagerDB
             End Try
         Catch ex As Exception
             MSGlobal.ErrorMsgBox(ex)
+        End Try
+    End Function
+
+    Private Function PrefExistForUser(ByVal PrefPath As String, ByVal userID As Guid) As Boolean
+        Try
+            Return (oActFramework.Preferences.UserPreferencesDB.GetUserPreference(PrefPath, userID) IsNot Nothing)
+        Catch ex As Exception
+            ErrorManager.SetError(ex.Message)
+            Return False
         End Try
     End Function
 
@@ -843,7 +857,7 @@ Public Class PrefManagerDB
 
     Private Function checkPref(ByVal PrefPath As String, ByVal userID As Guid, ByVal oType As Type) As Boolean
         Try
-            If PrefExist(PrefPath) Then
+            If PrefExistForUser(PrefPath, userID) Then
                 Dim attr() As Object
                 Dim PrefClass As PrefClassAttribute
                 Dim PrefClassName As String
