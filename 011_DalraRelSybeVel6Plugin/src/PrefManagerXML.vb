@@ -406,13 +406,16 @@ Public Class PrefManagerXML
 
             Dim sKey As String
             Dim sValue As String
-            ' MoveToNextAttribute leaves the reader on the last attribute. The Read below
-            ' moves it on to the element's content.
+            ' MoveToNextAttribute leaves the reader on the last attribute; MoveToElement goes
+            ' back to the element, so a self-closing one ends here. The Read below moves on to
+            ' the element's content.
             While xr.MoveToNextAttribute
                 sKey = xr.Name
                 sValue = xr.Value
                 oXmlItemReturn.Attributes.Add(sKey, sValue)
             End While
+            xr.MoveToElement()
+            If xr.IsEmptyElement Then Return oXmlItemReturn
             While xr.Read
                 Select Case xr.NodeType
                     Case XmlNodeType.Element
