@@ -88,6 +88,11 @@ Public Class Reflect
 						Return Nothing
 					End If
 					result = propertyInfo.GetValue(result, Nothing)
+				Case Else
+					If showErrorMsg Then
+						MsgBox("Der ObjectPath=""" & ObjectPath & """ wurde nicht gefunden.")
+					End If
+					Return Nothing
 			End Select
 			' A Nothing value at any step ends the walk with Nothing. Callers cannot tell a
 			' member holding Nothing from a path that was not found.
@@ -169,6 +174,12 @@ Public Class Reflect
 						Return Nothing
 					End If
 					result = propertyInfo.GetValue(result, Nothing)
+				Case Else
+					If showErrorMsg Then
+						msg = GetErrorMessageUnableToFindObjectPath(ObjectPath, "Unable to find FieldInfo or PropertyInfo <Object>{0}.", parts, intPartIndex)
+						MsgBox(msg)
+					End If
+					Return Nothing
 			End Select
 			If result Is Nothing Then
 				If showErrorMsg Then
@@ -265,6 +276,9 @@ Public Class Reflect
 						Return Nothing
 					End If
 					result = fieldInfo.GetValue(result)
+					If item IsNot Nothing Then
+						result = GetIndexedItem(result, item)
+					End If
 				Case Reflection.MemberTypes.Property
 					propertyInfo = objType.GetProperty(strIndex, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
 					If propertyInfo Is Nothing Then
@@ -277,12 +291,17 @@ Public Class Reflect
 					If item Is Nothing Then
 						result = propertyInfo.GetValue(result, Nothing)
 					Else
-						' For collection properties the index counts elements during
-						' enumeration. "Items(2)" takes the third element yielded. Other
-						' properties get the item passed as an indexer argument.
+						' For collection properties a numeric index counts elements during
+						' enumeration, and a string key is read through Item. "Items(2)" takes
+						' the third element yielded. Other properties get the item passed as an
+						' indexer argument.
 						If GetType(System.Collections.ICollection).IsAssignableFrom(propertyInfo.PropertyType) OrElse _
-								GetType(System.Collections.Generic.ICollection(Of )).IsAssignableFrom(propertyInfo.PropertyType) Then
+								IsGenericCollection(propertyInfo.PropertyType) Then
 
+							If TypeOf item Is String Then
+								result = GetIndexedItem(propertyInfo.GetValue(result, Nothing), item)
+								GoTo MEMBERTYPE_PROPERTY_EXIT_FOR
+							End If
 							intCount = 0
 							For Each intItem In CType(propertyInfo.GetValue(result, Nothing), System.Collections.IEnumerable)
 								If intCount = intIndex Then
@@ -291,11 +310,18 @@ Public Class Reflect
 								End If
 								intCount += 1
 							Next
+							result = Nothing
 MEMBERTYPE_PROPERTY_EXIT_FOR:
 						Else
 							result = propertyInfo.GetValue(result, New Object() {item})
 						End If
 					End If
+				Case Else
+					If showErrorMsg Then
+						msg = GetErrorMessageUnableToFindObjectPath(ObjectPath, "Unable to find FieldInfo or PropertyInfo <Object>{0}.", parts, intPartIndex)
+						MsgBox(msg)
+					End If
+					Return Nothing
 			End Select
 			If result Is Nothing Then
 				If showErrorMsg Then
@@ -386,6 +412,12 @@ MEMBERTYPE_PROPERTY_EXIT_FOR:
 						Return Nothing
 					End If
 					result = propertyInfo.GetValue(result, Nothing)
+				Case Else
+					If showErrorMsg Then
+						msg = GetErrorMessageUnableToFindObjectPath(ObjectPath, "Unable to find FieldInfo or PropertyInfo <Object>{0}.", parts, intPartIndex)
+						MsgBox(msg)
+					End If
+					Return Nothing
 			End Select
 			If result Is Nothing Then
 				If showErrorMsg Then
@@ -547,6 +579,33 @@ MEMBERTYPE_PROPERTY_EXIT_FOR:
 		End Try
 
 		Return True
+	End Function
+
+	Private Shared Function IsGenericCollection(ByVal t As Type) As Boolean
+		Dim genericCollection As Type = GetType(System.Collections.Generic.ICollection(Of ))
+		If t.IsGenericType AndAlso t.GetGenericTypeDefinition() Is genericCollection Then
+			Return True
+		End If
+		For Each iface As Type In t.GetInterfaces()
+			If iface.IsGenericType AndAlso iface.GetGenericTypeDefinition() Is genericCollection Then
+				Return True
+			End If
+		Next
+		Return False
+	End Function
+
+	Private Shared Function GetIndexedItem(ByVal collection As Object, ByVal item As Object) As Object
+		If TypeOf item Is String Then
+			Return CallByName(collection, "Item", CallType.Get, item)
+		End If
+		Dim intCount As Integer = 0
+		For Each element As Object In CType(collection, System.Collections.IEnumerable)
+			If intCount = CInt(item) Then
+				Return element
+			End If
+			intCount += 1
+		Next
+		Return Nothing
 	End Function
 
 	Private Shared Function GetErrorMessageUnableToFindObjectPath(ObjectPath As String, Message As String, ByVal aPath() As String, ByVal PathLevel As Integer) As String
