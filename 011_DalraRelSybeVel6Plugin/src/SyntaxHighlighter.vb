@@ -69,6 +69,7 @@ Partial Public Class SyntaxHighlighter
                 EnableHighlight = True
             End If
         Catch ex As Exception
+            EnableHighlight = True
             ErrorMsgBox(ex)
         End Try
     End Sub
@@ -87,6 +88,7 @@ Partial Public Class SyntaxHighlighter
                 EnableHighlight = True
             End If
         Catch ex As Exception
+            EnableHighlight = True
             ErrorMsgBox(ex)
         End Try
     End Sub
