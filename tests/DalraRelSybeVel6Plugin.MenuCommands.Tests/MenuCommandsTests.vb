@@ -66,13 +66,20 @@ Public Class MenuCommandsTests
         oItem.FieldPLZ = "TBL_CONTACT.BUSINESS_POSTALCODE"
         oItem.FieldLand = "TBL_CONTACT.BUSINESS_COUNTRY"
         h.App.UIContactManager.ShowContact(Contact(h, sContact))
+        Dim bOK As Boolean = False
         h.OnDialog = Function(f)
                          If TypeOf f Is StatusForm1 Then Return False
                          Dim frm As UmkreisSuche.FormUmkreisSuche = TryCast(f, UmkreisSuche.FormUmkreisSuche)
                          If frm Is Nothing Then Return True
+                         ' (still open after OK: the dialog refused it, and the user cancels)
+                         If bOK Then
+                             frm.DialogResult = DialogResult.Cancel
+                             Return True
+                         End If
                          If sZIP IsNot Nothing Then frm.txbZIP.Text = sZIP
                          frm.numRadius.Text = sRadius
                          frm.DialogResult = DialogResult.OK
+                         bOK = True
                          Return True
                      End Function
         Click(h, "ms-ui://DalraRel/SybeVel/UmkreisSuche/", oItem)
@@ -226,7 +233,8 @@ Public Class MenuCommandsTests
     End Sub
 
     ''' <summary>
-    ''' An unknown postcode and a record without postcode are reported, and the current list stays.
+    ''' An unknown postcode is reported; for a record without postcode the dialog refuses OK until
+    ''' one is typed (here the user cancels). The current list stays.
     ''' </summary>
     <Fact>
     Public Sub UmkreisSuche_UnknownOrMissingPostcode_Reported()
@@ -241,8 +249,7 @@ Public Class MenuCommandsTests
             oContact("TBL_CONTACT.BUSINESS_POSTALCODE") = ""
             oContact.Update()
             SearchAround(h, "Peter Schmidt", Nothing, "10")
-            Assert.Equal(2, Shown(h).Length)
-            Assert.Contains(UmkreisSuche.ResMSGeoDat.ErrMissingZIP, Shown(h)(1))
+            Assert.All(Shown(h), Sub(s) Assert.Equal("FormUmkreisSuche", s))
             Assert.Equal(iCount, h.App.ApplicationState.CurrentContactList.Count)
         End Using
     End Sub

@@ -32,9 +32,13 @@ Public Class FormUmkreisSuche
 
     Private Sub txbZIP_Validating(ByVal sender As Object, _
                                   ByVal e As System.ComponentModel.CancelEventArgs) Handles txbZIP.Validating
-        ' Only shows the error icon; e.Cancel is left unchanged.
+        ' Shows the error icon, and a filled field clears it. Only the closing check of an OK
+        ' sets e.Cancel, so the focus may leave the field and Cancel still closes the dialog.
         If String.IsNullOrEmpty(txbZIP.Text) Then
             ErrorProvider.SetError(txbZIP, ResUmkreisSuche.ErrMissingZIP)
+            If sender Is Me AndAlso Me.DialogResult = DialogResult.OK Then e.Cancel = True
+        Else
+            ErrorProvider.SetError(txbZIP, String.Empty)
         End If
     End Sub
 
@@ -42,6 +46,9 @@ Public Class FormUmkreisSuche
                                       ByVal e As System.ComponentModel.CancelEventArgs) Handles cbxCountry.Validating
         If String.IsNullOrEmpty(cbxCountry.Text) Then
             ErrorProvider.SetError(cbxCountry, ResUmkreisSuche.ErrMissingCountry)
+            If sender Is Me AndAlso Me.DialogResult = DialogResult.OK Then e.Cancel = True
+        Else
+            ErrorProvider.SetError(cbxCountry, String.Empty)
         End If
     End Sub
 
