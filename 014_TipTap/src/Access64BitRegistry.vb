@@ -19,7 +19,7 @@ Module Access64BitRegistry
     <DllImport("advapi32.dll", CharSet:=CharSet.Auto)> _
     Private Function RegOpenKeyEx(ByVal hKey As IntPtr, ByVal subKey As String, _
                                  ByVal ulOptions As Int32, ByVal samDesired As Int32, _
-                                 ByRef phkResult As Int32) As Int32
+                                 ByRef phkResult As IntPtr) As Int32
     End Function
 
     ''' <summary>
@@ -35,9 +35,9 @@ Module Access64BitRegistry
 
         Dim result As Int32
         Dim rights As Int32 = CInt(RegistryRights.ReadKey)
-        ' Write rights replace the read rights instead of adding to them.
-        If writable Then rights = CInt(RegistryRights.WriteKey)
-        Dim rKey As Int32
+        ' Write rights are added to the read rights.
+        If writable Then rights = rights Or CInt(RegistryRights.WriteKey)
+        Dim rKey As IntPtr
         ' The view flag is ORed into the access mask, e.g. KEY_READ 131097 Or KEY_WOW64_64KEY 256
         ' gives 131353.
         result = RegOpenKeyEx(_getRegistryKeyHandle(parentKey), _
@@ -46,8 +46,8 @@ Module Access64BitRegistry
         ' Any nonzero result is a Win32 error code, such as a missing key or denied access.
         If Not result = 0 Then Return Nothing
 
-        Dim _key As New IntPtr(rKey)
-        Return _pointerToRegistryKey(_key, writable, False)
+        Dim _key As IntPtr = rKey
+        Return _pointerToRegistryKey(_key, writable, True)
     End Function
 
     Private Function _getRegistryKeyHandle( _
