@@ -219,6 +219,7 @@ Public Class CallHistoryManager
                     Dim lDiff As TimeSpan = Now().Subtract(oItem.CallStartDate)
                     If lDiff.Days >= g_Configuration.FormTipTap.RemoveOldCalls Then
                         Remove.Add(oItem.CallID)
+                        Change.Remove(oItem.CallID)
                     Else
                         m_CallList.Add(oItem)
                     End If
@@ -921,9 +922,9 @@ Public Class CallHistoryManager
 
         For i = 0 To m_CallList.Count - 1
             If m_CallList(i).CallState = CallHistoryItemStates.Connected Or m_CallList(i).CallState = CallHistoryItemStates.OnHold Then
-                ' TimeSpan.Hours is the hour component (0 to 23), not the total. 26 hours
-                ' gives 2, and 7 hours 59 minutes gives 7.
-                If Now.Subtract(m_CallList(i).CallStartDate).Hours < 8 Then ' There is a problem with this code
+                ' TimeSpan.TotalHours is the full duration in hours, so only calls shorter
+                ' than 8 hours in total are updated.
+                If Now.Subtract(m_CallList(i).CallStartDate).TotalHours < 8 Then
                     Me.UpdateDurationInListViewItem(m_CallList(i))
                 End If
             End If

@@ -44,4 +44,24 @@ Public Class HistoryTests
         Assert.Equal({True, True, False, False}, oIDs.Select(Function(id) oNext.CallExists(id)).ToArray())
     End Sub
 
+    ''' <summary>A call left connected that is also older than the age limit is removed by the next start, which loads the rest.</summary>
+    <Fact>
+    Public Sub AnOldCallLeftConnectedIsRemovedWhenTheHistoryIsLoaded()
+        Dim sFile As String = IO.Path.Combine(AppFolder(NewConfigHome()), "callhistory.mdb")
+        g_Configuration = New TipTap.Configuration.TipTapConfiguration
+        Dim oHistory As New CallHistoryManager(sFile, "TBL_TipTap_CallHistory")
+        Dim oOld As New CallHistoryItem With {.CallID = Guid.NewGuid, .CallNumber = "030123456", .CallState = CallHistoryItemStates.Connected,
+            .CallDirection = CallHistoryItemDirection.Incoming, .CallStartDate = Now.AddDays(-10)}
+        Dim oNew As New CallHistoryItem With {.CallID = Guid.NewGuid, .CallNumber = "040123456", .CallState = CallHistoryItemStates.Call_Completed,
+            .CallDirection = CallHistoryItemDirection.Outgoing, .CallStartDate = Now.AddDays(-1), .CallEndDate = Now.AddDays(-1).AddMinutes(1)}
+        oHistory.AddHistoryItem(oOld)
+        oHistory.AddHistoryItem(oNew)
+
+        g_Configuration.FormTipTap.RemoveOldCalls = 7
+        Dim oNext As New CallHistoryManager(sFile, "TBL_TipTap_CallHistory")
+        oNext.Load()
+        Assert.False(oNext.HasAnError, oNext.ErrorMessage)
+        Assert.Equal({False, True}, {oOld.CallID, oNew.CallID}.Select(Function(id) oNext.CallExists(id)).ToArray())
+    End Sub
+
 End Class
