@@ -122,7 +122,7 @@ Public Class CallSearchManager : Inherits BaseErrorMessage
                                 If sData.Length <= m_dtSearch.Columns(i).MaxLength Then
                                     oNewRow(i) = sData
                                 Else
-                                    oNewRow(i) = sData.Substring(0, m_dtSearch.Columns(i).MaxLength - 1)
+                                    oNewRow(i) = sData.Substring(0, m_dtSearch.Columns(i).MaxLength)
                                 End If
                             End If
                         Else
@@ -451,7 +451,7 @@ Public Class CallSearchManager : Inherits BaseErrorMessage
             ' description unchanged.
             If sValue.Length < 4 Then Exit Sub
 
-            sValue = sValue.Replace("*", "\*")
+            sValue = sValue.Replace("*", "[*]")
             aRows = SelectLookupDataRows(sValue)
             If aRows Is Nothing Then Exit Sub
 
