@@ -125,6 +125,18 @@ Public Class ProgramTests
         Assert.Equal("TAPIEx Simulated Line 1", oReloaded.Tapi.DeviceName)
     End Sub
 
+    ''' <summary>A popup duration of 0 (no popup), one of the offered values, stays 0 when the preferences are accepted.</summary>
+    <Fact>
+    Public Sub APopupDurationOfZeroIsKeptByThePreferences()
+        Dim sHome As String = NewConfigHome()
+        Dim sConfig As String = IO.Path.Combine(AppFolder(sHome), "config.xml")
+        Dim oConfig As New TipTapConfiguration
+        oConfig.FormPopup.PopupDuration = 0
+        oConfig.Save(sConfig)
+        RunJob(sHome, "prefs", sConfig)
+        Assert.Equal(0, TipTapConfiguration.Load(sConfig).FormPopup.PopupDuration)
+    End Sub
+
     <Fact>
     Public Sub NumbersAreSplitIntoCountryAreaAndLocalPartFromTheAreaCodeData()
         Dim oSeen = RunJob(NewConfigHome(), "numbers")

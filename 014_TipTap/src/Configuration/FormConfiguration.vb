@@ -142,10 +142,10 @@ Public Class FormConfiguration
             cbxPopupDuration.Items.Add(Durations(idex).ToString)
             If Durations(idex) = Configuration.FormPopup.PopupDuration Then cbxPopupDuration.SelectedIndex = idex
         Next
-        ' A stored 0 selects index 0, and a value not in the list leaves the index at -1. Both
-        ' cases are forced to index 1, so the combo then shows 3. For example, a stored 7 loads as
+        ' A stored 0 selects index 0, and a value not in the list leaves the index at -1. That
+        ' case is forced to index 1, so the combo then shows 3. For example, a stored 7 loads as
         ' 3.
-        If cbxPopupDuration.SelectedIndex <= 0 Then cbxPopupDuration.SelectedIndex = 1
+        If cbxPopupDuration.SelectedIndex < 0 Then cbxPopupDuration.SelectedIndex = 1
 
         lvDataSources.Items.Clear()
         For Each DSI As Settings.DataSourceItem In Configuration.DataSourceList
@@ -435,6 +435,7 @@ Public Class FormConfiguration
         Do
             DSC.ShowDialog()
             If DSC.DialogResult <> System.Windows.Forms.DialogResult.OK Then
+                DSC.Dispose()
                 Exit Sub
             End If
 
@@ -455,10 +456,14 @@ Public Class FormConfiguration
                 Exit Do
             End If
         Loop
+        DSC.Dispose()
 
         ModuleMain.g_Configuration.DataSourceList.Add(DSII)
 
-        lvDataSources.Items.Add(DSII.Name, DSII.Type).SubItems.Add(DSII.Tag)
+        With lvDataSources.Items.Add(DSII.Name, DSII.Type)
+            .Tag = DSII.ID
+            .SubItems.Add(DSII.Tag)
+        End With
         CheckDataSourceCount()
         AutoSizeListViewColumns()
 
@@ -724,7 +729,7 @@ Public Class FormConfiguration
         End If
     End Sub
 
-    Private Sub TabControl_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl.TabIndexChanged
+    Private Sub TabControl_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl.SelectedIndexChanged
         If TabControl.SelectedTab Is tabACTRemote Then
             If optACTRemoteConnectionCustom.Checked Then TimerClipboard.Enabled = True Else TimerClipboard.Enabled = False
         Else
