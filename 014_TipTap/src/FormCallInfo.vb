@@ -222,8 +222,9 @@ Public Class FormCallInfo
     End Function
 
     Private Sub TimerPopUp_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles TimerPopUp.Tick
-        ' The timer is re-enabled at the end only when the phase is not End, so the End step runs
-        ' once.
+        ' The timer is re-enabled at the end only when this tick did not start in End, so the End
+        ' step runs once.
+        Dim ePhaseAtStart As BlendPhase = m_BlendPhase
         TimerPopUp.Enabled = False
         Select Case m_BlendPhase
             Case BlendPhase.Start
@@ -270,7 +271,7 @@ Public Class FormCallInfo
                 SendToTopOfDesktop(Me, False)
         End Select
 
-        If m_BlendPhase <> BlendPhase.End Then
+        If ePhaseAtStart <> BlendPhase.End Then
             TimerPopUp.Enabled = True
         End If
 
