@@ -212,9 +212,9 @@ Public Class FormCreateACTHistory
     Public Function GetSelectedHistoryID() As Integer
         'Falls HistoryType-Auswahl ungültig ist, Standard-Eintrag (Anruf) auswählen
         If Me.cbxHistoryType.SelectedItem Is Nothing Then
-            ' 1 is returned whenever no history type is selected, for example when the chosen
+            ' 17 is returned whenever no history type is selected, for example when the chosen
             ' activity has none.
-            Return 1
+            Return 17
         End If
         Return DirectCast(Me.cbxHistoryType.SelectedItem, HistoryType).ID
     End Function
