@@ -29,7 +29,7 @@ Public Class FormDialNumber
         End If
 
         If Me.m_bIsDTMFDialModus Then
-            Me.Text += " DTMF"
+            Me.Text = Me.Text.Replace("DTMF", String.Empty).Trim() + " DTMF"
         Else
             ' Drops a "DTMF" suffix left by an earlier Init.
             Me.Text = Me.Text.Replace("DTMF", String.Empty).Trim()
