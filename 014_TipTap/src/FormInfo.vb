@@ -155,8 +155,12 @@ Public Class FormInfo
     End Sub
     Private Sub lvRegistrierung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvRegistrierung.Click
         ' Copies the value column (index 1), not the name.
-        CopyTextToClipboard(Me.lvRegistrierung.FocusedItem.SubItems(1).Text)
-        MsgBox(String.Format(GlobalRes.msgTheValueWasCopiedInTheClipboard, Me.lvRegistrierung.FocusedItem.SubItems(1).Text))
+        Try
+            CopyTextToClipboard(Me.lvRegistrierung.FocusedItem.SubItems(1).Text)
+            MsgBox(String.Format(GlobalRes.msgTheValueWasCopiedInTheClipboard, Me.lvRegistrierung.FocusedItem.SubItems(1).Text))
+        Catch ex As System.Runtime.InteropServices.ExternalException
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        End Try
     End Sub
     '-------------------------------------------------------------------------------------------------------------
     ' Dateidetails kopieren in die Zwischenablage
@@ -169,18 +173,22 @@ Public Class FormInfo
         End Try
     End Sub
     Private Sub lvProgramDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvProgramDetails.Click
-        CopyTextToClipboard(Me.lvProgramDetails.FocusedItem.SubItems(1).Text)
-        MsgBox(String.Format(GlobalRes.msgTheValueWasCopiedInTheClipboard, Me.lvProgramDetails.FocusedItem.SubItems(1).Text))
+        Try
+            CopyTextToClipboard(Me.lvProgramDetails.FocusedItem.SubItems(1).Text)
+            MsgBox(String.Format(GlobalRes.msgTheValueWasCopiedInTheClipboard, Me.lvProgramDetails.FocusedItem.SubItems(1).Text))
+        Catch ex As System.Runtime.InteropServices.ExternalException
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        End Try
     End Sub
     Private Sub CopyTextToClipboard(ByVal sText As String)
         Dim oDO As New DataObject
         Try
             oDO.SetData(DataFormats.Text, sText)
             ' Any clipboard exception, for example while another process holds the clipboard, is
-            ' swallowed here. Without the copy flag, the text is not kept once the program exits.
+            ' passed on to the caller. Without the copy flag, the text is not kept once the program exits.
             Clipboard.SetDataObject(oDO)
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -215,6 +223,7 @@ Public Class FormInfo
         Dim oHTTPBrowser As HTTPBrowser
         Dim sVersion As String
         Dim iCount As Integer
+        Dim oPageVersion As Version = Nothing
 
         Me.Cursor = Cursors.WaitCursor
         ' SecurityProtocol is static and process-wide, so this replaces the protocol set for every
@@ -244,7 +253,7 @@ Public Class FormInfo
                         MsgBox(oHTTPBrowser.ErrorMessage, MsgBoxStyle.Exclamation)
                         Exit For
 
-                    ElseIf sVersion = Assembly.GetExecutingAssembly.GetName.Version.ToString Then
+                    ElseIf Version.TryParse(sVersion, oPageVersion) AndAlso oPageVersion <= Assembly.GetExecutingAssembly.GetName.Version Then
                         MsgBox(GlobalRes.msgInstallationIsCurrentVersion, MsgBoxStyle.Information)
                         Exit For
 
