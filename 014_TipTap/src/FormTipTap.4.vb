@@ -127,7 +127,7 @@ Partial Public Class FormTipTap
         End With
 
         'TAPI einschalten...
-        DoCommandActivateTAPI()
+        If g_Configuration.Tapi.DeviceName.Length > 0 Then DoCommandActivateTAPI()
 
         'Dialogbuttons true setzen...
         UpdateSpeedDialButtons()
@@ -268,7 +268,7 @@ Partial Public Class FormTipTap
         ' was never switched off.
         Me.TimerCallPuffer.Enabled = True
         If _frmDialNumber IsNot Nothing Then
-            _frmDialNumber.Close()
+            _frmDialNumber.Dispose()
             _frmDialNumber = Nothing
         End If
     End Sub
@@ -752,7 +752,6 @@ Partial Public Class FormTipTap
         For i = 0 To 3
             If i = 0 Then
                 sPhoneNumber = PhoneNumber
-                i = 1
             Else
                 sPhoneNumber = PhoneNumber.Substring(0, PhoneNumber.Length - i) & "0"
             End If
