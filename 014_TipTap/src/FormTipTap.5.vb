@@ -136,7 +136,7 @@ Do_Exit:
     Private Sub DoCommandCreateACTHistory(ByVal oCallItemWithACTData As CallHistoryItem, _
                                           ByVal oCallItemWithCallData As CallHistoryItem)
 
-        Dim oFormCreateACTHistory As FormCreateACTHistory
+        Dim oFormCreateACTHistory As FormCreateACTHistory = Nothing
         Dim oACTApplication As ACTApplication = Nothing
         Dim oGuid As Guid
         Dim nHistoryCount As Integer
@@ -270,6 +270,7 @@ Do_Exit:
         End Select
 
 Do_Exit:
+        If oFormCreateACTHistory IsNot Nothing Then oFormCreateACTHistory.Dispose()
         Cursor = Cursors.Default
         PrintStatus(String.Empty, False)
         TimerCallPuffer.Enabled = True
@@ -510,6 +511,7 @@ Do_Exit:
         m_bIgnoreEnter = True
         oInfo = New FormInfo
         oInfo.ShowDialog()
+        oInfo.Dispose()
         oInfo = Nothing
     End Sub
     ''' <summary>
@@ -530,7 +532,7 @@ Do_Exit:
         If g_Configuration.SpeedDialList.Count > 0 _
            AndAlso _
            (lSpeedDialNumber >= 0 And _
-           lSpeedDialNumber <= g_Configuration.SpeedDialList.Count And _
+           lSpeedDialNumber < g_Configuration.SpeedDialList.Count And _
            lSpeedDialNumber <= 9) _
            Then
             DoCommandSpeedDial(g_Configuration.SpeedDialList(lSpeedDialNumber))
