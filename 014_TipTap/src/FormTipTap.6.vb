@@ -820,7 +820,7 @@ Partial Public Class FormTipTap
         If Me.ilButtonImages.Images.Count >= 13 Then
             If Not String.IsNullOrEmpty(sNumbers) Then
                 Me.tspCallingNumbers.Image = Me.ilButtonImages.Images(12)
-            Else
+            ElseIf Me.ilButtonImages.Images.Count >= 14 Then
                 Me.tspCallingNumbers.Image = Me.ilButtonImages.Images(13)
             End If
         End If
