@@ -173,25 +173,30 @@ Inherits BaseErrorMessage
         oResponseStream = oResponse.GetResponseStream()
         lLoop = 0
         ' Only a content type containing "utf-8" after its first character selects UTF-8. Anything
-        ' else is decoded as UTF-7.
+        ' else is decoded as Latin-1.
         If oResponse.ContentType.ToLower.IndexOf("utf-8") > 0 Then
             oEncode = System.Text.Encoding.UTF8
         Else
-            oEncode = System.Text.Encoding.UTF7
+            oEncode = System.Text.Encoding.GetEncoding("iso-8859-1")
         End If
         oResultHTML = New StringBuilder
-        Do
-            lBytesRead = oResponseStream.Read(aBuffer, 0, aBuffer.Length)
-            If lBytesRead > 0 Then
-                oResultHTML.Append(oEncode.GetString(aBuffer, 0, lBytesRead))
-                ' This lets Windows Forms handle pending messages between chunks, so UI event
-                ' handlers can run before Browse returns.
-                System.Windows.Forms.Application.DoEvents()
-            End If
-            lLoop = lLoop + 1
-        Loop While Not lBytesRead = 0
-        ' Closing the response hands its connection back: a provider takes only two at a time.
-        oResponse.Close()
+        Dim oDecoder As System.Text.Decoder = oEncode.GetDecoder()
+        Dim aChars(oEncode.GetMaxCharCount(aBuffer.Length)) As Char
+        Try
+            Do
+                lBytesRead = oResponseStream.Read(aBuffer, 0, aBuffer.Length)
+                If lBytesRead > 0 Then
+                    oResultHTML.Append(aChars, 0, oDecoder.GetChars(aBuffer, 0, lBytesRead, aChars, 0))
+                    ' This lets Windows Forms handle pending messages between chunks, so UI event
+                    ' handlers can run before Browse returns.
+                    System.Windows.Forms.Application.DoEvents()
+                End If
+                lLoop = lLoop + 1
+            Loop While Not lBytesRead = 0
+        Finally
+            ' Closing the response hands its connection back: a provider takes only two at a time.
+            oResponse.Close()
+        End Try
         m_sHTMLCode = oResultHTML.ToString
         ' Whitespace is collapsed before entities are decoded, so runs of &nbsp; stay as several
         ' spaces. Hidden spans are removed last and therefore see the decoded text.
@@ -305,7 +310,7 @@ Inherits BaseErrorMessage
         aReplace(4) = ">"
         aReplace(5) = "®"
         aReplace(6) = "©"
-        aReplace(7) = "€"
+        aReplace(7) = ChrW(&H2022)
         aReplace(8) = "TM"
         aReplace(9) = "ä"
         aReplace(10) = "Ä"
@@ -314,11 +319,12 @@ Inherits BaseErrorMessage
         aReplace(13) = "ö"
         aReplace(14) = "Ö"
         aReplace(15) = "ß"
-        ' Replacement runs in table order. Because &amp; is decoded before &lt; and &gt;,
-        ' "&amp;lt;" ends up as "<".
+        ' Replacement runs in table order, except that &amp; is decoded last, so
+        ' "&amp;lt;" ends up as "&lt;".
         For lLoop = 0 To aBy.Length - 1
-            oText.Replace(aBy(lLoop), aReplace(lLoop))
+            If lLoop <> 1 Then oText.Replace(aBy(lLoop), aReplace(lLoop))
         Next lLoop
+        oText.Replace(aBy(1), aReplace(1))
         sUnicode = "\\[Uu]\+*([0-9A-Fa-f]{4})"
         oUnicode = New System.Text.RegularExpressions.Regex(sUnicode)
         ReplaceSpecialChars = oUnicode.Replace( _
@@ -349,11 +355,13 @@ Inherits BaseErrorMessage
             m_oMatches = Nothing
         Else 'If m_sHTMLCode.Length = 0 Then
             Try
-                ' MatchCollection is evaluated lazily, so a timeout can be thrown later when Count
-                ' or an item is read, outside this Try.
+                ' MatchCollection is evaluated lazily, so Count is read here to run the whole
+                ' match inside this Try.
                 m_oMatches = m_oRegExp.Matches(m_sHTMLCode)
+                Dim lCount As Int32 = m_oMatches.Count
             Catch oEx As Exception
                 SetError(oEx.Message)
+                m_oMatches = Nothing
             End Try
         End If
     End Sub
