@@ -221,11 +221,11 @@ Public Class SingletonController
         ' Erzeugen des Proxy-Objekts für den Client
         Try
             singletonObjServer = DirectCast(Activator.GetObject(GetType(SingletonController), sRemotingUrl), SingletonController)
+            ' Aufruf einer Remoting-Methode
+            If singletonObjServer IsNot Nothing Then singletonObjServer.Receive(s)
         Catch ex As Exception
             MsgBox("Es ist ein Fehler beim Erstellen des Remoting-Client-Channels aufgetreten." & ControlChars.NewLine & ex.Message)
         End Try
-        ' Aufruf einer Remoting-Methode
-        If singletonObjServer IsNot Nothing Then singletonObjServer.Receive(s)
     End Sub
 
     ''' <summary>
@@ -306,10 +306,10 @@ Public Class SingletonController
         Const sRemotingSubkey As String = "SOFTWARE\Jalnelia-Solsanor\Remoting\{0}"
         Const sRemotingValue As String = "RemotingURL"
         Try
-            Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(String.Format(sRemotingSubkey, Application.ProductName))
-            key.SetValue(sRemotingValue, sURL)
-            ' Closing writes the value through (Mono's registry is a file that another start reads).
-            key.Close()
+            ' Closing the key at End Using writes the value through (Mono's registry is a file that another start reads).
+            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(String.Format(sRemotingSubkey, Application.ProductName))
+                key.SetValue(sRemotingValue, sURL)
+            End Using
         Catch ex As Exception
             MsgBox(String.Format("Es konnte nicht der Wert '{0}' in der Registry unter 'HKCU\{1}\{2}' gesetzt werden.", sURL, String.Format(sRemotingSubkey, Application.ProductName), sRemotingValue) & ControlChars.NewLine & ex.Message, MsgBoxStyle.Information)
         End Try
@@ -338,12 +338,13 @@ Public Class SingletonController
         Const sRemotingSubkey As String = "SOFTWARE\Jalnelia-Solsanor\Remoting\{0}"
         Const sRemotingValue As String = "RemotingURL"
 
-        Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(String.Format(sRemotingSubkey, Application.ProductName))
-        If (key IsNot Nothing) Then
-            Return CStr(key.GetValue(sRemotingValue, String.Empty))
-        Else
-            Return String.Empty
-        End If
+        Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(String.Format(sRemotingSubkey, Application.ProductName))
+            If (key IsNot Nothing) Then
+                Return CStr(key.GetValue(sRemotingValue, String.Empty))
+            Else
+                Return String.Empty
+            End If
+        End Using
     End Function
 
     ''' <summary>
