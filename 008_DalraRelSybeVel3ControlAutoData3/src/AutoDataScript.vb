@@ -66,7 +66,7 @@ Public Class AutoDataScript
             If hasAnError Then Return Nothing
             sValue = sValue.Replace("""", """""").Replace(ChrW(&H201C).ToString, ChrW(&H201C) & ChrW(&H201C)).Replace(ChrW(&H201D).ToString, ChrW(&H201D) & ChrW(&H201D))
             sBuffer = sBuffer.Substring(0, iPos1) & sValue & sBuffer.Substring(iPos2 + 1)
-            iPos1 = sBuffer.IndexOf("{!")
+            iPos1 = sBuffer.IndexOf("{!", iPos1 + sValue.Length)
         Loop
         Return sBuffer
     End Function
@@ -744,6 +744,7 @@ Public Class AutoDataScript
 
             ' Owned by the application window so the dialog stays in front of it.
             m_ACTApp.AddOwnedForm(oForm)
+            Try
 
             Select Case oForm.ShowDialog(m_ACTApp)
                 Case System.Windows.Forms.DialogResult.OK
@@ -763,6 +764,10 @@ Public Class AutoDataScript
                     m_bCanceled = True
                     Return ""
             End Select
+            Finally
+                m_ACTApp.RemoveOwnedForm(oForm)
+                oForm.Dispose()
+            End Try
 
         End If
 
@@ -1031,6 +1036,7 @@ Public Class AutoDataScript
 
 
         m_ACTApp.AddOwnedForm(oForm)
+        Try
 
         Select Case oForm.ShowDialog(m_ACTApp)
             Case System.Windows.Forms.DialogResult.OK
@@ -1067,6 +1073,10 @@ Public Class AutoDataScript
                 m_bCanceled = True
                 Return ""
         End Select
+        Finally
+            m_ACTApp.RemoveOwnedForm(oForm)
+            oForm.Dispose()
+        End Try
 
         Return ""
     End Function

@@ -163,6 +163,15 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub PlaceholderInFieldValue_IsKeptAsText()
+        Using h As New TestHost
+            h.SetValue("User 3", "to {!First Name}")
+            h.Control.Source = "Return ""<{!User 3}>"""
+            Assert.Equal("<to {!First Name}>", h.Control.calcSource(h.Control.Source, ActGlobal.ActRegion.Contact))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScriptApi_GetAndSetFieldValue()
         Using h As New TestHost
             h.Control.Source = "AutoData.setFieldValue(""User 2"", AutoData.getFieldValue(""City"") & ""!"")" & vbCrLf & "Return ""ok"""
