@@ -14,13 +14,13 @@ Friend Class TargetFieldSelectionEditor
         If edSvc Is Nothing Then
             Return value
         End If
-        Dim frmSelect As New TargetFieldSelectionForm
+        Using frmSelect As New TargetFieldSelectionForm
         Dim lResult As System.Windows.Forms.DialogResult
 
         ' The picker receives the current value before either dialog opens.
         frmSelect.Value = value
 
-        Dim fRegionForm As New RegionSelectionForm
+        Using fRegionForm As New RegionSelectionForm
         Dim dRegion As System.Windows.Forms.DialogResult
         Dim lText As String
         Dim lValue As Object
@@ -60,6 +60,8 @@ Friend Class TargetFieldSelectionEditor
             Return value
 
         End If
+        End Using
+        End Using
 
 
     End Function
