@@ -577,7 +577,7 @@ Partial Public Class SourceSelectionForm
 
     Private Sub cmdSelectPicklists_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectPicklists.Click
         Dim OldSelection As String = txtStringList.Text
-        Dim Dialog As New PickListSelectionForm
+        Using Dialog As New PickListSelectionForm
         Dialog.Value = OldSelection
         Select Case Dialog.ShowDialog()
             Case DialogResult.OK
@@ -591,6 +591,7 @@ Partial Public Class SourceSelectionForm
                 txtStringList.Text = Text
             Case DialogResult.Cancel
         End Select
+        End Using
     End Sub
 
 #Region " Methoden zum ein- und ausgeblendeten der nötigen Controls"
