@@ -91,7 +91,7 @@ Public Class AutoDataDesigner
     End Sub
     Protected Sub SaveAutoData(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim form As New SaveFileDialog
+            Using form As New SaveFileDialog
             form.Title = ResAutoData.SaveAutoData
             form.ValidateNames = True
             form.OverwritePrompt = True
@@ -114,6 +114,7 @@ Public Class AutoDataDesigner
                 Dim xiAutoDatas As XmlItem = pm.buildXmlItemAutoData(Me, Nothing)
                 pm.writeXML(form.FileName, xiAutoDatas)
             End If
+            End Using
 
 
         Catch ex As Exception
@@ -122,7 +123,7 @@ Public Class AutoDataDesigner
     End Sub
     Protected Sub LoadAutoData(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim form As New OpenFileDialog
+            Using form As New OpenFileDialog
             form.Title = ResAutoData.LoadAutoData
             form.ValidateNames = True
 
@@ -155,6 +156,7 @@ Public Class AutoDataDesigner
                     Next
                 End If
             End If
+            End Using
 
 
         Catch ex As Exception
