@@ -90,8 +90,10 @@
         m_AutoDataFormSize = New Drawing.Size(160, 270)
         ' SourceComment and MsgText are format strings; {0} is replaced with the source value or
         ' the output.
-        m_sSourceComment = m_Res.GetText(clRes.enmResText.propSourceCommentStandard, "{0}")
-        m_sMsgText = m_Res.GetText(clRes.enmResText.propMsgTextStandard, "{0}")
+        If Not m_Res Is Nothing Then
+            m_sSourceComment = m_Res.GetText(clRes.enmResText.propSourceCommentStandard, "{0}")
+            m_sMsgText = m_Res.GetText(clRes.enmResText.propMsgTextStandard, "{0}")
+        End If
         m_bRefreshLoadedViews = False
 
     End Sub
