@@ -705,7 +705,7 @@ Public Property FlatStyle() As FlatStyle
       iCloserLnth = sCloser.Length
 
       Do While 1
-        iPos1 = sBuffer.IndexOf(sOpener)
+        iPos1 = sBuffer.IndexOf(sOpener, iPos1)
         If iPos1 = -1 Then Exit Do
         iPos2 = sBuffer.IndexOf(sCloser, iPos1)
 
@@ -716,13 +716,14 @@ Public Property FlatStyle() As FlatStyle
         Dim sField As String = sBuffer.Substring(iPos1 + iOpenerLnth, iPos2 - (iPos1 + iOpenerLnth))
 
         ' Each pass replaces the leftmost "{!...}" with the current record's value and then
-        ' searches again from the start. The loop ends once no "{!" is left. The value is
+        ' searches on after the inserted value. The loop ends once no "{!" follows. The value is
         ' formatted in en-US and has its quotes doubled. Placeholders name a field by its display
         ' name, not its internal name.
         sRight = sBuffer.Substring(iPos2 + iCloserLnth, sBuffer.Length - (iPos2 + iCloserLnth))
 
         'Wenn hier ein Skript ausgewertet wird, dann soll der Wert des Feldes mit Culture EnUS zurück gegeben werden (4.10.2007)
         sBuffer = sLeft & escapeScriptValue(getFieldValue(sField, lFormularMode, True)) & sRight
+        iPos1 = sBuffer.Length - sRight.Length
 
       Loop
 
