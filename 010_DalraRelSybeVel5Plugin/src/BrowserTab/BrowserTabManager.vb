@@ -472,8 +472,8 @@ Namespace BrowserTab
         ''' </summary>
         Public Sub addBrowserTabGroup(ByVal oBrowserTabItem As BrowserTabItem)
             Try
-                Me.setValidName(oBrowserTabItem, Me._BrowserTabsGroup.ToArray, )
                 oBrowserTabItem.ID = Me.getFreeID(ActGlobal.ActRegion.Group)
+                Me.setValidName(oBrowserTabItem, Me._BrowserTabsGroup.ToArray, )
                 oBrowserTabItem.ActRegion = ActGlobal.ActRegion.Group
                 AddHandler oBrowserTabItem.SettingsChanged, AddressOf Me.SettingsChanged
                 AddHandler oBrowserTabItem.WantToMoveUp, AddressOf Me.BrowserTabMoveUp
@@ -682,8 +682,8 @@ Namespace BrowserTab
         ''' </summary>
         Public Sub addBrowserTabCompany(ByVal oBrowserTabItem As BrowserTabItem)
             Try
-                Me.setValidName(oBrowserTabItem, Me._BrowserTabsCompany.ToArray, )
                 oBrowserTabItem.ID = Me.getFreeID(ActGlobal.ActRegion.Company)
+                Me.setValidName(oBrowserTabItem, Me._BrowserTabsCompany.ToArray, )
                 oBrowserTabItem.ActRegion = ActGlobal.ActRegion.Company
                 AddHandler oBrowserTabItem.SettingsChanged, AddressOf Me.SettingsChanged
                 AddHandler oBrowserTabItem.WantToMoveUp, AddressOf Me.BrowserTabMoveUp
@@ -890,8 +890,8 @@ Namespace BrowserTab
         ''' </summary>
         Public Sub addBrowserTabOpportunity(ByVal oBrowserTabItem As BrowserTabItem)
             Try
-                Me.setValidName(oBrowserTabItem, Me._BrowserTabsOpportunity.ToArray, )
                 oBrowserTabItem.ID = Me.getFreeID(ActGlobal.ActRegion.Opportunity)
+                Me.setValidName(oBrowserTabItem, Me._BrowserTabsOpportunity.ToArray, )
                 oBrowserTabItem.ActRegion = ActGlobal.ActRegion.Opportunity
                 AddHandler oBrowserTabItem.SettingsChanged, AddressOf Me.SettingsChanged
                 AddHandler oBrowserTabItem.WantToMoveUp, AddressOf Me.BrowserTabMoveUp
