@@ -272,6 +272,7 @@ Namespace Fields
                 End If
             Catch ex As Exception
                 MsgBox("Fehler in ActField.getLength()" & ControlChars.NewLine & ControlChars.NewLine & ex.ToString)
+                Return -1
             End Try
         End Function
 
