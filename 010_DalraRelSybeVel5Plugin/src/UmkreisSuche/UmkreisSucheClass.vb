@@ -359,6 +359,7 @@ Public Class UmkreisSucheClass : Implements IHasErrorManager
                 oDBReader = oDBCommand.ExecuteReader
             Catch exc As Exception
                 MsgBox("Es ist ein Fehler beim Abfragen von Daten in der GeoData-Datenbank aufgetreten." & vbNewLine & exc.Message, MsgBoxStyle.Exclamation, sSourceName)
+                oDBConnection.Close()
                 Exit Sub
             End Try
 
