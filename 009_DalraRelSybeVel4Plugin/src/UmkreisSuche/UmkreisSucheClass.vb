@@ -139,9 +139,9 @@ Namespace UmkreisSuche
                 ' this order: postal code, then country. The country is compared upper-cased via
                 ' Jet's UCase.
                 Dim sFromPLZLand As String = "Select Laenge, Breite From PLZGeoDaten Where PLZ=? And Land = UCase(?)"
-                ' Filled with String.Format, not parameters. The bounds sit in quotes, so Jet
-                ' compares them as text against the stored coordinates.
-                Dim sFromLaengeBreite As String = "Select PLZ, Land From PLZGeoDaten Where Laenge >= '{0}' And Laenge <= '{1}' And Breite >= '{2}' And Breite <= '{3}'"
+                ' Filled with String.Format, not parameters. The bounds are numbers, and Jet's Val
+                ' turns the stored coordinate text into numbers for the comparison.
+                Dim sFromLaengeBreite As String = "Select PLZ, Land From PLZGeoDaten Where Val(Laenge) >= {0} And Val(Laenge) <= {1} And Val(Breite) >= {2} And Val(Breite) <= {3}"
                 ' The geodata database is expected under the common program files folder. The Jet
                 ' 4.0 provider is only available to 32-bit processes.
                 Dim sgeodataConnectionString As String = String.Concat("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=", System.Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles), "\DalraRel\geodata.mdb;Persist Security Info=False")
@@ -312,8 +312,7 @@ Namespace UmkreisSuche
                     Dim dMaxBreiteGRA As Double = dMaxBreiteRAD * 180 / Math.PI
 
                     ' "00.00000" gives at least two integer digits and five decimals, e.g. 8.5
-                    ' becomes "08.50000". The text comparison in the second query depends on this
-                    ' layout.
+                    ' becomes "08.50000".
                     Dim sMinLaenge As String = dMinLaengeGRA.ToString("00.00000", oNumberFormatInfo)
                     Dim sMaxLaenge As String = dMaxLaengeGRA.ToString("00.00000", oNumberFormatInfo)
                     Dim sMinBreite As String = dMinBreiteGRA.ToString("00.00000", oNumberFormatInfo)
