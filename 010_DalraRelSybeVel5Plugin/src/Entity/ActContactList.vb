@@ -459,7 +459,11 @@ Namespace Entity
                 End If
 
                 'Sortierkritierien ermitteln
-                oActSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+                If Me.oActApp.ApplicationState.CurrentContactList Is Nothing Then
+                    oActSortCriteriaArray = Nothing
+                Else
+                    oActSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+                End If
 
                 'Erzeuge neue Kontaktliste und kopiere alle Elemente in diese
                 oContactList = oActApp.ActFramework.Contacts.GetContacts(oActSortCriteriaArray)
@@ -566,7 +570,11 @@ Namespace Entity
                 End If
 
                 'Sortierkritierien ermitteln
-                oActSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+                If Me.oActApp.ApplicationState.CurrentContactList Is Nothing Then
+                    oActSortCriteriaArray = Nothing
+                Else
+                    oActSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+                End If
 
                 'Zielliste laden und Markierungen zurücksetzen
                 oContactList = Me._TargetList.List
