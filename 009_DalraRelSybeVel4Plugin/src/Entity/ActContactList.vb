@@ -167,7 +167,11 @@ Namespace Entity
 				' Every contact in the database is a candidate, sorted like the current contact
 				' list. Example: three lists of 10, 20 and 30 contacts in a database of 5000
 				' contacts give 5000 passes, each with up to three Contains checks.
-				oSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+				If Me.oActApp.ApplicationState.CurrentContactList Is Nothing Then
+					oSortCriteriaArray = Nothing
+				Else
+					oSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+				End If
 				oDummyLKT = Me.oActApp.ActFramework.Contacts.GetContacts(oSortCriteriaArray)
 				' Tags are cleared first so that only contacts tagged in this run end up in the
 				' result.
@@ -282,7 +286,11 @@ Namespace Entity
 					Exit Sub
 				End If
 
-				oSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+				If Me.oActApp.ApplicationState.CurrentContactList Is Nothing Then
+					oSortCriteriaArray = Nothing
+				Else
+					oSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+				End If
 				' As with the intersection, all contacts are the candidates, and their tags are
 				' cleared before the pass.
 				oDummyLKT = Me.oActApp.ActFramework.Contacts.GetContacts(oSortCriteriaArray)
@@ -374,7 +382,11 @@ Namespace Entity
 					Me.ErrorManager.SetError("Status Fenster konnte nicht initialisiert werden.")
 					Exit Sub
 				End If
-				oSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+				If Me.oActApp.ApplicationState.CurrentContactList Is Nothing Then
+					oSortCriteriaArray = Nothing
+				Else
+					oSortCriteriaArray = Me.oActApp.ApplicationState.CurrentContactList.SortCriteria
+				End If
 
 				'TargetList initialisieren
 				oDummyLKT = Me._TargetList.List
