@@ -606,6 +606,8 @@ Namespace Entity
                 ' This local hides the _Group field, so collecting contacts never touches the
                 ' group stored by addGroup.
                 Dim _Group As Groups.Group
+                Dim oSortCriteria As SortCriteria() = Nothing
+                If oActApp.ApplicationState.CurrentContactList IsNot Nothing Then oSortCriteria = oActApp.ApplicationState.CurrentContactList.SortCriteria
 
                 Try
 
@@ -619,8 +621,8 @@ Namespace Entity
 
                         _Group = CType(_GroupList.GetMutableEntity(i), Groups.Group)
                         ' Each group's contacts come in the sort order of the current contact
-                        ' list, so CurrentContactList must be set.
-                        ContactList = _Group.GetContacts(oActApp.ApplicationState.CurrentContactList.SortCriteria)
+                        ' list, when one is shown.
+                        ContactList = _Group.GetContacts(oSortCriteria)
 
                         oStatus.progressBar1.Value = i + 1
                         oStatus.progressBar2.Minimum = 00
@@ -665,7 +667,7 @@ Namespace Entity
                 Try
                     ' The unique IDs are reloaded as one contact list in the current contact sort
                     ' order.
-                    ContactList = oActApp.ActFramework.Contacts.GetContactsByID(oActApp.ApplicationState.CurrentContactList.SortCriteria, GuidList.ToArray())
+                    ContactList = oActApp.ActFramework.Contacts.GetContactsByID(oSortCriteria, GuidList.ToArray())
                     _ContactList = New ActContactList(oActApp)
                     Me._ContactList.loadByContactList(ContactList)
                 Catch ex As Exception
