@@ -588,6 +588,8 @@ Public Class ActCompanyList
             Dim I, J As Integer
             Dim oCompany As Company
             Dim oContactList As ContactList
+            Dim oSortCriteria As SortCriteria() = Nothing
+            If oActApp.ApplicationState.CurrentContactList IsNot Nothing Then oSortCriteria = oActApp.ApplicationState.CurrentContactList.SortCriteria
             Try
                 oStatusForm.progressBar1.Minimum = 0
                 oStatusForm.progressBar1.Maximum = _CompanyList.Count
@@ -598,7 +600,7 @@ Public Class ActCompanyList
                 For I = 0 To _CompanyList.Count - 1
                     oCompany = _CompanyList.GetMutableEntity(I)
 
-                    oContactList = oCompany.GetContacts(oActApp.ApplicationState.CurrentContactList.SortCriteria)
+                    oContactList = oCompany.GetContacts(oSortCriteria)
 
                     oStatusForm.progressBar1.Value = I + 1
 
@@ -640,7 +642,7 @@ Public Class ActCompanyList
             Try
                 ' The collected contacts are fetched again by ID, in the current contact list's
                 ' sort order.
-                oContactList = oActApp.ActFramework.Contacts.GetContactsByID(oActApp.ApplicationState.CurrentContactList.SortCriteria, oContactIDList.ToArray())
+                oContactList = oActApp.ActFramework.Contacts.GetContactsByID(oSortCriteria, oContactIDList.ToArray())
                 _ContactList = New ActContactList(oActApp)
                 _ContactList.loadByContactList(oContactList)
             Catch ex As Exception
