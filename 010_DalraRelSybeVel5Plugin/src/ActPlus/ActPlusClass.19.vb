@@ -114,7 +114,7 @@ Namespace ActPlus
           If oSelectedActivities IsNot Nothing AndAlso oSelectedActivities.Length = 1 AndAlso oSelectedActivities(0) IsNot Nothing AndAlso Me.oActApp.ApplicationState.CurrentContact IsNot Nothing Then
             sContactName = Me.oActApp.ApplicationState.CurrentContact.FullName()
             If oSelectedActivities(0).ActivityContacts Is Nothing Then
-              bEnabled = True
+              bEnabled = False
             Else
               ' Enabled by default, and cleared only if the open contact is already among the
               ' activity's contacts.
