@@ -348,9 +348,9 @@ Namespace ActPlus
                     ' stays disabled and keeps the caption without a name.
                     If Not aSelectedActivities Is Nothing AndAlso aSelectedActivities.Length = 1 AndAlso Not aSelectedActivities(0) Is Nothing AndAlso Not oActApp.ApplicationState.CurrentContact Is Nothing Then
                         sContact = oActApp.ApplicationState.CurrentContact.FullName
-                        ' A Nothing contact collection counts as "not linked yet".
+                        ' A Nothing contact collection leaves nothing to add the contact to.
                         If aSelectedActivities(0).ActivityContacts Is Nothing Then
-                            blnEnable = True
+                            blnEnable = False
                         Else
                             ' Enabled is assumed first and cleared at the first contact whose Key
                             ' equals the current contact's ID. An empty ActivityContacts
