@@ -181,12 +181,17 @@ Partial Public Class ActPlusClass
     End Sub
 
     ''' <summary>
-    ''' Hides one copy-link item per detail view. List views are not touched here.
+    ''' Hides the copy-link item and its splitter on each detail view. List views are not
+    ''' touched here.
     ''' </summary>
     Private Sub deactivateCopyLink()
         ctxContactDetail_CopyContactLink.deactivate()
+        ctxContactDetail_CopyContactLinkSplitter1.deactivate()
+        ctxCompanyDetail_CopyCompanyLinkSplitter1.deactivate()
         ctxCompanyDetail_CopyCompanyLink.deactivate()
+        ctxGroupDetail_CopyGroupLinkSplitter1.deactivate()
         ctxGroupDetail_CopyGroupLink.deactivate()
+        ctxOpportunityDetail_CopyOpportunityLinkSplitter1.deactivate()
         ctxOpportunityDetail_CopyOpportunityLink.deactivate()
     End Sub
 
