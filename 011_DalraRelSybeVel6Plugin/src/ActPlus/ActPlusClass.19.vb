@@ -100,10 +100,10 @@ Namespace ActPlus
                             ' names the contact when the item is disabled because it is already
                             ' linked.
                             sContact = oActApp.ApplicationState.CurrentContact.FullName
-                            ' An activity with no contact collection counts as not linked, so the
-                            ' command is enabled.
+                            ' An activity with no contact collection has nothing to add the
+                            ' contact to, so the command stays disabled.
                             If IsNothing(oActivities(0).ActivityContacts) = True Then
-                                bEnabled = True
+                                bEnabled = False
                             Else
                                 bEnabled = True
                                 ' ActivityContacts holds ActivityContact entries rather than
