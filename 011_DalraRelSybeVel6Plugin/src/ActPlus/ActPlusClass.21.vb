@@ -182,9 +182,9 @@ Partial Public Class ActPlusClass
                         If Not oActApp.ApplicationState.CurrentContact Is Nothing Then
                             currentContactText = oActApp.ApplicationState.CurrentContact.FullName
 
-                            ' A Nothing contact collection counts as not linked.
+                            ' A Nothing contact collection has nothing to add the contact to.
                             If activities(0).ActivityContacts Is Nothing Then
-                                enableCurrentContactMenu = True
+                                enableCurrentContactMenu = False
                             Else
                                 ' Assume not linked until an entry matches. The loop stops at the
                                 ' first match.
