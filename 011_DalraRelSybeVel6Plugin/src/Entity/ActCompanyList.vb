@@ -508,12 +508,11 @@ Namespace Entity
                 Dim oSortCriteria() As Act.Shared.Collections.SortCriteria
                 oSortCriteria = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
 
-                ' The target list is both the source of candidates and the carrier of the tags.
+                ' The target list is the source of candidates. The result is collected in a
+                ' separate list, so the tags on the target's own list object stay as they are.
                 oCompanyList = _TargetList.List
-                ' This clears the tags on the target's own list object, since List hands out the
-                ' same reference. Any tags it held before are lost, and the tags set below stay on
-                ' that object after the call.
-                oCompanyList.TaggedItems.Clear()
+                Dim oTaggedList As Act.Framework.Companies.CompanyList = oActApp.ActFramework.Companies.GetCompanies(oSortCriteria)
+                oTaggedList.TaggedItems.Clear()
 
                 If _ActCompanyListArray Is Nothing Then
                     ' With no lists to subtract, the target list itself becomes the result, not a
@@ -550,12 +549,12 @@ Namespace Entity
                     Next
 
                     If Success = True Then
-                        oCompanyList.TaggedItems.Add(oCompanyList(i))
+                        oTaggedList.TaggedItems.Add(oCompanyList(i))
                     End If
                 Next
 
                 Try
-                    _CompanyList = oCompanyManager.GetTaggedCompanies(oSortCriteria, oCompanyList)
+                    _CompanyList = oCompanyManager.GetTaggedCompanies(oSortCriteria, oTaggedList)
                 Catch ex As Exception
                     ErrorManager.SetError(ex.Message)
                 End Try
