@@ -438,13 +438,14 @@ Public Class ActGroupList
 
             Dim sortCriteria As Act.Shared.Collections.SortCriteria() = Nothing
             If Me.oActApp.ApplicationState.CurrentGroupList IsNot Nothing Then sortCriteria = CType(Me.oActApp.ApplicationState.CurrentGroupList, DataList(Of IData)).SortCriteria
-            ' The target list's own GroupList is the working list, so its tags are cleared and set
-            ' here.
+            ' The target list's own GroupList is the working list. The result is tagged on a
+            ' separate list, so the tags on the target's own list stay as they are.
             Dim olistWork As Act.Framework.Groups.GroupList = _TargetList.List
+            Dim olistTagged As Act.Framework.Groups.GroupList = oActApp.ActFramework.Groups.GetGroups(sortCriteria)
             Dim oInclude As Boolean
             Dim i, j As Integer
-            olistWork.TaggedItems.Clear()
-            ' With no lists to exclude, the result is the target list with all tags cleared.
+            olistTagged.TaggedItems.Clear()
+            ' With no lists to exclude, the result is the target list itself.
             If _ActGroupListArray Is Nothing Then
                 _GroupList = olistWork
                 Exit Sub
@@ -475,12 +476,12 @@ Public Class ActGroupList
                     End If
                 Next
                 If oInclude Then
-                    olistWork.TaggedItems.Add(olistWork(i))
+                    olistTagged.TaggedItems.Add(olistWork(i))
                 End If
             Next
             Try
                 Dim olist As Act.Framework.Groups.GroupList
-                olist = oGroupManager.GetTaggedGroups(sortCriteria, olistWork)
+                olist = oGroupManager.GetTaggedGroups(sortCriteria, olistTagged)
                 _GroupList = olist
             Catch ex As Exception
                 Me.ErrorManager.SetError(ex.Message)
