@@ -499,8 +499,7 @@ Namespace Entity
         End Function
 
         ''' <summary>
-        ''' Requires _TargetList to be set and CurrentOpportunities to be non-Nothing. Otherwise the
-        ''' outer Catch is reached before any work.
+        ''' Requires _TargetList to be set. Otherwise the outer Catch is reached before any work.
         ''' </summary>
         Public Sub loadInvert_Start(ByVal sender As Object, ByVal e As EventArgs)
             Dim oStatus As StatusForm1
@@ -519,7 +518,11 @@ Namespace Entity
                     Exit Sub
                 End If
 
-                oSortCriteria = oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+                If oActApp.ApplicationState.CurrentOpportunities Is Nothing Then
+                    oSortCriteria = Nothing
+                Else
+                    oSortCriteria = oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+                End If
 
                 'Chancenliste initialisieren
                 oList = _TargetList.List
