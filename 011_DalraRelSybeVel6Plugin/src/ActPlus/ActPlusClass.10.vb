@@ -85,7 +85,7 @@ Partial Public Class ActPlusClass
                 InitContextMenuGoto(oMenuImage, 10)
                 InitContextMenuCopyLink(oMenuImage, 0)
             Catch ex As Exception
-
+                oErrorManager.SetError("Menüs konnten nicht initialisiert werden: " & ex.Message)
             End Try
 
             Try
