@@ -545,7 +545,7 @@ Public Class ActGroupList
                     ' The entity is cast to Group so that GetContacts can be called. Contacts are
                     ' sorted like the current contact list.
                     oGroup = CType(CObj(_GroupList.GetMutableEntity(i)), Act.Framework.Groups.Group)
-                    oContactList = oGroup.GetContacts(Me.oActApp.ApplicationState.CurrentContactList.SortCriteria)
+                    oContactList = oGroup.GetContacts(If(Me.oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, Me.oActApp.ApplicationState.CurrentContactList.SortCriteria))
                     oStatus.progressBar1.Value = i + 1
                     ' The second bar tracks the contacts of the current group and restarts at 0
                     ' for each group.
@@ -581,7 +581,7 @@ Public Class ActGroupList
             Try
                 ' All collected contacts are fetched again in one call by ID, in the sort of the
                 ' current contact list.
-                oContactList = oActApp.ActFramework.Contacts.GetContactsByID(Me.oActApp.ApplicationState.CurrentContactList.SortCriteria, oContactIDList.ToArray())
+                oContactList = oActApp.ActFramework.Contacts.GetContactsByID(If(Me.oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, Me.oActApp.ApplicationState.CurrentContactList.SortCriteria), oContactIDList.ToArray())
                 _ContactList = New ActContactList(oActApp)
                 _ContactList.loadByContactList(oContactList)
             Catch ex As Exception
