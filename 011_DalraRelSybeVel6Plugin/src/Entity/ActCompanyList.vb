@@ -624,7 +624,7 @@ Namespace Entity
                         ' Contacts are read from each company directly, so they are found even
                         ' when they are not in the current contact list. They use the contact
                         ' list's sort order.
-                        oContacts = oCompany.GetContacts(oActApp.ApplicationState.CurrentContactList.SortCriteria)
+                        oContacts = oCompany.GetContacts(If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria))
 
                         oStatus.progressBar1.Value = index1 + 1
                         oStatus.progressBar2.Minimum = 0
@@ -659,7 +659,7 @@ Namespace Entity
                 Try
                     ' All collected contacts are fetched in one call by ID, in the current contact
                     ' list's sort order.
-                    oContacts = oActApp.ActFramework.Contacts.GetContactsByID(oActApp.ApplicationState.CurrentContactList.SortCriteria, aGuidList.ToArray())
+                    oContacts = oActApp.ActFramework.Contacts.GetContactsByID(If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria), aGuidList.ToArray())
                     _ContactList = New ActContactList(oActApp)
                     _ContactList.loadByContactList(oContacts)
                 Catch ex As Exception
