@@ -175,6 +175,26 @@ Public Class ActPlusTests
     End Sub
 
     ''' <summary>
+    ''' Group list with no current contact list: "contacts of the selected groups" makes the selected
+    ''' group's contacts the current contact list.
+    ''' </summary>
+    <Fact>
+    Public Sub GroupList_SearchContacts_WithoutCurrentContactList()
+        Using h As New TestHost()
+            Dim oPlus As ActPlusClass = Start(h)
+            Dim oGroup As Act.Framework.Groups.Group = h.App.ActFramework.Groups.GetGroups(Nothing).Cast(Of Act.Framework.Groups.Group).First(Function(g) g.GetContacts(Nothing).Count > 0)
+            Dim aIDs As Guid() = oGroup.GetContacts(Nothing).Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.ID).OrderBy(Function(g) g).ToArray()
+            ShowList(h, "Group", oGroup.Name)
+            h.App.ApplicationState.CurrentContactList = Nothing
+            ' (the status window closes itself when the search is done)
+            h.OnDialog = Function(f) Not TypeOf f Is StatusForm2
+            Handler(oPlus, "mnuSearchContacts_Clicked", Nothing, EventArgs.Empty)
+            Assert.True(h.Dialogs.Count = 0, String.Join("|", h.Dialogs))
+            Assert.Equal(aIDs, h.App.ApplicationState.CurrentContactList.Cast(Of Act.Framework.Contacts.Contact).Select(Function(c) c.ID).OrderBy(Function(g) g).ToArray())
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Opportunity list, one opportunity selected: "go to contact" shows the number of its contacts
     ''' and makes them the current contact list.
     ''' </summary>

@@ -399,7 +399,7 @@ Partial Public Class ActPlusClass
                     ' so the lookup never runs with zero contacts.
                     If (oContactList IsNot Nothing) AndAlso oContactList.List.Count > 0 Then
                         'Entspricht dem "Lookup this Contacts" in ACT!
-                        If oActApp.ApplicationState.CurrentContactList.SortCriteria IsNot Nothing Then
+                        If oActApp.ApplicationState.CurrentContactList IsNot Nothing AndAlso oActApp.ApplicationState.CurrentContactList.SortCriteria IsNot Nothing Then
                             ' Reusing the current contact list's sort criteria keeps the user's
                             ' sort order in the new lookup. Without criteria, the overload that
                             ' takes only the list is used.
@@ -434,7 +434,7 @@ Partial Public Class ActPlusClass
                     Dim oContactList As ActContactList = oCompanyList.getContacts(oStatusForm)
                     If Not oContactList Is Nothing AndAlso oContactList.List.Count > 0 Then
                         'Entspricht dem "Lookup this Contacts" in ACT!
-                        If oActApp.ApplicationState.CurrentContactList.SortCriteria IsNot Nothing Then
+                        If oActApp.ApplicationState.CurrentContactList IsNot Nothing AndAlso oActApp.ApplicationState.CurrentContactList.SortCriteria IsNot Nothing Then
                             oActApp.UILookupManager.LookupContacts(oActApp.ApplicationState.CurrentContactList.SortCriteria, oContactList.List)
                         Else
                             oActApp.UILookupManager.LookupContacts(oContactList.List)
