@@ -263,9 +263,9 @@ Public Class ActContactList
                 _ContactList = _ActContactListArray(0).List
                 Return
             End If
-            ' The current contact list must exist. Its sort criteria order both the candidates and
-            ' the result.
-            oSortCriteria = oActApp.ApplicationState.CurrentContactList.SortCriteria
+            ' The current contact list's sort criteria, if there is one, order both the candidates
+            ' and the result.
+            oSortCriteria = If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria)
             ' The candidates are all contacts in the database, and each is tested against every
             ' list. The work grows with total contacts times the number of lists.
             oContactList = oActApp.ActFramework.Contacts.GetContacts(oSortCriteria)
@@ -354,8 +354,7 @@ Public Class ActContactList
                 _ContactList = _ActContactListArray(0).List
                 Return
             End If
-            ' The current contact list must exist, as in loadIntersection_Start.
-            oSortCriteria = oActApp.ApplicationState.CurrentContactList.SortCriteria
+            oSortCriteria = If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria)
             oContactList = oActApp.ActFramework.Contacts.GetContacts(oSortCriteria)
             oContactList.TaggedItems.Clear()
             oStatus.progressBar1.Minimum = 0
@@ -433,7 +432,7 @@ Public Class ActContactList
                 ErrorManager.SetError(ResEntity.errUnableToSetupStatusWindow)
                 Return
             End If
-            oSortCriteria = oActApp.ApplicationState.CurrentContactList.SortCriteria
+            oSortCriteria = If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria)
             oContactList = _TargetList.List
             ' The result is collected in a separate list, so the tags on the target's own
             ' ContactList object stay as they are.
