@@ -263,6 +263,7 @@ Public Class ActRemoteClass
 
         Catch ex As Exception
             ErrorMsgBox(ex)
+            _Enabled = False
         End Try
     End Sub
 
