@@ -307,14 +307,15 @@ Namespace ActRemote
 		End Function
 
 		Public Function GetRemotingURL() As String
-			Dim pluginKey As String = "SOFTWARE\DalraRel\ACTRemote"
+			Dim pluginKey As String = sRegKeyBasis & "\" & m_sRemotingName
 
 			Dim regSubKey As Microsoft.Win32.RegistryKey = Registry.CurrentUser.OpenSubKey(pluginKey)
 
 			If regSubKey Is Nothing Then
 				Return String.Empty
 			Else
-				Return CType(regSubKey.GetValue(sRegValueRemotingURL, String.Empty), String)
+				GetRemotingURL = CType(regSubKey.GetValue(sRegValueRemotingURL, String.Empty), String)
+				regSubKey.Close()
 			End If
 
 		End Function
