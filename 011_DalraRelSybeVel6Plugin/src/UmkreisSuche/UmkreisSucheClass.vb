@@ -145,6 +145,8 @@ Namespace UmkreisSuche
                 CType(m_oActApp, Form).AddOwnedForm(frmStatus)
 
                 frmStatus.ShowDialog(m_oActApp)
+                CType(m_oActApp, Form).RemoveOwnedForm(frmStatus)
+                frmStatus.Dispose()
 
             Catch ex As Exception
                 SetError(ex, _
