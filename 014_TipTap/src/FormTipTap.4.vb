@@ -125,6 +125,7 @@ Partial Public Class FormTipTap
                 End If
             End If
         End With
+        _frm.Dispose()
 
         'TAPI einschalten...
         If g_Configuration.Tapi.DeviceName.Length > 0 Then DoCommandActivateTAPI()
