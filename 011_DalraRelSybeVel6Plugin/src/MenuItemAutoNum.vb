@@ -80,7 +80,7 @@ Public Class MenuItemAutoNum
             Try
                 oAutoNum = New AutoNum.AutoNumClass(oActApp, oActOpt)
             Catch ex As Exception
-
+                ErrorMsgBox(ex)
             End Try
 
             'Initialisierung des ErrorManagers
@@ -95,7 +95,7 @@ Public Class MenuItemAutoNum
                 _menuItem = New MenuItems.ActMenuItem(oActApp)
                 _menuItem.Icon = DalraRel.SybeVel6.Plugin.AutoNum.ResAutoNum.IconAutoNum
             Catch ex As Exception
-
+                ErrorMsgBox(ex)
             End Try
 
             Try
