@@ -202,8 +202,8 @@ Public Class MenuItemAutoData
 #Region " New / Destruct "
 
     ''' <summary>
-    ''' Creation failures inside are swallowed one by one, so the object is still constructed.
-    ''' Only an error outside those inner blocks shows a message box.
+    ''' Creation failures inside are caught one by one, so the object is still constructed. The
+    ''' helper's and the menu item's failures show a message box, as does an error outside.
     ''' </summary>
     Public Sub New(ByRef actApp As Act.UI.ActApplication, ByVal actOpt As SybeVelManager)
         Try
@@ -214,11 +214,11 @@ Public Class MenuItemAutoData
             'Objekte initialisieren
             Try
                 ' This is created before the preferences are loaded so that the SourceCode
-                ' setter can reset its compiled assembly. Each creation step swallows its own
+                ' setter can reset its compiled assembly. Each creation step catches its own
                 ' failure, so any of these fields may be Nothing afterwards.
                 oAutoData = New AutoData.AutoDataClass(oActApp, Me.oActOpt)
             Catch ex As Exception
-                'Ignorieren
+                MSGlobal.ErrorMsgBox(ex)
             End Try
             Try
                 oErrorManager = New ErrorManager("Class: " & Me.GetType.FullName)
@@ -232,7 +232,7 @@ Public Class MenuItemAutoData
                 _menuItem = New MenuItems.ActMenuItem(oActApp)
                 _menuItem.Icon = AutoData.ResAutoData.IconAutoData
             Catch ex As Exception
-                'Ignorieren
+                MSGlobal.ErrorMsgBox(ex)
             End Try
 
             'PrefManager
