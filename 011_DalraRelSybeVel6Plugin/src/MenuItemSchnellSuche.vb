@@ -112,8 +112,8 @@ Public Class MenuItemSchnellSuche : Implements IMenuItemPlugin
     '--- New ---------------------------------
     Public Sub New(ByRef actApp As Act.UI.ActApplication, ByVal actOpt As SybeVelManager)
         ' Each helper object is built in its own Try, so one failed construction does not stop
-        ' the others; failures there are swallowed and only show up later when the field is
-        ' used.
+        ' the others; the helper's and the menu item's failures show a message box, and a failed
+        ' field stays Nothing.
         Try
             '-------------------------------------------------
 
@@ -123,7 +123,7 @@ Public Class MenuItemSchnellSuche : Implements IMenuItemPlugin
             Try
                 oSchnellSuche = New SchnellSuche.SchnellSucheClass(oActApp)
             Catch ex As Exception
-
+                MSGlobal.ErrorMsgBox(ex)
             End Try
 
 
@@ -137,7 +137,7 @@ Public Class MenuItemSchnellSuche : Implements IMenuItemPlugin
                 _menuItem.Icon = SchnellSuche.ResSchnellSuche.IconSchnellSuche()
 
             Catch ex As Exception
-
+                MSGlobal.ErrorMsgBox(ex)
             End Try
             Try
 
