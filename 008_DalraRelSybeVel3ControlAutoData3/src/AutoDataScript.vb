@@ -827,9 +827,9 @@ Public Class AutoDataScript
             Return ""
         End If
 
-        ' Only picklists of type 1 are accepted, and any other type ends with the
+        ' Only string picklists are accepted, and any other type ends with the
         ' PicklistFalscherTyp text.
-        If oPick.Type <> CType(1, Act.Framework.PickLists.PickListType) Then
+        If oPick.Type <> Act.Framework.PickLists.PickListType.String Then
             m_sError = m_Res.GetText(clRes.enmResText.PicklistFalscherTyp)
             If showErrorMessage = True Then MsgBox(m_sError)
             Return ""

@@ -54,7 +54,7 @@ Public Class PickListSelectionForm
         End If
 
         For Each objPickList As Act.Framework.PickLists.PickList In m_ACTApp.ActFramework.PickLists.GetPickLists
-            If objPickList.Type = CType(1, Act.Framework.PickLists.PickListType) Then
+            If objPickList.Type = Act.Framework.PickLists.PickListType.String Then
                 bInUse = False
                 ' This array stays Nothing when Value was Nothing, and then every matching pick
                 ' list is offered on the left.
