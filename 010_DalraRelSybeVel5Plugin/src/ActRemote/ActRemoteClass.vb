@@ -577,7 +577,6 @@ Aufraeumen:
     ' Auslesen der Remoting-URL aus der Registrierung
     Public Function GetRemotingURL() As String
         Dim sSubKey As String = String.Concat(sRegKeyBasis, "\", m_sRemotingName)
-        Dim sRegValueRemotingURL As String = "RemotingURL"
         Dim Ergebnis As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(sSubKey)
         If Ergebnis IsNot Nothing Then
             Using Ergebnis
