@@ -577,10 +577,10 @@ Aufraeumen:
     ' Auslesen der Remoting-URL aus der Registrierung
     Public Function GetRemotingURL() As String
         Dim sSubKey As String = String.Concat(sRegKeyBasis, "\", m_sRemotingName)
-        Dim Ergebnis As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(sSubKey)
-        If Ergebnis IsNot Nothing Then
-            Using Ergebnis
-                Return CType(Ergebnis.GetValue(sRegValueRemotingURL, String.Empty), String)
+        Dim oSubKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(sSubKey)
+        If oSubKey IsNot Nothing Then
+            Using oSubKey
+                Return CType(oSubKey.GetValue(sRegValueRemotingURL, String.Empty), String)
             End Using
         End If
         Return String.Empty
