@@ -146,17 +146,17 @@ Public Class PrefManagerXML
                 oXmlRoot.Name = "xml"
             End If
 
-            'Group SybeVelItems:
-            Dim oSybeVelItemsList As List(Of XmlItem) = oXmlRoot.filterChildren(AUTODATA_ITEMS)
-            Dim oSybeVelItems As XmlItem
-            If oSybeVelItemsList.Count > 0 Then
-                oSybeVelItems = oSybeVelItemsList.Item(0)
+            'Group AutoDataItems:
+            Dim oAutoDataItemsList As List(Of XmlItem) = oXmlRoot.filterChildren(AUTODATA_ITEMS)
+            Dim oAutoDataItems As XmlItem
+            If oAutoDataItemsList.Count > 0 Then
+                oAutoDataItems = oAutoDataItemsList.Item(0)
             Else
-                oSybeVelItems = New XmlItem
-                oSybeVelItems.Name = AUTODATA_ITEMS
-                oSybeVelItems.Attributes.Add(SYBEVEL_VERSION, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString) 'Attribut added
-                oSybeVelItems.Attributes.Add(CREATED, Date.Now.ToString) 'Attribut added
-                oXmlRoot.Children.Add(oSybeVelItems)
+                oAutoDataItems = New XmlItem
+                oAutoDataItems.Name = AUTODATA_ITEMS
+                oAutoDataItems.Attributes.Add(SYBEVEL_VERSION, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString) 'Attribut added
+                oAutoDataItems.Attributes.Add(CREATED, Date.Now.ToString) 'Attribut added
+                oXmlRoot.Children.Add(oAutoDataItems)
             End If
             ' With no designer or no component, only the group is ensured and nothing else is
             ' added.
@@ -170,7 +170,7 @@ Public Class PrefManagerXML
             xlmItemRoot.Attributes.Add(SYBEVEL_VERSION, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString) 'Attribut added
             ' The entry is attached before its properties are read, so a failure partway through
             ' leaves a partial entry in the tree.
-            oSybeVelItems.Children.Add(xlmItemRoot) 'Eintrag zu allen Einträgen hinzufügen
+            oAutoDataItems.Children.Add(xlmItemRoot) 'Eintrag zu allen Einträgen hinzufügen
 
             ' This order only sets the element order in the file; writeObject looks properties up
             ' by name.
