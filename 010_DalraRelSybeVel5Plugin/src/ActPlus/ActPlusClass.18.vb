@@ -355,7 +355,7 @@ Namespace ActPlus
                                 selectedActivities(0).ActivityContacts.Add(Me.oActApp.ApplicationState.CurrentContact)
                                 selectedActivities(0).Update()
                             End If
-                        End If 'If Me.oActApp.ApplicationState.CurrentContact IsNot Nothing Then
+                        End If 'If Me.oActApp.ApplicationState.CurrentContact IsNot Nothing AndAlso selectedActivities(0).ActivityContacts IsNot Nothing Then
                     End If 'If selectedActivities IsNot Nothing AndAlso selectedActivities.Length = 1 AndAlso selectedActivities(0) IsNot Nothing Then
                 End If 'If oViewControl IsNot Nothing Then
 
