@@ -46,8 +46,7 @@ Module Access64BitRegistry
         ' Any nonzero result is a Win32 error code, such as a missing key or denied access.
         If Not result = 0 Then Return Nothing
 
-        Dim _key As IntPtr = rKey
-        Return _pointerToRegistryKey(_key, writable, True)
+        Return _pointerToRegistryKey(rKey, writable, True)
     End Function
 
     Private Function _getRegistryKeyHandle( _
