@@ -729,7 +729,7 @@ Public Class FormConfiguration
         End If
     End Sub
 
-    Private Sub TabControl_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl.SelectedIndexChanged
+    Private Sub TabControl_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl.SelectedIndexChanged
         If TabControl.SelectedTab Is tabACTRemote Then
             If optACTRemoteConnectionCustom.Checked Then TimerClipboard.Enabled = True Else TimerClipboard.Enabled = False
         Else
