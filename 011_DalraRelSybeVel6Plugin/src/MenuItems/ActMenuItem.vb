@@ -533,8 +533,7 @@ Namespace MenuItems
     ''' ob sie vorhanden sind
     ''' </summary>
     Public Function MenuItemExists() As Boolean
-      ' This local hides the field _Index, so the loops below never change the insertion position.
-      Dim _Index As Integer
+      Dim i As Integer
       Dim oBar As CommandBar
       Dim oDestination As CommandBarControl = Nothing
 
@@ -560,18 +559,18 @@ Namespace MenuItems
 
       ' Menüeinträge einfügen 
       If oDestination IsNot Nothing Then
-        For _Index = 0 To oDestination.SubItems.Length - 1
+        For i = 0 To oDestination.SubItems.Length - 1
           ' Found only by Equals against the stored button, so an entry with the same URN that was
           ' built by another instance counts as missing.
-          If _MenuItem.Equals(oDestination.SubItems(_Index)) Then
+          If _MenuItem.Equals(oDestination.SubItems(i)) Then
             ' Objekt gefunden
             Return True
           End If
         Next
 
       Else
-        For _Index = 0 To oBar.ControlCollection.Count - 1
-          If _MenuItem.Equals(oBar.ControlCollection(_Index)) Then
+        For i = 0 To oBar.ControlCollection.Count - 1
+          If _MenuItem.Equals(oBar.ControlCollection(i)) Then
             ' Objekt gefunden
             Return True
           End If
