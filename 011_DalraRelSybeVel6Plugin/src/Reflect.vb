@@ -218,7 +218,7 @@ Public Class Reflect
 		Dim item As Object
 		Dim strIndex As String
 		Dim intIndex As Integer
-		Dim intItem As Object
+		Dim element As Object
 		Dim intCount As Integer
 		Dim intIndexLeft As Integer
 		Dim intIndexRight As Integer
@@ -303,9 +303,9 @@ Public Class Reflect
 								GoTo MEMBERTYPE_PROPERTY_EXIT_FOR
 							End If
 							intCount = 0
-							For Each intItem In CType(propertyInfo.GetValue(result, Nothing), System.Collections.IEnumerable)
+							For Each element In CType(propertyInfo.GetValue(result, Nothing), System.Collections.IEnumerable)
 								If intCount = intIndex Then
-									result = intItem
+									result = element
 									GoTo MEMBERTYPE_PROPERTY_EXIT_FOR
 								End If
 								intCount += 1
