@@ -165,9 +165,10 @@ Public Class BrowserTabTests
             AddTab(h, "Region", "http://127.0.0.1/?x={!ACT.Kunde.City}")
             AddTab(h, "Field", "http://127.0.0.1/?x={!ACT.Contact.Shoe Size}")
             Dim oRegion As BrowserTabPage = Open(h, "Region")
-            Assert.Contains("unknown data domain Kunde", oRegion.webBrowser1.Document.Text)
+            Assert.True(WaitFor(Function() oRegion.webBrowser1.Document.Text.Contains("unknown data domain Kunde")), oRegion.webBrowser1.Document.Text)
             Assert.Equal("about:blank", Shown(oRegion))
-            Assert.Contains("unknown field Shoe Size", Open(h, "Field").webBrowser1.Document.Text)
+            Dim oField As BrowserTabPage = Open(h, "Field")
+            Assert.True(WaitFor(Function() oField.webBrowser1.Document.Text.Contains("unknown field Shoe Size")), oField.webBrowser1.Document.Text)
         End Using
     End Sub
 
