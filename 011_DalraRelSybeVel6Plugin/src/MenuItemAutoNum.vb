@@ -243,8 +243,8 @@ Public Class MenuItemAutoNum
 
     Public Sub updateShortcut() Implements IMenuItemPlugin.updateShortcut
         Try
-            ' _menuItem stays Nothing if creating it in the constructor threw, because that
-            ' exception is swallowed there.
+            ' _menuItem stays Nothing if creating it in the constructor threw; the constructor
+            ' shows that error.
             If Not _menuItem Is Nothing Then
                 _menuItem.updateMenuShortcut()
                 _oShortcut = ShortcutManager.getKey(_menuItem.ShortcutKey)
