@@ -155,12 +155,9 @@ Public Class FormInfo
     End Sub
     Private Sub lvRegistrierung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvRegistrierung.Click
         ' Copies the value column (index 1), not the name.
-        Try
-            CopyTextToClipboard(Me.lvRegistrierung.FocusedItem.SubItems(1).Text)
+        If CopyTextToClipboard(Me.lvRegistrierung.FocusedItem.SubItems(1).Text) Then
             MsgBox(String.Format(GlobalRes.msgTheValueWasCopiedInTheClipboard, Me.lvRegistrierung.FocusedItem.SubItems(1).Text))
-        Catch ex As System.Runtime.InteropServices.ExternalException
-            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
-        End Try
+        End If
     End Sub
     '-------------------------------------------------------------------------------------------------------------
     ' Dateidetails kopieren in die Zwischenablage
@@ -173,24 +170,24 @@ Public Class FormInfo
         End Try
     End Sub
     Private Sub lvProgramDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvProgramDetails.Click
-        Try
-            CopyTextToClipboard(Me.lvProgramDetails.FocusedItem.SubItems(1).Text)
+        If CopyTextToClipboard(Me.lvProgramDetails.FocusedItem.SubItems(1).Text) Then
             MsgBox(String.Format(GlobalRes.msgTheValueWasCopiedInTheClipboard, Me.lvProgramDetails.FocusedItem.SubItems(1).Text))
-        Catch ex As System.Runtime.InteropServices.ExternalException
-            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
-        End Try
+        End If
     End Sub
-    Private Sub CopyTextToClipboard(ByVal sText As String)
+    ''' <summary>False, after showing why, when the clipboard refuses the text.</summary>
+    Private Function CopyTextToClipboard(ByVal sText As String) As Boolean
         Dim oDO As New DataObject
         Try
             oDO.SetData(DataFormats.Text, sText)
-            ' Any clipboard exception, for example while another process holds the clipboard, is
-            ' passed on to the caller. Without the copy flag, the text is not kept once the program exits.
+            ' A clipboard exception, for example while another process holds the clipboard, is
+            ' shown here. Without the copy flag, the text is not kept once the program exits.
             Clipboard.SetDataObject(oDO)
-        Catch ex As Exception
-            Throw
+            Return True
+        Catch ex As System.Runtime.InteropServices.ExternalException
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Return False
         End Try
-    End Sub
+    End Function
 
     '-------------------------------------------------------------------------------------------------------------
     ' Listview columns with datasets breiteste Eintrag es eigentliche Spaltenbreite anpassen
