@@ -50,23 +50,13 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub SourceEditor_TestRunTakesQuotesAndPlaceholdersOfFieldValueAsText()
+    Public Sub SourceEditor_TestRunTakesFieldValueAsTextAndReportsUnclosedPlaceholder()
         Using h As New TestHost, d As New DialogCloser
             Dim f As New SourceSelectionForm With {.oActRegion = ActGlobal.ActRegion.Contact}
             f.Show()
             h.SetValue("User 3", "say ""hi"" to {!First Name}")
             Assert.Equal("<say ""hi"" to {!First Name}>", f.calcSource("Return ""<{!User 3}>""", f.lFormularMode))
             Assert.Empty(d.Texts)
-            f.DialogResult = DialogResult.OK
-            f.Close()
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub SourceEditor_TestButtonReportsUnclosedPlaceholder()
-        Using h As New TestHost, d As New DialogCloser
-            Dim f As New SourceSelectionForm With {.oActRegion = ActGlobal.ActRegion.Contact}
-            f.Show()
             f.txtCode.Text = "Return ""{!First Name"""
             f.cmdTesten.PerformClick()
             Assert.Single(d.Texts)
