@@ -654,11 +654,7 @@ Public Class PrefManagerDB
     Public Function PrefExist(ByVal PrefPath As String) As Boolean
         Try
             Try
-                Dim oPreference As Act.Shared.Config.Value
-                Dim oUserID As Guid = oActFramework.CurrentUser.ID
-
-                oPreference = oActFramework.Preferences.UserPreferencesDB.GetUserPreference(PrefPath, oUserID)
-                Return (oPreference IsNot Nothing)
+                Return PrefExistForUser(PrefPath, oActFramework.CurrentUser.ID)
             Catch ex As Exception
                 ErrorManager.SetError(ex.Message)
                 Return False
