@@ -717,7 +717,7 @@ Public Property FlatStyle() As FlatStyle
 
         ' Each pass replaces the leftmost "{!...}" with the current record's value and then
         ' searches on after the inserted value. The loop ends once no "{!" follows. The value is
-        ' formatted in en-US and has its quotes doubled. Placeholders name a field by its display
+        ' formatted in en-US and has its quotes escaped. Placeholders name a field by its display
         ' name, not its internal name.
         sRight = sBuffer.Substring(iPos2 + iCloserLnth, sBuffer.Length - (iPos2 + iCloserLnth))
 
@@ -734,17 +734,20 @@ Public Property FlatStyle() As FlatStyle
 
   ''' <summary>
   ''' Every quote is doubled so that a field value placed inside a VB string literal in the script
-  ''' cannot end that literal early. VB also treats the typographic quotes U+201C and U+201D as
-  ''' string delimiters, so they are doubled as well. Example: He said "hi" becomes He said ""hi"".
-  ''' Nothing is returned unchanged.
+  ''' cannot end that literal early. Example: He said "hi" becomes He said ""hi"". VB also treats
+  ''' the typographic quotes U+201C and U+201D and the full-width quote U+FF02 as string
+  ''' delimiters, and a doubled one reads as a plain quote, so each of them closes the literal, is
+  ''' added as ChrW of its code and opens the literal again. Nothing is returned unchanged.
   ''' </summary>
   Private Function escapeScriptValue(ByVal sValue As String) As String
     If sValue Is Nothing Then Return sValue
     Dim s As New System.Text.StringBuilder(sValue.Length)
     For Each c As Char In sValue
-      s.Append(c)
-      If c = """"c OrElse c = ChrW(&H201C) OrElse c = ChrW(&H201D) Then
+      If c = ChrW(&H201C) OrElse c = ChrW(&H201D) OrElse c = ChrW(&HFF02) Then
+        s.Append(""" & Global.Microsoft.VisualBasic.ChrW(" & AscW(c) & ") & """)
+      Else
         s.Append(c)
+        If c = """"c Then s.Append(c)
       End If
     Next
     Return s.ToString()

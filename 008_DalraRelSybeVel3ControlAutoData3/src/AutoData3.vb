@@ -665,7 +665,8 @@ Partial Public Class AutoData3
                 sField = sSub.Substring(iPosA + cA.Length, iPosZ - (iPosA + cA.Length))
                 sRight = sSub.Substring(iPosZ + cZ.Length, sSub.Length - (iPosZ + cZ.Length))
                 sReplaceString = getFieldValue(sField, m_oActRegion, True)
-                If sReplaceString IsNot Nothing Then sReplaceString = sReplaceString.Replace("""", """""").Replace(ChrW(&H201C).ToString, ChrW(&H201C) & ChrW(&H201C)).Replace(ChrW(&H201D).ToString, ChrW(&H201D) & ChrW(&H201D))
+                If sReplaceString IsNot Nothing Then sReplaceString = sReplaceString.Replace("""", """""").Replace(ChrW(&H201C).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&H201C) & """) _
+                    .Replace(ChrW(&H201D).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&H201D) & """).Replace(ChrW(&HFF02).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&HFF02) & """)
                 sSub = sLeft & sReplaceString & sRight
                 iStart = iPosA + Len(sReplaceString)
             Loop

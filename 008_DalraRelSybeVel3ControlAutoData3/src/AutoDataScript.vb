@@ -52,8 +52,9 @@ Public Class AutoDataScript
 
     ''' <summary>
     ''' Replaces each {!DisplayName} with the current record's value before the script is compiled.
-    ''' Quotes in the value are doubled so it cannot end a string literal early. An unknown field
-    ''' leaves the error set and returns Nothing.
+    ''' Quotes in the value are doubled, and the typographic and full-width quotes that VB also reads
+    ''' as quotes are put in as ChrW, so the value cannot end a string literal early and keeps its
+    ''' characters. An unknown field leaves the error set and returns Nothing.
     ''' </summary>
     Public Function FillACTFieldPlaceHolders(ByVal sCode As String) As String
         clearError()
@@ -64,7 +65,8 @@ Public Class AutoDataScript
             Dim iPos2 As Integer = sBuffer.IndexOf("}", iPos1)
             Dim sValue As String = getFieldValue(sBuffer.Substring(iPos1 + 2, iPos2 - iPos1 - 2))
             If hasAnError Then Return Nothing
-            sValue = sValue.Replace("""", """""").Replace(ChrW(&H201C).ToString, ChrW(&H201C) & ChrW(&H201C)).Replace(ChrW(&H201D).ToString, ChrW(&H201D) & ChrW(&H201D))
+            sValue = sValue.Replace("""", """""").Replace(ChrW(&H201C).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&H201C) & """) _
+                .Replace(ChrW(&H201D).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&H201D) & """).Replace(ChrW(&HFF02).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&HFF02) & """)
             sBuffer = sBuffer.Substring(0, iPos1) & sValue & sBuffer.Substring(iPos2 + 1)
             iPos1 = sBuffer.IndexOf("{!", iPos1 + sValue.Length)
         Loop

@@ -383,7 +383,8 @@ Partial Public Class SourceSelectionForm
             ' and concatenation then drops the placeholder.
             Dim sValue As String = Me.getFieldValue(sWithin, lFormularMode, True)
             If sValue IsNot Nothing Then
-                sValue = sValue.Replace("""", """""").Replace(ChrW(&H201C).ToString, ChrW(&H201C) & ChrW(&H201C)).Replace(ChrW(&H201D).ToString, ChrW(&H201D) & ChrW(&H201D))
+                sValue = sValue.Replace("""", """""").Replace(ChrW(&H201C).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&H201C) & """) _
+                    .Replace(ChrW(&H201D).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&H201D) & """).Replace(ChrW(&HFF02).ToString, """ & Global.Microsoft.VisualBasic.ChrW(&HFF02) & """)
             End If
             sNewCode = sBefore & sValue & sAfter
             iStart = (sBefore & sValue).Length

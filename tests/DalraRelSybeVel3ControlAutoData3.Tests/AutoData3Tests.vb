@@ -56,6 +56,8 @@ Public Class AutoData3Tests
             f.Show()
             h.SetValue("User 3", "say ""hi"" to {!First Name}")
             Assert.Equal("<say ""hi"" to {!First Name}>", f.calcSource("Return ""<{!User 3}>""", f.lFormularMode))
+            h.SetValue("User 3", ChrW(&HFF02) & "hi" & ChrW(&H201C))
+            Assert.Equal("<" & ChrW(&HFF02) & "hi" & ChrW(&H201C) & ">", f.calcSource("Return ""<{!User 3}>""", f.lFormularMode))
             Assert.Empty(d.Texts)
             f.txtCode.Text = "Return ""{!First Name"""
             f.cmdTesten.PerformClick()
@@ -144,11 +146,16 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
-    Public Sub PlaceholderQuotes_AreDoubledInsideTheScript()
-        Using h As New TestHost
+    Public Sub PlaceholderQuotes_AreKeptAsTextInsideTheScript()
+        Using h As New TestHost, d As New DialogCloser
             h.SetValue("User 3", "say ""hi""")
             h.Control.Source = "Return ""<{!User 3}>"""
             Assert.Equal("<say ""hi"">", h.Control.calcSource(h.Control.Source, ActGlobal.ActRegion.Contact))
+            ' Typographic and full-width quotes (which VB also reads as quotes) stay as they are.
+            Dim sQuoted As String = ChrW(&H201E) & "Nord" & ChrW(&H201C) & " " & ChrW(&H201D) & "Süd" & ChrW(&H201D) & " " & ChrW(&HFF02) & "West" & ChrW(&HFF02)
+            h.SetValue("User 3", sQuoted)
+            Assert.Equal("<" & sQuoted & ">", h.Control.calcSource(h.Control.Source, ActGlobal.ActRegion.Contact))
+            Assert.Empty(d.Texts)
         End Using
     End Sub
 
