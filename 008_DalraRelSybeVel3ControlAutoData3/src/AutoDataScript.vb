@@ -661,8 +661,9 @@ Public Class AutoDataScript
         ' Update runs only after SetValue succeeded.
         Try
             Entity.Update()
-        Catch
-
+        Catch ex As Exception
+            m_sError = m_Res.GetText(clRes.enmResText.FehlerBeiSetField, sValue, Field.DisplayName) & vbCrLf & vbCrLf & ex.Message
+            If showErrorMessage = True Then MsgBox(m_sError)
         End Try
 
 

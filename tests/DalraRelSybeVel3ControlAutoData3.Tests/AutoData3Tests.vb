@@ -99,6 +99,19 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub Output_FailedSaveOfRecordIsReported()
+        Using h As New TestHost, d As New DialogCloser
+            ' A folder where the database writes its file first makes the save fail.
+            Dim sBlocker As String = h.App.ActFramework.DatabaseFile & ".tmp"
+            IO.Directory.CreateDirectory(sBlocker)
+            h.Control.displayOutput("new", ActGlobal.ActRegion.Contact, "User 2", True, False, False)
+            IO.Directory.Delete(sBlocker)
+            Assert.True(h.Control.m_oAutoData.hasAnError)
+            Assert.Contains("""new"" kann nicht in das Feld ""User 2""", d.Texts.First())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScriptWithCompileError_StopsWithoutWriting()
         Using h As New TestHost, d As New DialogCloser
             h.Control.Source = "Return undefinedName("
