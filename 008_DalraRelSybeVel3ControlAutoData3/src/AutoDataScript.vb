@@ -485,6 +485,7 @@ Public Class AutoDataScript
     ''' instead.
     ''' </summary>
     Friend Sub setFieldValue(ByVal sField As String, ByVal sValue As String, ByVal bOverwriteAlways As Boolean, ByVal lFormularMode As AutoData3.enmRegion)
+        clearError()
 
         '------ Current Entity
         Dim oEntity As Act.Framework.MutableEntities.MutableEntity

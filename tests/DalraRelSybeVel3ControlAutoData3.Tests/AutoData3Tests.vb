@@ -99,6 +99,17 @@ Public Class AutoData3Tests
     End Sub
 
     <Fact>
+    Public Sub Output_MissingTargetFieldBeforePhoneField_PhoneStillGetsRawNumberAndNoError()
+        Using h As New TestHost, d As New DialogCloser
+            Dim oPhone = h.App.ActFramework.PhoneManager.GetPhoneNumberFieldDescriptor("Phone")
+            oPhone.SetValue(h.App.ApplicationState.CurrentContact, New Act.Framework.Phones.PhoneNumber With {.FormattedNumber = "1", .RawNumber = "1"})
+            h.Control.displayOutput("+49 (30) 12345", ActGlobal.ActRegion.Contact, "No Such Field;Phone", True, False, False)
+            Assert.Equal("493012345", oPhone.GetValue(h.App.ApplicationState.CurrentContact).RawNumber)
+            Assert.False(h.Control.m_oAutoData.hasAnError)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Output_FailedSaveOfRecordIsReported()
         Using h As New TestHost, d As New DialogCloser
             ' A folder where the database writes its file first makes the save fail.
