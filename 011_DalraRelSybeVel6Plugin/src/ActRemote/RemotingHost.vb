@@ -112,13 +112,11 @@ Namespace ActRemote
 					Me.ErrorManager.ClearError()
 
 					'---S1---------------------------------------------------------------------------------------------------------------------------------
-					'Damit das RemotingObjekt auch seine Events über den Channel triggern kann, muss der TypeFilterLevel des ServerChannels auf Full
-					'gesetzt werden.
-					'
-					'Children raising events with the remoting framework doesn't work in V2.0 because the typefilterlevel is set to low by default.
+					'Der ServerChannel liest die Nachrichten der Clients mit dem TypeFilterLevel Low: das RemotingObjekt nimmt nur einfache Werte
+					'(String, Integer, Guid, Date, TimeSpan, Enum) entgegen und löst keine Events aus, Full (beliebige Objektgraphen) braucht es nicht.
 
 					Dim oProv As New BinaryServerFormatterSinkProvider
-					oProv.TypeFilterLevel = Runtime.Serialization.Formatters.TypeFilterLevel.Full
+					oProv.TypeFilterLevel = Runtime.Serialization.Formatters.TypeFilterLevel.Low
 					'---E1---------------------------------------------------------------------------------------------------------------------------------
 
 
@@ -146,6 +144,7 @@ Namespace ActRemote
 						End Try
 					End While
 
+					'ensureSecurity bleibt False: die Clients verbinden ungesichert, und Monos TcpServerChannel lässt sich nicht sichern (RegisterChannel wirft).
 					Try
 						ChannelServices.RegisterChannel(m_oServerChannel, False)
 					Catch ex As Exception
