@@ -370,9 +370,10 @@ Public Class RemotingHost
             Else
                 ErrorManager.ClearError()
                 ' Erstellen des ServerChannels
-                ' Formatter "BinaryServerFormatterSinkProvider" assign support instantation of distributed object over channel.
+                ' Formatter "BinaryServerFormatterSinkProvider" liest die Nachrichten der Clients mit TypeFilterLevel Low: das Remoting-Objekt
+                ' nimmt nur einfache Werte (String, Integer, Guid, Date, TimeSpan, Enum) entgegen, Full (beliebige Objektgraphen) braucht es nicht.
                 Dim bsfsp As New BinaryServerFormatterSinkProvider
-                bsfsp.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Full
+                bsfsp.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
 
                 Dim iErrTry As Integer = 0
                 ' ServerChannel initiieren
@@ -395,7 +396,7 @@ Public Class RemotingHost
                     End Try
                 Loop
 
-                ' Registrieren des ServerChannels
+                ' Registrieren des ServerChannels (ensureSecurity bleibt False: die Clients verbinden ungesichert, und Monos TcpServerChannel lässt sich nicht sichern)
                 Try
                     ChannelServices.RegisterChannel(m_oServerChannel, False)
                 Catch exErr As Exception
