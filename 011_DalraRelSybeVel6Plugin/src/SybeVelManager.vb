@@ -1288,8 +1288,8 @@ Public Class SybeVelManager
     Public Sub removeBrowserTab(ByVal oBrowserTabItem As BrowserTabItem)
         Try
             If _BrowserTabManager.Activated AndAlso oBrowserTabItem IsNot Nothing Then
-                ' Only contact, group and company tabs are handled on removal. Tabs of any other
-                ' region, opportunity included, stay unchanged.
+                ' Contact, group, company and opportunity tabs are removed here. Any other region is
+                ' ignored.
                 Select Case oBrowserTabItem.ActRegion
                     Case ActGlobal.ActRegion.Contact
                         _BrowserTabManager.removeBrowserTabContact(oBrowserTabItem)
@@ -1300,6 +1300,9 @@ Public Class SybeVelManager
                     Case ActGlobal.ActRegion.Company
                         _BrowserTabManager.removeBrowserTabCompany(oBrowserTabItem)
                         _BrowserTabManager.saveBrowserTabsCompany(PrefOptionAttribute.PrefType.GlobalPref)
+                    Case ActGlobal.ActRegion.Opportunity
+                        _BrowserTabManager.removeBrowserTabOpportunity(oBrowserTabItem)
+                        _BrowserTabManager.saveBrowserTabsOpportunity(PrefOptionAttribute.PrefType.GlobalPref)
                 End Select
             End If
         Catch ex As Exception

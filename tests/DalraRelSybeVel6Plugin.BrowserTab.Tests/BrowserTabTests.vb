@@ -387,4 +387,22 @@ Public Class BrowserTabTests
             Assert.Equal(lDistance, oSplit.SplitterDistance)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OpportunityTabRemovedStaysGoneAfterARestart()
+        Using h As New TestHost()
+            Start(h)
+            AddTab(h, "Deal", "http://127.0.0.1/deal", ActGlobal.ActRegion.Opportunity)
+            Using oConfig As New ConfigForm With {.ACTApp = h.App, .ActOpt = h.Manager}
+                oConfig.refreshList()
+                oConfig.removeItem(oConfig.lvItems.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Deal").Tag)
+            End Using
+            Assert.Empty(Listed(h))
+
+            h.Quit()
+            h.Start()
+            Start(h)
+            Assert.Empty(Listed(h))
+        End Using
+    End Sub
 End Class
