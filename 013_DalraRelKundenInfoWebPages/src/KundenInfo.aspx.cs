@@ -427,6 +427,7 @@ namespace DalraRel.KundenInfo.Web.Pages
               theValue = "Provider=SQLOLEDB;" + ocACTSQL.Connection.ConnectionString;
             else
             { SetError(resKundenInfo.txtActDbConnectionFailed); }
+            ocACTSQL.Disconnect();
           }
           else
           { SetError(String.Format(resKundenInfo.txtSourceCommandNotLoggedIntoACTDatabase, sCommand)); }

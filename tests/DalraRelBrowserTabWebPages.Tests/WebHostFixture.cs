@@ -39,10 +39,21 @@ public class WebHostFixture : IDisposable
         psi.EnvironmentVariables["MONO_IOMAP"] = "all";
         psi.EnvironmentVariables["TMPDIR"] = Path.Combine(TempDir, "tmp");
         psi.EnvironmentVariables["MONO_REGISTRY_PATH"] = Path.Combine(TempDir, "registry");
+        SetEnvironment(psi.EnvironmentVariables);
         m_oProcess = Process.Start(psi);
         var line = m_oProcess.StandardOutput.ReadLineAsync();
         if (!line.Wait(60000)) { Dispose(); throw new TimeoutException("web host did not start"); }
         BaseUrl = line.Result;
+    }
+
+    /// <summary>More environment for the web host, set before it starts.</summary>
+    protected virtual void SetEnvironment(System.Collections.Specialized.StringDictionary env) { }
+
+    /// <summary>The files the web host has open (its /proc fd links).</summary>
+    public string OpenFiles()
+    {
+        using (var ls = Process.Start(new ProcessStartInfo("ls", "-l /proc/" + m_oProcess.Id + "/fd") { UseShellExecute = false, RedirectStandardOutput = true }))
+            return ls.StandardOutput.ReadToEnd();
     }
 
     /// <summary>GET (or POST with a JSON body, as a page method call) within the fixture's web session.</summary>

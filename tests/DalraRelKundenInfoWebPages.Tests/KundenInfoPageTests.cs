@@ -43,3 +43,29 @@ public class KundenInfoPageTests : IClassFixture<WebHostFixture>
         finally { m_oHost.Fetch("Default.aspx?view=ContactDetail"); }
     }
 }
+
+// A page with the SQL connection string command, on a web host that writes its SQL tables (WebTest.sqlite).
+public class SqlCommandHost : WebHostFixture
+{
+    protected override void SetEnvironment(System.Collections.Specialized.StringDictionary env)
+    {
+        File.WriteAllText(Path.Combine(TempDir, "ki.xml"), "<kundeninfo><page url=\"kunden://sql\"><![CDATA[<p>[[ACT7SQLConnectionString]]</p>]]></page></kundeninfo>");
+        env["KUNDENINFO4_DEFINITIONS"] = Path.Combine(TempDir, "ki.xml");
+        env["DATASTANDIN_SQLSERVER_DIR"] = TempDir;
+    }
+}
+
+public class KundenInfoSqlTests : IClassFixture<SqlCommandHost>
+{
+    private readonly SqlCommandHost m_oHost;
+
+    public KundenInfoSqlTests(SqlCommandHost host) { m_oHost = host; }
+
+    [Fact]
+    public void SqlConnectionStringCommandClosesItsConnection()
+    {
+        for (int i = 0; i < 3; i++)
+            Assert.Contains("Provider=SQLOLEDB;Data Source=127.0.0.1;Initial Catalog=WebTest;", m_oHost.Fetch("plugins/DalraRel/KundenInfo/KundenInfo.aspx?kiurl=kunden://sql"));
+        Assert.DoesNotContain("WebTest.sqlite", m_oHost.OpenFiles());
+    }
+}
