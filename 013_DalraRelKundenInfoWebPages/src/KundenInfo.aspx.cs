@@ -96,6 +96,7 @@ namespace DalraRel.KundenInfo.Web.Pages
       {
         oActfwk = oSession.Framework;
       }
+      else SetError(String.Empty);
       try
       {
         m_oKIServer = new KundenInfo4.KIServer();
@@ -662,7 +663,7 @@ namespace DalraRel.KundenInfo.Web.Pages
       }
 
       if (String.IsNullOrEmpty(sError))
-        Server.Transfer(oSession.AppPath + resKundenInfo.constErrorPagePath, false);
+        Server.Transfer((oSession != null ? oSession.AppPath : "~/") + resKundenInfo.constErrorPagePath, false);
       else
       {
         sError = sError.Replace("&nbsp;", String.Empty);
