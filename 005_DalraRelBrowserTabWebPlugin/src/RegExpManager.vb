@@ -193,7 +193,7 @@ Public Class RegExpManager
     ''' </summary>
     Default Public ReadOnly Property CaptureCount(ByVal MatchIndex As Integer) As Integer
         Get
-            If MatchIndex >= 0 And MatchIndex < m_oMatches.Count Then
+            If MatchIndex >= 0 And MatchIndex < MatchCount Then
                 If m_oMatches.Item(MatchIndex).Groups.Count > 0 Then
                     Return m_oMatches.Item(MatchIndex).Groups.Item(1).Captures.Count
                 End If

@@ -48,6 +48,9 @@ Public Class HelperTests
         Assert.True(oSearch.TrySearch("a1 b22"))
         Assert.Equal(2, oSearch.MatchCount)
         Assert.Equal("22", oSearch.Match(1, "Link", 0))
+        Assert.Equal(1, oSearch.CaptureCount(1))
+        Assert.False(oSearch.TrySearch(""))
+        Assert.Equal(0, oSearch.CaptureCount(0))
         Assert.False(New RegExpManager("(", RegexOptions.None).TrySearch("x"))
     End Sub
 
