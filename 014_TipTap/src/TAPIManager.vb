@@ -1318,7 +1318,7 @@ Leave:
                 Me.SetError("Error while getting Calls.Item(i)." & vbNewLine & ex2.Message)
                 Return Nothing
             End Try
-            If String.Compare(oCall.User_Data3.ToString, oCallID.ToString, True) = 0 Then
+            If Not oCall.User_Data3 Is Nothing AndAlso String.Compare(oCall.User_Data3.ToString, oCallID.ToString, True) = 0 Then
                 Return oCall
             End If
         Next

@@ -24,6 +24,7 @@ Public Module Driver
             Case "cmd" : RunCommand(Args(2), Args(3))
             Case "dtmf" : DialThenSendDigits(Args(2), Args(3))
             Case "host" : WithTheHost(Args(2), Args(3))
+            Case "noid" : DropBesideACallWithoutID()
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -479,6 +480,26 @@ Public Module Driver
         Else
             ModuleMain.Main(New String() {})
         End If
+    End Sub
+
+    ''' <summary>On the open line a caller rings while the new-call event of a dialled call is handled, so that
+    ''' call gets no ID; the dialled call is dropped, and so is one dialled after it.</summary>
+    Private Sub DropBesideACallWithoutID()
+        g_Configuration = New TipTap.Configuration.TipTapConfiguration
+        g_Tapi = New TapiManager()
+        g_Tapi.Activate("TAPIEx Simulated Line 1")
+        Dim oLine = DirectCast(GetType(TapiManager).GetField("m_oLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g_Tapi), TAPIEx.TAPILine)
+        Dim oIDs As New List(Of Guid)
+        AddHandler g_Tapi.CallEvent, Sub(ID As Guid, Number As String, CallDate As Date, Address As String, Direction As CallHistoryItemDirection, State As CallHistoryItemStates)
+                                         If oIDs.Contains(ID) Then Return
+                                         oIDs.Add(ID)
+                                         If oIDs.Count = 1 Then oLine.RingIn("0301112233")
+                                     End Sub
+        For Each sNumber As String In {"040123456", "040654321"}
+            g_Tapi.CallNumber(sNumber)
+            g_Tapi.DropCall(New CallHistoryItem With {.CallID = oIDs.Last})
+        Next
+        Note("CallsLeft", String.Join(" ", oLine.Calls.Cast(Of TAPIEx.TAPICall).Select(Function(c) c.CallerIDNumber)))
     End Sub
 
     Private Sub ChangePreferences(ByVal ConfigFile As String)
