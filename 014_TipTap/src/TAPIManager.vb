@@ -639,6 +639,7 @@ Leave:
 
     Public Sub ShowProperties(ByVal TapiDeviceName As String, ByVal WindowHandle As Integer)
         Dim i As Integer
+        Dim oLine As TAPIEx.TAPILine
 
         If m_Tapi Is Nothing = True Then Exit Sub
 
@@ -648,14 +649,13 @@ Leave:
                 Exit Sub
             End If
 
-            ' The search stores each inspected line in m_oLine, which the call methods use.
-            ' Afterwards m_oLine refers to the matched line, or to the last line when none
-            ' matched, even while another line is active.
+            ' The search keeps each inspected line in oLine, so m_oLine, the active line that the
+            ' call methods use, stays as it is.
             For i = 0 To .Lines.Count - 1
-                m_oLine = .Lines.Item(CType(i, Object))
-                If m_oLine.Name.ToLower = TapiDeviceName.ToLower Then
+                oLine = .Lines.Item(CType(i, Object))
+                If oLine.Name.ToLower = TapiDeviceName.ToLower Then
                     Try
-                        m_oLine.ConfigDlg(WindowHandle, "")
+                        oLine.ConfigDlg(WindowHandle, "")
                     Catch ex As Exception
                         Me.SetError("TAPI-Device has no Properties" & vbNewLine & ex.Message)
                     End Try
@@ -674,6 +674,7 @@ Leave:
         Me.ClearError()
 
         Dim i As Integer
+        Dim oLine As TAPIEx.TAPILine
         Dim oLineCaps As TAPIEx.ILineCaps
 
         If m_Tapi Is Nothing = True Then Exit Sub
@@ -684,15 +685,15 @@ Leave:
                 Exit Sub
             End If
 
-            ' Same line search as ShowProperties, with the same effect on m_oLine.
+            ' Same line search as ShowProperties, leaving m_oLine as it is.
             For i = 0 To .Lines.Count - 1
-                m_oLine = .Lines.Item(CType(i, Object))
-                If m_oLine.Name.ToLower = TapiDeviceName.ToLower Then
+                oLine = .Lines.Item(CType(i, Object))
+                If oLine.Name.ToLower = TapiDeviceName.ToLower Then
                     Try
                         Dim oSB As New System.Text.StringBuilder
-                        oSB.Append("Name: " & m_oLine.Name & vbNewLine)
-                        oSB.Append("Privilege: " & Me.DumpFlags(CInt(m_oLine.Privilege), GetType(TAPIEx.LINECALLPRIVILEGE)) & vbNewLine)
-                        oLineCaps = m_oLine.Caps
+                        oSB.Append("Name: " & oLine.Name & vbNewLine)
+                        oSB.Append("Privilege: " & Me.DumpFlags(CInt(oLine.Privilege), GetType(TAPIEx.LINECALLPRIVILEGE)) & vbNewLine)
+                        oLineCaps = oLine.Caps
                         If Not oLineCaps Is Nothing Then
                             oSB.Append("Address Capability: " & vbNewLine & _
                                 vbTab & Replace(oLineCaps.Address_Capability_Flag_Str, vbNewLine, vbNewLine & vbTab) & vbNewLine)

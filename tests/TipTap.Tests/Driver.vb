@@ -25,6 +25,7 @@ Public Module Driver
             Case "dtmf" : DialThenSendDigits(Args(2), Args(3))
             Case "host" : WithTheHost(Args(2), Args(3))
             Case "noid" : DropBesideACallWithoutID()
+            Case "otherline" : DialAfterLookingAtAnotherLine()
         End Select
         IO.File.WriteAllLines(Args(1), m_Results)
         Return 0
@@ -500,6 +501,21 @@ Public Module Driver
             g_Tapi.DropCall(New CallHistoryItem With {.CallID = oIDs.Last})
         Next
         Note("CallsLeft", String.Join(" ", oLine.Calls.Cast(Of TAPIEx.TAPICall).Select(Function(c) c.CallerIDNumber)))
+    End Sub
+
+    ''' <summary>With line 1 open, the preferences' TAPI buttons ask for the information and the properties of
+    ''' line 2; after each a number is dialled.</summary>
+    Private Sub DialAfterLookingAtAnotherLine()
+        AnswerDialogs(DialogResult.OK)
+        g_Configuration = New TipTap.Configuration.TipTapConfiguration
+        g_Tapi = New TapiManager()
+        g_Tapi.Activate("TAPIEx Simulated Line 1")
+        g_Tapi.ShowInfos("TAPIEx Simulated Line 2")
+        g_Tapi.CallNumber("040123456")
+        Note("AfterInfos", g_Tapi.ErrorMessage.Replace(vbCr, " ").Replace(vbLf, " "))
+        g_Tapi.ShowProperties("TAPIEx Simulated Line 2", 0)
+        g_Tapi.CallNumber("040654321")
+        Note("AfterProperties", g_Tapi.ErrorMessage.Replace(vbCr, " ").Replace(vbLf, " "))
     End Sub
 
     Private Sub ChangePreferences(ByVal ConfigFile As String)

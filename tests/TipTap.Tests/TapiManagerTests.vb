@@ -9,4 +9,13 @@ Public Class TapiManagerTests
         Assert.Equal("0301112233", oSeen("CallsLeft"))
     End Sub
 
+    ''' <summary>Looking at another line's information or properties leaves the open line the one that dials.</summary>
+    <Fact>
+    Public Sub TheOpenLineStillDialsAfterAnotherLineWasShown()
+        Dim oSeen = RunJob(NewConfigHome(), "otherline")
+        Assert.Contains("TAPIEx Simulated Line 2", oSeen("Message"))
+        Assert.Equal("", oSeen("AfterInfos"))
+        Assert.Equal("", oSeen("AfterProperties"))
+    End Sub
+
 End Class
