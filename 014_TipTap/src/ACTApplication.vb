@@ -568,7 +568,13 @@ Public Class ACTApplication
             Return 0
         End Try
         For i = 0 To aPro.Length - 1
-            sPro = aPro(i).MainModule.FileName
+            Try
+                sPro = aPro(i).MainModule.FileName
+            Catch ex As Exception
+                ' The main module of system and idle processes (or of one that has just ended)
+                ' cannot be read: such a process is passed over.
+                Continue For
+            End Try
             sPro = System.IO.Path.GetFileName(sPro) ' filename only
             ' The file name is looked up in the comma list by substring, case-insensitively. For
             ' example, "ACT8.EXE" matches because "act8.exe" occurs in the list. The first process
