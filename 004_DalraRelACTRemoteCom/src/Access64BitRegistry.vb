@@ -109,7 +109,7 @@ Class Access64BitRegistry
         Dim subKeyPtr As New IntPtr(subKeyHandle)
         ' The wrapper is told it does not own the handle, so its release code will not close the
         ' subkey handle.
-        Return PointerToRegistryKey(hKey:=subKeyPtr, writable:=writable, ownsHandle:=False)
+        Return PointerToRegistryKey(hKey:=subKeyPtr, writable:=writable, ownsHandle:=False, options:=options)
 
     End Function
 #End Region 'Construction
@@ -140,8 +140,9 @@ Class Access64BitRegistry
     ''' <param name="hKey">The handle to wrap inside the Microsoft.Win32.SafeHandles.SafeRegistryHandle.</param>
     ''' <param name="writable">Specifies whether write permission was requested for the handle.</param>
     ''' <param name="ownsHandle">Specifies whether the SafeRegistryHandle owns the handle.</param>
+    ''' <param name="options">The view the key was opened in.</param>
     ''' <returns>Returns an instance of a RegistryKey object.</returns>
-    Private Shared Function PointerToRegistryKey(ByVal hKey As IntPtr, ByVal writable As Boolean, ByVal ownsHandle As Boolean) As Microsoft.Win32.RegistryKey
+    Private Shared Function PointerToRegistryKey(ByVal hKey As IntPtr, ByVal writable As Boolean, ByVal ownsHandle As Boolean, ByVal options As RegWow64Options) As Microsoft.Win32.RegistryKey
 
         Const flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
         ' SafeRegistryHandle is looked up in the same assembly that defines
@@ -163,9 +164,9 @@ Class Access64BitRegistry
             If Not registryView Is Nothing Then
                 para = New Type() {safeRegistryHandleType, GetType(Boolean), registryView}
                 registryKeyConstructor = registryKeyType.GetConstructor(flags, Nothing, para, Nothing)
-                ' The view passed here is always KEY_WOW64_64KEY, whatever options were given to
-                ' OpenSubKey.
-                returnKey = CType(registryKeyConstructor.Invoke(New Object() {safeHandle, writable, RegWow64Options.KEY_WOW64_64KEY}), Microsoft.Win32.RegistryKey)
+                ' The view passed here is the one given to OpenSubKey (RegistryView has the same
+                ' values: 0, &H100 for 64-bit, &H200 for 32-bit).
+                returnKey = CType(registryKeyConstructor.Invoke(New Object() {safeHandle, writable, options}), Microsoft.Win32.RegistryKey)
                 Return returnKey
             End If
         Else

@@ -46,7 +46,7 @@ Module Access64BitRegistry
         ' Any nonzero result is a Win32 error code, such as a missing key or denied access.
         If Not result = 0 Then Return Nothing
 
-        Return _pointerToRegistryKey(rKey, writable, True)
+        Return _pointerToRegistryKey(rKey, writable, True, options)
     End Function
 
     Private Function _getRegistryKeyHandle( _
@@ -70,8 +70,8 @@ Module Access64BitRegistry
 
 
     Private Function _pointerToRegistryKey(ByVal hKey As IntPtr, _
-        ByVal writable As Boolean, ByVal ownsHandle As Boolean) _
-        As RegistryKey
+        ByVal writable As Boolean, ByVal ownsHandle As Boolean, _
+        ByVal options As RegWow64Options) As RegistryKey
 
         Dim BindFlags As Reflection.BindingFlags = (Reflection.BindingFlags.Instance _
                         Or Reflection.BindingFlags.NonPublic _
@@ -96,7 +96,8 @@ Module Access64BitRegistry
         keyType.GetConstructor(BindFlags, Nothing, types, Nothing)
 
         ' If no (SafeRegistryHandle, Boolean) constructor exists, the constructor that also takes
-        ' a RegistryView is tried.
+        ' a RegistryView is tried, with the view that options asked for (RegistryView has the
+        ' same values: 0, &H100 for 64-bit, &H200 for 32-bit).
         If registryKeyCtor Is Nothing Then
             Dim view As Type = Type.GetType("Microsoft.Win32.RegistryView")
             If view IsNot Nothing Then
@@ -107,7 +108,7 @@ Module Access64BitRegistry
                 registryKeyCtor = keyType.GetConstructor(BindFlags, Nothing, types, Nothing)
 
                 registryKey = DirectCast(registryKeyCtor.Invoke(New Object() _
-                 {safeHandle, writable, RegWow64Options.KEY_WOW64_64KEY}), RegistryKey)
+                 {safeHandle, writable, options}), RegistryKey)
 
                 Return registryKey
             End If
