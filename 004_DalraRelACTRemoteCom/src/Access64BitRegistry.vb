@@ -86,9 +86,9 @@ Class Access64BitRegistry
         Dim returnValue As Integer, subKeyHandle As Integer
         Dim desiredRights As Integer = CType(RegistryRights.ReadKey, Integer)
 
-        ' Write access replaces read access rather than adding to it.
+        ' Write access is added to the read access.
         If writable Then
-            desiredRights = CType(RegistryRights.WriteKey, Integer)
+            desiredRights = desiredRights Or CType(RegistryRights.WriteKey, Integer)
         End If
 
         ' A missing parent or a zero handle returns Nothing before any native call is made.
