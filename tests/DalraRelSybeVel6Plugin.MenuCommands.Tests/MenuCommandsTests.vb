@@ -87,10 +87,10 @@ Public Class MenuCommandsTests
 
     ''' <summary>
     ''' Clicks the ACTReplace item in the contact view; in its window the field (Nothing: none),
-    ''' search and replacement texts are entered over all contacts and Replace is pressed. Returns
-    ''' the window's status line.
+    ''' search and replacement texts (and a separator, if given) are entered over all contacts and
+    ''' Replace is pressed. Returns the window's status line.
     ''' </summary>
-    Private Shared Function Replace(ByVal h As TestHost, ByVal sField As String, ByVal sFind As String, ByVal sReplace As String) As String
+    Private Shared Function Replace(ByVal h As TestHost, ByVal sField As String, ByVal sFind As String, ByVal sReplace As String, Optional ByVal sSeparator As String = Nothing) As String
         Dim oItem As IMenuItemPlugin = AddItem(h, MenuItemManager.enmMenuFunction.ACTReplace)
         h.App.UIContactManager.ShowContact(Contact(h, "Anna Becker"))
         Dim sStatus As String = Nothing
@@ -104,6 +104,10 @@ Public Class MenuCommandsTests
                                              If sField IsNot Nothing Then frm.cbField.SelectedItem = frm.cbField.Items.Cast(Of ComboItem).Single(Function(i) i.Value = sField)
                                              frm.cbSuchen.Text = sFind
                                              frm.cbErsetzen.Text = sReplace
+                                             If sSeparator IsNot Nothing Then
+                                                 frm.chkSeparator.Checked = True
+                                                 frm.txtSeparator.Text = sSeparator
+                                             End If
                                              frm.optCompleteList.Checked = True
                                              frm.cmdErsetzen.PerformClick()
                                              sStatus = frm.lblStatus.Text & " "
@@ -308,6 +312,24 @@ Public Class MenuCommandsTests
             Assert.Equal("Berlin-Mitte", Contact(h, "Jonas Weber")("TBL_CONTACT.BUSINESS_CITY"))
             Assert.Equal("Hamburg", Contact(h, "Peter Schmidt")("TBL_CONTACT.BUSINESS_CITY"))
             Assert.Equal(New String() {"ActReplaceForm"}, Shown(h))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' ACTReplace with a separator replaces whole items only: a field in which the text appears
+    ''' inside an item is left as it is and not counted.
+    ''' </summary>
+    <Fact>
+    Public Sub ActReplace_Separator_ReplacesWholeItemsOnly()
+        Using h As New TestHost()
+            h.LogOn()
+            Dim oContact As Act.Framework.Contacts.Contact = Contact(h, "Jonas Weber")
+            oContact("TBL_CONTACT.USER2") = "Rot; Grün"
+            oContact.Update()
+            Assert.Equal("6 von 6 geprüft (0 ersetzt).", Replace(h, "TBL_CONTACT.USER2", "ot", "X", ";"))
+            Assert.Equal("Rot; Grün", Contact(h, "Jonas Weber")("TBL_CONTACT.USER2"))
+            Assert.Equal("6 von 6 geprüft (1 ersetzt).", Replace(h, "TBL_CONTACT.USER2", "grün", "Blau", ";"))
+            Assert.Equal("Rot;Blau", Contact(h, "Jonas Weber")("TBL_CONTACT.USER2"))
         End Using
     End Sub
 

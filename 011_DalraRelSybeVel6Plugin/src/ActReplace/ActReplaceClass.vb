@@ -256,10 +256,8 @@ Public Class ActReplaceClass
                         If bSeparator = False Then
                             _replaceString = myReplace(_value, searchString, replaceString, bCaseSensitiv)
                         Else
-                            ' Items are trimmed and joined again without spaces, so once the
-                            ' substring test has passed, the result can differ from the field even
-                            ' when no item matched. For example, "a; b" becomes "a;b" and is then
-                            ' saved and counted.
+                            ' Items are trimmed and joined again without spaces only when an item
+                            ' changed; when none did, the field comes back as it was and is not saved.
                             _replaceString = myReplace(_value, searchString, replaceString, bCaseSensitiv, sSeparator)
                         End If
 
@@ -362,6 +360,7 @@ Public Class ActReplaceClass
             Dim _oldString As String
             Dim _newString As String
             Dim _found As Boolean
+            Dim _changed As Boolean = False
 
             ' Only spaces are trimmed, both from the patterns and from every item, so tabs and
             ' other white space still count as part of an item.
@@ -392,9 +391,16 @@ Public Class ActReplaceClass
                 End If
 
                 If _found = True Then
+                    If _StringArray(j) <> _newString Then _changed = True
                     _StringArray(j) = _newString
                 End If
             Next
+
+            ' No item changed: the field stays as it was, with its spaces and empty items.
+            If Not _changed Then
+                myReplace = sText
+                Exit Function
+            End If
 
             _StringArray = MSGlobal.removeItem(_StringArray, String.Empty)
 
