@@ -200,7 +200,7 @@ Namespace Entity
                 Dim oSortCriteria() As Act.Shared.Collections.SortCriteria = Nothing
                 ' The same criteria are passed to GetTaggedCompanies below, so the result follows
                 ' the order the user currently sees.
-                oSortCriteria = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+                oSortCriteria = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
 
                 ' Hilfsliste erstellen, von der alle CompanyID'S übernommen werden
                 Dim TemplateList As Act.Framework.Companies.CompanyList = oActApp.ActFramework.Companies.GetCompanies(oSortCriteria)

@@ -156,7 +156,7 @@ Namespace Entity
 				' Candidates are all groups, in the current group list's sort order. The result is
 				' rebuilt from tags, so it keeps that order. Example: inputs {A,B,C} and {B,C,D}
 				' give {B,C}.
-				Dim oSortCriteria() As SortCriteria = oActApp.ApplicationState.CurrentGroupList.SortCriteria
+				Dim oSortCriteria() As SortCriteria = If(oActApp.ApplicationState.CurrentGroupList Is Nothing, Nothing, oActApp.ApplicationState.CurrentGroupList.SortCriteria)
 
 				Dim oGroupList As GroupList = oActApp.ActFramework.Groups.GetGroups(oSortCriteria)
 				' Clearing first ensures only groups tagged in this pass end up in the result.

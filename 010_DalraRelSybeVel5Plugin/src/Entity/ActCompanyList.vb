@@ -293,7 +293,7 @@ Public Class ActCompanyList
             End If
 
             ' Tabelle sortieren
-            Dim oSortCriteriaArray As SortCriteria() = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+            Dim oSortCriteriaArray As SortCriteria() = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
             ' This full company list is used only to hold TaggedItems. The result takes the
             ' current company list's sort order.
             Dim oTempCompanyList As CompanyList = oActApp.ActFramework.Companies.GetCompanies(oSortCriteriaArray)

@@ -298,9 +298,8 @@ Namespace Entity
                     Return
                 End If
 
-                ' CurrentGroupList is read without a null check; if none is set, the exception
-                ' reaches the outer Catch and shows a message box.
-                Dim SortCriteria As SortCriteria() = oActApp.ApplicationState.CurrentGroupList.SortCriteria
+                ' Without a current group list the groups are read unsorted.
+                Dim SortCriteria As SortCriteria() = If(oActApp.ApplicationState.CurrentGroupList Is Nothing, Nothing, oActApp.ApplicationState.CurrentGroupList.SortCriteria)
                 ' All groups in the database are the candidates; the result is the subset tagged
                 ' below, in the sort order of the current group list.
                 Dim tmpGroupList As Groups.GroupList = oActApp.ActFramework.Groups.GetGroups(SortCriteria)

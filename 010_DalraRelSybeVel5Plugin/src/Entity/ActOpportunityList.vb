@@ -280,9 +280,9 @@ Public Class ActOpportunityList
 				Exit Sub
 			End If
 
-			' Needs a current opportunity list in the application; its sort order is reused for
-			' the result.
-			oSortCriteria = Me.oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+			' The current opportunity list's sort order, if there is one, is reused for the
+			' result.
+			oSortCriteria = If(Me.oActApp.ApplicationState.CurrentOpportunities Is Nothing, Nothing, Me.oActApp.ApplicationState.CurrentOpportunities.SortCriteria)
 			oOpportunityList = Me.oActApp.ActFramework.Opportunities.GetOpportunities(oSortCriteria)
 			oOpportunityList.TaggedItems.Clear()
 
