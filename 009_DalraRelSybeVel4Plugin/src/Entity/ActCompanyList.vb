@@ -342,7 +342,7 @@ Namespace Entity
 
                 ' Neue Sortierung von der Anwendung übernehmen
                 Dim oSortCriteria() As Act.Shared.Collections.SortCriteria = Nothing
-                oSortCriteria = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+                oSortCriteria = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
 
                 ' Hilfsliste erstellen, von der alle CompanyID'S übernommen werden
                 Dim TemplateList As Act.Framework.Companies.CompanyList = oActApp.ActFramework.Companies.GetCompanies(oSortCriteria)

@@ -251,7 +251,7 @@ Namespace Entity
 				End If
 
 
-				Dim oSortCriteria() As SortCriteria = oActApp.ApplicationState.CurrentGroupList.SortCriteria
+				Dim oSortCriteria() As SortCriteria = If(oActApp.ApplicationState.CurrentGroupList Is Nothing, Nothing, oActApp.ApplicationState.CurrentGroupList.SortCriteria)
 
 				' Same scan as the intersection, but a group is tagged if any input contains it.
 				' Example: inputs {A,B,C} and {B,C,D} give {A,B,C,D}.

@@ -394,7 +394,7 @@ Public Class ActCompanyList
             End If
 
             ' Tabelle sortieren
-            Dim oSortCriteriaArray As SortCriteria() = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+            Dim oSortCriteriaArray As SortCriteria() = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
             Dim oTempCompanyList As CompanyList = oActApp.ActFramework.Companies.GetCompanies(oSortCriteriaArray)
             oTempCompanyList.TaggedItems.Clear()
 

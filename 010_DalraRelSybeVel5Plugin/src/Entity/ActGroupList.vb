@@ -400,7 +400,7 @@ Namespace Entity
                     Return
                 End If
 
-                Dim SortCriteria As SortCriteria() = oActApp.ApplicationState.CurrentGroupList.SortCriteria
+                Dim SortCriteria As SortCriteria() = If(oActApp.ApplicationState.CurrentGroupList Is Nothing, Nothing, oActApp.ApplicationState.CurrentGroupList.SortCriteria)
                 Dim tmpGroupList As Groups.GroupList = oActApp.ActFramework.Groups.GetGroups(SortCriteria)
 
                 tmpGroupList.TaggedItems.Clear()

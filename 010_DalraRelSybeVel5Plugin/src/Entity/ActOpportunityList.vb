@@ -372,7 +372,7 @@ Public Class ActOpportunityList
 				Exit Sub
 			End If
 
-            oSortCriteria = Me.oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+            oSortCriteria = If(Me.oActApp.ApplicationState.CurrentOpportunities Is Nothing, Nothing, Me.oActApp.ApplicationState.CurrentOpportunities.SortCriteria)
 			oOpportunityList = Me.oActApp.ActFramework.Opportunities.GetOpportunities(oSortCriteria)
 			oOpportunityList.TaggedItems.Clear()
 
