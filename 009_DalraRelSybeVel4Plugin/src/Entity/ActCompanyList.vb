@@ -460,7 +460,7 @@ Namespace Entity
 
                 ' Neue Sortierung von der Anwendung übernehmen
                 Dim oSortCriteria() As Act.Shared.Collections.SortCriteria = Nothing
-                oSortCriteria = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+                oSortCriteria = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
 
                 ' Tagged Items leeren
                 Dim TemplateList As Act.Framework.Companies.CompanyList = _TargetList.List

@@ -330,7 +330,7 @@ Namespace Entity
 					Exit Sub
 				End If
 
-				Dim oSortCriteria() As SortCriteria = oActApp.ApplicationState.CurrentGroupList.SortCriteria
+				Dim oSortCriteria() As SortCriteria = If(oActApp.ApplicationState.CurrentGroupList Is Nothing, Nothing, oActApp.ApplicationState.CurrentGroupList.SortCriteria)
 
 				' The target's own GroupList is used and its tags are cleared, so the target's
 				' tagged items change as a side effect.

@@ -474,7 +474,7 @@ Public Class ActCompanyList
             End If
 
             ' Tabelle sortieren
-            Dim oSortCriteriaArray As SortCriteria() = oActApp.ApplicationState.CurrentCompanyList.SortCriteria
+            Dim oSortCriteriaArray As SortCriteria() = If(oActApp.ApplicationState.CurrentCompanyList Is Nothing, Nothing, oActApp.ApplicationState.CurrentCompanyList.SortCriteria)
             ' Only the target list is scanned, so the cost is the target count times the number of
             ' lists.
             Dim oTempCompanyList As CompanyList = _TargetList.List

@@ -485,7 +485,7 @@ Namespace Entity
                     Return
                 End If
 
-                Dim SortCriteria As SortCriteria() = oActApp.ApplicationState.CurrentGroupList.SortCriteria
+                Dim SortCriteria As SortCriteria() = If(oActApp.ApplicationState.CurrentGroupList Is Nothing, Nothing, oActApp.ApplicationState.CurrentGroupList.SortCriteria)
                 ' This is the target's own list object, not a copy, so clearing and tagging below
                 ' also change the tag state of oTargetList.
                 Dim tmpGroupList As Groups.GroupList = _TargetList.List

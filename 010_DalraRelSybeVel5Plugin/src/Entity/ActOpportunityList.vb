@@ -445,7 +445,7 @@ Public Class ActOpportunityList
 			Dim oOpportunityList As OpportunityList
 			Dim oSortCriteria() As SortCriteria
 
-			oSortCriteria = Me.oActApp.ApplicationState.CurrentOpportunities.SortCriteria
+			oSortCriteria = If(Me.oActApp.ApplicationState.CurrentOpportunities Is Nothing, Nothing, Me.oActApp.ApplicationState.CurrentOpportunities.SortCriteria)
 			' The target list's own tagged items are cleared and reused, so the target's tag state
 			' changes as a side effect.
 			oOpportunityList = Me._TargetList.List
