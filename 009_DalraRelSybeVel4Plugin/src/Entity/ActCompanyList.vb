@@ -619,7 +619,7 @@ Namespace Entity
                         oCompany = _CompanyList.GetMutableEntity(i)
 
                         ' Sortierung des Aufrufers übernehmen
-                        oContactList = oCompany.GetContacts(oActApp.ApplicationState.CurrentContactList.SortCriteria)
+                        oContactList = oCompany.GetContacts(If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria))
 
                         ' progressBar2 is reset for each company and tracks only that company's
                         ' contacts.
@@ -667,7 +667,7 @@ Namespace Entity
                 Try
                     ' The final list uses the sort of the current contact list, not the order in
                     ' which the IDs were collected.
-                    oContactList = oActApp.ActFramework.Contacts.GetContactsByID(oActApp.ApplicationState.CurrentContactList.SortCriteria, oIDList.ToArray)
+                    oContactList = oActApp.ActFramework.Contacts.GetContactsByID(If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria), oIDList.ToArray)
                     _ContactList = New Entity.ActContactList(oActApp)
                     _ContactList.loadByContactList(oContactList)
 

@@ -455,7 +455,7 @@ Namespace Entity
 						CurrentGroup = CType(_GroupList.GetMutableEntity(grpCount), Group)
 						' Each group's contacts are fetched with the current contact list's sort
 						' criteria.
-						CurrentContactList = CurrentGroup.GetContacts(oActApp.ApplicationState.CurrentContactList.SortCriteria)
+						CurrentContactList = CurrentGroup.GetContacts(If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria))
 
 						oStatus.progressBar1.Value = grpCount + 1
 						oStatus.progressBar2.Minimum = 0
@@ -490,7 +490,7 @@ Namespace Entity
 
 				Try
 					' All collected IDs are loaded in one call, in the current contact sort order.
-					CurrentContactList = oActApp.ActFramework.Contacts.GetContactsByID(oActApp.ApplicationState.CurrentContactList.SortCriteria, oContactIDs.ToArray())
+					CurrentContactList = oActApp.ActFramework.Contacts.GetContactsByID(If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria), oContactIDs.ToArray())
 					_ContactList = New ActContactList(oActApp)
 					_ContactList.loadByContactList(CurrentContactList)
 				Catch Ex As Exception

@@ -550,9 +550,9 @@ Public Class ActOpportunityList
                 oStatus.lblInfo2.Text = String.Format("{0} von {1} Verkaufschancen", "0", Me._OpportunityList.Count.ToString)
                 For iOpportunity1 = 0 To Me._OpportunityList.Count - 1
                     oOpportunity = Me._OpportunityList.GetMutableEntity(iOpportunity1)
-                    ' Contacts are read in the sort order of the current contact list, so that
-                    ' list must exist.
-                    oContactList = oOpportunity.GetContacts(Me.oActApp.ApplicationState.CurrentContactList.SortCriteria)
+                    ' Contacts are read in the sort order of the current contact list, if there
+                    ' is one.
+                    oContactList = oOpportunity.GetContacts(If(Me.oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, Me.oActApp.ApplicationState.CurrentContactList.SortCriteria))
                     oStatus.progressBar1.Value = iOpportunity1 + 1
                     ' The second bar tracks the contacts of the current opportunity and restarts
                     ' for each opportunity.
@@ -584,7 +584,7 @@ Public Class ActOpportunityList
             Try
                 ' The final list is fetched by ID and sorted like the current contact list, so the
                 ' order of listContactsID does not matter.
-                oContactList = Me.oActApp.ActFramework.Contacts.GetContactsByID(Me.oActApp.ApplicationState.CurrentContactList.SortCriteria, listContactsID.ToArray)
+                oContactList = Me.oActApp.ActFramework.Contacts.GetContactsByID(If(Me.oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, Me.oActApp.ApplicationState.CurrentContactList.SortCriteria), listContactsID.ToArray)
                 Me._ContactList = New ActContactList(Me.oActApp)
                 Me._ContactList.loadByContactList(oContactList)
             Catch ex As Exception

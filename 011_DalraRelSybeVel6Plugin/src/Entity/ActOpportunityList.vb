@@ -641,9 +641,9 @@ Namespace Entity
                     oStatus.lblInfo2.Text = String.Format(ResEntity.msgXOfYOpportunities, "0", CStr(_OpportunityList.Count))
                     For i = 0 To _OpportunityList.Count - 1
                         oOpportunity = CType(_OpportunityList.GetMutableEntity(i), Act.Framework.Opportunities.Opportunity)
-                        ' Requires ApplicationState.CurrentContactList to be set, because its sort
-                        ' criteria are used here and again for the final load.
-                        oContactList = oOpportunity.GetContacts(oActApp.ApplicationState.CurrentContactList.SortCriteria)
+                        ' The sort criteria of ApplicationState.CurrentContactList, if there is one,
+                        ' are used here and again for the final load.
+                        oContactList = oOpportunity.GetContacts(If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria))
 
                         'Kontakte durchsuchen
                         oStatus.progressBar1.Value = i + 1
@@ -685,7 +685,7 @@ Namespace Entity
 
                 Try
                     'Aus der Liste der IDs die Kontakte holen
-                    oContactList = oActApp.ActFramework.Contacts.GetContactsByID(oActApp.ApplicationState.CurrentContactList.SortCriteria, iContactIDList.ToArray)
+                    oContactList = oActApp.ActFramework.Contacts.GetContactsByID(If(oActApp.ApplicationState.CurrentContactList Is Nothing, Nothing, oActApp.ApplicationState.CurrentContactList.SortCriteria), iContactIDList.ToArray)
                     'Ergebnis
                     _ContactList = New ActContactList(oActApp)
                     _ContactList.loadByContactList(oContactList)
